@@ -751,7 +751,7 @@ Public Class SqlBlockClass
 
         Dim s As String
         For Each s In mData.Key
-            If mData.DataType(s) = DataClass.eDataType.Primitive Then
+            If mData.DataType(s) = DataClass.eDataType.Value Then
                 vData.AddData(mData.DataValue(s), "")
             ElseIf mData.DataType(s) = DataClass.eDataType.Reference Then
                 vData.AddData(mData.DataReference(s).CreateWhere(), "")
