@@ -247,10 +247,10 @@ Public MustInherit Class AppBasePropertyClass
 
         ' Delete clears cells without touching the clipboard.
         If vEditMode <> enumEditMode.eDelete Then
-            lData.Sort(VB.DataClass.eSortOrder.eNormal, VB.DataClass.eItemType.eNumeric, VB.DataClass.eValueType.eNumeric)
+            lData.Sort(VB.DataClass.eSortOrder.Ascending, VB.DataClass.eItemType.Key, VB.DataClass.eValueType.Numeric)
             With lData
                 For Each lItemKey As String In .Key
-                    .Thread(lItemKey).Sort(VB.DataClass.eSortOrder.eNormal, VB.DataClass.eItemType.eNumeric, VB.DataClass.eValueType.eNumeric)
+                    .Thread(lItemKey).Sort(VB.DataClass.eSortOrder.Ascending, VB.DataClass.eItemType.Key, VB.DataClass.eValueType.Numeric)
                     With .Thread(lItemKey)
                         Dim lItemValueWithIndex As New VB.DataClass
                         For Each lValueKey As String In .Key

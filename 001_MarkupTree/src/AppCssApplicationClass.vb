@@ -1028,7 +1028,7 @@ Public Class AppCssApplicationClass
                 ' Only child threads whose key contains one of these names and that are threads
                 ' are written. The pattern is not anchored, and output order follows the order of
                 ' .Key.
-                If System.Text.RegularExpressions.Regex.Match(lKey, "Selector.*|Comment.*|AtRule.*|Exclusion.*|Top").Success And .DataType(lKey) = DataClass.eDataType.eNorthTypeThread Then
+                If System.Text.RegularExpressions.Regex.Match(lKey, "Selector.*|Comment.*|AtRule.*|Exclusion.*|Top").Success And .DataType(lKey) = DataClass.eDataType.Thread Then
                     If vSaveString Then
                         Dim lLevel As Integer
                         ' In string mode the children of the Top thread keep the same level, so

@@ -78,7 +78,7 @@ Public Class AppCssAttributeEditorClass
             For Each vKey As String In .Key
                 ' The pattern is unanchored, so any child key containing "Selector" or "Top" is
                 ' descended into.
-                If Regex.Match(vKey, "Selector.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Child Then
+                If Regex.Match(vKey, "Selector.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Thread Then
                     DispIdentList(.Thread(vKey), vTopLevelNo)
                 End If
             Next

@@ -124,7 +124,7 @@ Public Class AppCssDispTreeClass : Inherits AppBaseDispTreeClass
                 End If
             End If
             For Each aKey In .Key
-                If .DataType(aKey) = DataClass.eDataType.eThread Then
+                If .DataType(aKey) = DataClass.eDataType.Thread Then
                     If .Thread(aKey).Exists("SelectorType") Then
                         ReIndexSub(.Thread(aKey), vNode)
                     End If
@@ -169,7 +169,7 @@ Public Class AppCssDispTreeClass : Inherits AppBaseDispTreeClass
             ' Child threads are handled after the node's own handler, and only for the five known
             ' tag names; all other threads are skipped here.
             For Each aKey In .Key
-                If .DataType(aKey) = DataClass.eDataType.eThread Then
+                If .DataType(aKey) = DataClass.eDataType.Thread Then
                     aData = .Thread(aKey)
                     If aData.Exists("TagName") Then
                         If aData.Exists("LineCount") Then

@@ -1528,7 +1528,7 @@ Public Class AppMarkupApplicationClass
             ' in key order, which is the document order. Each one is one level deeper, so that
             ' GetIndent(vLevel - 3) gives a root-level tag no indent.
             For Each vKey As String In .Key
-                If System.Text.RegularExpressions.Regex.Match(vKey, "HtmlTag.*|VirtualTag.*|HtmlText.*|Comment.*|InnerScript.*|Script.*|Style.*|Exclamation.*|Question.*|ConditionalSection.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Pointer Then
+                If System.Text.RegularExpressions.Regex.Match(vKey, "HtmlTag.*|VirtualTag.*|HtmlText.*|Comment.*|InnerScript.*|Script.*|Style.*|Exclamation.*|Question.*|ConditionalSection.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Thread Then
                     If vSaveString Then
                         Dim vNewLevel As Integer
                         ' In string mode a child of the TopType thread keeps the parent's
@@ -1817,7 +1817,7 @@ Public Class AppMarkupApplicationClass
 
             End If
             For Each vKey As String In .Key
-                If System.Text.RegularExpressions.Regex.Match(vKey, "HtmlTag.*|VirtualTag.*|HtmlText.*|Comment.*|InnerScript.*|Script.*|Style.*|Exclamation.*|Question.*|ConditionalSection.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Pointer Then
+                If System.Text.RegularExpressions.Regex.Match(vKey, "HtmlTag.*|VirtualTag.*|HtmlText.*|Comment.*|InnerScript.*|Script.*|Style.*|Exclamation.*|Question.*|ConditionalSection.*|Top").Success And .DataType(vKey) = DataClass.eDataType.Thread Then
                     vSB.Append(GetTagString(.Thread(vKey), vCheckMode))
                 End If
             Next

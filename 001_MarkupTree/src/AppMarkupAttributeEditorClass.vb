@@ -88,7 +88,7 @@ Public Class AppMarkupAttributeEditorClass
             For Each wKey As String In .Key
                 ' The pattern is unanchored, so these words match anywhere in a key. Only child
                 ' threads are visited.
-                If Regex.Match(wKey, "HtmlTag.*|VirtualTag.*|Script.*|Style.*|Top").Success And .DataType(wKey) = DataClass.eDataType.THREAD Then
+                If Regex.Match(wKey, "HtmlTag.*|VirtualTag.*|Script.*|Style.*|Top").Success And .DataType(wKey) = DataClass.eDataType.Thread Then
                     DispIdentList(.Thread(wKey), vTopLevelNo)
                 End If
             Next

@@ -73,7 +73,7 @@ Public Class AppMarkupDispTreeClass
 
         ' Key order is document order; tree and settings order follow it.
         For Each xBlockKey As String In vData.Key
-            If vData.DataType(xBlockKey) = DataClass.eDataType.ThreadType Then
+            If vData.DataType(xBlockKey) = DataClass.eDataType.Thread Then
                 '1000行の読み込み毎に、コントロールにデータを送る。
                 If vData.Thread(xBlockKey).Exists("LineCount") = True Then
                     Dim LineCount As Integer = vData.Thread(xBlockKey).DataValue("LineCount")
@@ -102,7 +102,7 @@ Public Class AppMarkupDispTreeClass
                                 mListOfNodeAddedByDispTree.Add(xWkNode)
                             End If
                             mSetting.CreateThreadOfPath(
-                            mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).CreateThread("TopType")
+                            mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).CreateThread("TopType")
                             xWkNode = DispTree(vFileName, vData.Thread(xBlockKey), xWkNode.Nodes, xWkNode, False)
                         Else
                             If xHtmlTagNode Is Nothing Then
@@ -146,7 +146,7 @@ Public Class AppMarkupDispTreeClass
                             xWkNode.ForeColor = GetColorInSettingType("ツリーの要素ノード")
                         End If
                         xTagName = mSetting.CreateThreadOfPath(
-                        mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).CreateThread(
+                        mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).CreateThread(
                                         strAttributeName).CreateThread("grdMarkupProperty")
                         xTagName.AddData("DataGridView", "Type")
                         Dim xAttributeValue As DataClass
@@ -205,7 +205,7 @@ Public Class AppMarkupDispTreeClass
                                 End If
                                 ' The node must exist before this line, because its settings
                                 ' thread is found through the node's full path.
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("TextType").CreateThread("txtText")
                                 xTagName.AddData("TextBox", "Type")
                                 Dim strText As String = vData.Thread(xBlockKey).DataValue("Tag")
@@ -223,7 +223,7 @@ Public Class AppMarkupDispTreeClass
                                 Dim strComment As String = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "^<!--((?:.|\n)*)-->$", RegexOptions.None)
                                 DispTreeSub1(vTreeNodes, vIndex, "Comment", xWkNode, strComment, xHtmlTagNodeIndex, xHtmlTagNode)
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("CommentType").CreateThread("txtComment")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(strComment, "Text")
@@ -235,7 +235,7 @@ Public Class AppMarkupDispTreeClass
                                 Dim strExclamation As String = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "^<!((?:.|\n)*)>$", RegexOptions.None)
                                 DispTreeSub1(vTreeNodes, vIndex, "Exclamation", xWkNode, strExclamation, xHtmlTagNodeIndex, xHtmlTagNode)
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("ExclamationType").CreateThread("txtExclamation")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(strExclamation, "Text")
@@ -247,7 +247,7 @@ Public Class AppMarkupDispTreeClass
                                 Dim strQuestion As String = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "^<\?((?:.|\n)*)\?>$", RegexOptions.None)
                                 DispTreeSub1(vTreeNodes, vIndex, "Question", xWkNode, strQuestion, xHtmlTagNodeIndex, xHtmlTagNode)
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("QuestionType").CreateThread("txtQuestion")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(strQuestion, "Text")
@@ -259,7 +259,7 @@ Public Class AppMarkupDispTreeClass
                                 Dim strConditionalSection As String = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "^<!\[((?:.|\n)*?)\]>$", RegexOptions.None)
                                 DispTreeSub1(vTreeNodes, vIndex, "ConditionalSection", xWkNode, strConditionalSection, xHtmlTagNodeIndex, xHtmlTagNode)
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("ConditionalSectionType").CreateThread("txtConditionalSection")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(strConditionalSection, "Text")
@@ -284,11 +284,11 @@ Public Class AppMarkupDispTreeClass
                                             vData.Thread(xBlockKey).DataValue("Tag"), "<%((?:.|\n)*)%>", RegexOptions.None)
                                 End If
                                 DispTreeSub1(vTreeNodes, vIndex, "InnerScript", xWkNode, strInnerScript, xHtmlTagNodeIndex, xHtmlTagNode)
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("InnerScriptType").CreateThread("txtInnerScript")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(strInnerScript, "Text")
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("InnerScriptType").CreateThread("lblInnerScript")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(CType(mForm, FormMarkupMain).lblInnerScript.Text, "Text")
@@ -300,7 +300,7 @@ Public Class AppMarkupDispTreeClass
                                 If xWkNode Is Nothing Then
                                     DispTreeSub1(vTreeNodes, vIndex, "Script", xWkNode, "", xHtmlTagNodeIndex, xHtmlTagNode)
                                 End If
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("ScriptType").CreateThread("txtScript")
                                 xTagName.AddData("TextBox", "Type")
                                 ' Script and style nodes keep the Tag text as is, with no regex
@@ -315,7 +315,7 @@ Public Class AppMarkupDispTreeClass
                                 If xWkNode Is Nothing Then
                                     DispTreeSub1(vTreeNodes, vIndex, "Style", xWkNode, "", xHtmlTagNodeIndex, xHtmlTagNode)
                                 End If
-                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).
+                                xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("StyleType").CreateThread("txtStyle")
                                 xTagName.AddData("TextBox", "Type")
                                 xTagName.AddData(vData.Thread(xBlockKey).DataValue("Tag"), "Text")
@@ -344,7 +344,7 @@ Public Class AppMarkupDispTreeClass
                                 mTagNode = xWkNode
 
                                 xTagName = mSetting.CreateThreadOfPath(
-                                mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).CreateThread(
+                                mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).CreateThread(
                                         strAttributeName).CreateThread("txtTag")
                                 xTagName.AddData("TextBox", "Type")
                                 ' Written before the recursion below because the AttributeName
@@ -352,7 +352,7 @@ Public Class AppMarkupDispTreeClass
                                 ' GetAttributeFromDataClass.
                                 xTagName.AddData(vData.Thread(xBlockKey).DataValue("TagName"), "Text")
                                 xTagName = mSetting.CreateThreadOfPath(
-                                mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.NameKey).CreateThread(
+                                mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).CreateThread(
                                         strAttributeName).CreateThread("chkEmptyElement")
                                 xTagName.AddData("CheckBox", "Type")
                                 ' Only the exact string "True" checks the box; a missing or other

@@ -70,7 +70,7 @@ Public Class FormIncrementalSearch
             End If
 
             With vData
-                Call .Sort(BelvoRo.VB.DataClass.eSortOrder.Ascendant, BelvoRo.VB.DataClass.eItemType.Thread, BelvoRo.VB.DataClass.eValueType.String)
+                Call .Sort(BelvoRo.VB.DataClass.eSortOrder.Ascending, BelvoRo.VB.DataClass.eItemType.Value, BelvoRo.VB.DataClass.eValueType.String)
                 For Each vKey In .Key
                     vThread = .Thread(vKey)
                     ' An empty search string gives index 0, so every word is listed.

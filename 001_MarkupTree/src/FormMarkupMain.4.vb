@@ -342,7 +342,7 @@ Partial Public Class FormMarkupMain
             If mApp.Setting.ExistsOfPath(.GetFullPathOfKey(vNode)) Then
                 mApp.Tree.SaveNode(vNode, mApp.Setting.ThreadOfPath(.GetFullPathOfKey(vNode)), True)
                 .ComparePanel(mApp.Setting, vNode)
-                .SavePanel(mApp.Setting.CreateThreadOfPath(.GetFullPathOfKey(vNode), DataClass.eKeyType.KEY_REGULAR), .GetFullPathOfKey(vNode))
+                .SavePanel(mApp.Setting.CreateThreadOfPath(.GetFullPathOfKey(vNode), DataClass.eKeyType.Name), .GetFullPathOfKey(vNode))
 
             End If
         End With
