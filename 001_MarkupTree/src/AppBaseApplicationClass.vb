@@ -59,6 +59,7 @@ Public MustInherit Class AppBaseApplicationClass
     Public MustOverride Sub SetColor() Implements AppApplicationInterface.SetColor
     Public MustOverride Sub SetTreeDispLength() Implements AppApplicationInterface.SetTreeDispLength
     Public MustOverride ReadOnly Property EmptyElement As Hashtable Implements AppApplicationInterface.EmptyElement
+    Protected MustOverride Sub GetNodePath(vTreeNode As TreeNode, vData As DataClass, Optional vClass As Boolean = False)
     Public Sub New(vForm As FormMarkupMain, vText As TextBox)
         mForm = vForm
         mIdentText = vText
@@ -934,7 +935,7 @@ Public MustInherit Class AppBaseApplicationClass
         Me.disposedValue = True
     End Sub
     Public MustOverride Sub Dispose() Implements IDisposable.Dispose
-    Protected Sub MenuEnabled(vMenuSender As Object, vEnabled As Boolean)
+    Protected Sub MenuEnabled(vMenuSender As Object, Optional vEnabled As Boolean = True)
         ' Nothing is ignored. Any other sender must be a ToolStripMenuItem, or the cast throws.
         If vMenuSender IsNot Nothing Then
             CType(vMenuSender, ToolStripMenuItem).Enabled = vEnabled

@@ -33,7 +33,7 @@ Public MustInherit Class AppBaseDispTreeClass
     Public MustOverride Sub UpdateAllTreeNodeText(vPanelFullPathKey As String) Implements AppDispTreeInterface.UpdateAllTreeNodeText
     Public MustOverride Function GetColorInSettingType(vName As String) As System.Drawing.Color Implements AppDispTreeInterface.GetColorInSettingType
 
-    Public MustOverride Sub ReIndex(vNode As TreeNode) Implements AppDispTreeInterface.ReIndex
+    Public MustOverride Sub ReIndex(Optional vNode As TreeNode = Nothing) Implements AppDispTreeInterface.ReIndex
     Public MustOverride Sub CollapseNodeSpecified(ByVal aTreeNode As System.Windows.Forms.TreeNode) Implements AppDispTreeInterface.CollapseNodeSpecified
 
 

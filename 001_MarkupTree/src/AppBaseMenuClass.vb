@@ -24,6 +24,11 @@ Public MustInherit Class AppBaseMenuClass
     Public MustOverride Sub DisplayMenu(ByRef vTreeNode As TreeNode, ByRef vEmptyElement As Hashtable) Implements AppMenuInterface.DisplayMenu
     Public MustOverride Sub DisplayMenu(ByRef vTreeNode As TreeNode) Implements AppMenuInterface.DisplayMenu
     Public MustOverride Sub SetMainMenu() Implements AppMenuInterface.SetMainMenu
+    Private ReadOnly Property MenuContextMenuStrip As ContextMenuStrip Implements AppMenuInterface.ContextMenuStrip
+        Get
+            Return MyBase.ContextMenuStrip
+        End Get
+    End Property
 
     ''' <summary>
     ''' Enabled and Visible always change together, so a hidden item is also disabled.

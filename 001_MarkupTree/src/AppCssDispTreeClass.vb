@@ -89,7 +89,7 @@ Public Class AppCssDispTreeClass : Inherits AppBaseDispTreeClass
     ''' Rebuilds the "i1" index. With no node, the whole index is dropped and rebuilt from "Top".
     ''' Otherwise only the index under that node's settings thread is rebuilt.
     ''' </summary>
-    Public Overrides Sub ReIndex(ByVal vNode As TreeNode)
+    Public Overrides Sub ReIndex(Optional ByVal vNode As TreeNode = Nothing)
         Dim aData As DataClass
 
         '設定データのインデックスを再作成

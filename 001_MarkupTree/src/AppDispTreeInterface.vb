@@ -30,6 +30,6 @@ Public Interface AppDispTreeInterface
     Sub UpdateAllTreeNodeText(ByVal vPanelFullPathKey As String)
     Sub DispTreeBeforeProc(ByVal vParseData As DataClass, ByVal vCurrentTreeNode As TreeNode, ByVal vTreeView As TreeView, ByVal vAddMode As AddMode, Optional ByVal vFileName As String = "")
     Function GetColorInSettingType(ByVal vName As String) As System.Drawing.Color
-    Sub ReIndex(ByVal vNode As TreeNode)
+    Sub ReIndex(Optional ByVal vNode As TreeNode = Nothing)
     Sub CollapseNodeSpecified(ByVal aTreeNode As TreeNode)
 End Interface

@@ -411,7 +411,7 @@ Public Class AppMarkupApplicationClass
             mOpenFilePath = ""
         End If
         mMsg.Clear("プログレスバー")
-        mMsg.MessageOut("")
+        mMsg.MessageOut("", "SBar")
         mMsg.MessageOut(mForm.TreeView1.GetNodeCount(True) & "ノード", "NodeCount")
         Return vResult
     End Function
@@ -918,7 +918,7 @@ Public Class AppMarkupApplicationClass
 
         Catch ex As Exception
             mMsg.Clear("プログレスバー")
-            mMsg.MessageOut("")
+            mMsg.MessageOut("", "SBar")
             ErrorMessage(ex)
         End Try
     End Sub
@@ -1019,7 +1019,7 @@ Public Class AppMarkupApplicationClass
             mLoadSourceNow = False
         End If
         mMsg.Clear("プログレスバー")
-        mMsg.MessageOut("")
+        mMsg.MessageOut("", "SBar")
         Return vPasteNode
     End Function
     ''' <summary>
@@ -1272,13 +1272,13 @@ Public Class AppMarkupApplicationClass
                 FileSystemClass.DeleteFile(vBackupFileName)
             End If
             mMsg.Clear("プログレスバー")
-            mMsg.MessageOut("")
+            mMsg.MessageOut("", "SBar")
         Catch ex As Exception
             If Not mFs Is Nothing Then
                 mFs.CloseWriterHandle()
             End If
             mMsg.Clear("プログレスバー")
-            mMsg.MessageOut("")
+            mMsg.MessageOut("", "SBar")
             mMsg.MessageOut("ファイルの保存中にエラーが発生しました。変更した内容は保存されませんでした。" & System.Environment.NewLine & ex.Message, "Err")
             ' vBackupFileName stays "" when the file did not exist before, and File.Exists("")
             ' is False, so nothing is restored in that case.

@@ -58,7 +58,7 @@ Public Class AppMarkupDispTreeClass
                                 vAddMode As AppDispTreeInterface.AddMode, Optional vFileName As String = "")
     End Sub
 
-    Overrides Sub ReIndex(vNode As TreeNode)
+    Overrides Sub ReIndex(Optional vNode As TreeNode = Nothing)
     End Sub
 
     Overrides Function DispTree(ByRef vFileName As String, ByRef vData As DataClass, ByRef vTreeNodes As TreeNodeCollection,

@@ -26,7 +26,7 @@ Public Class AppMarkupMenuClass
         End Set
     End Property
 
-    Public Sub New(ByVal vForm As System.Windows.Forms.Form, ByVal vApplication As AppMarkupApplicationClass, ByVal vTreeCtrl As BelvoRo.VB.TreeAndPanelContorlClass, ByRef vSetting As BelvoRo.VB.DataClass, ByRef vImageList As ImageList)
+    Public Sub New(ByVal vForm As System.Windows.Forms.Form, ByVal vApplication As AppMarkupApplicationClass, ByVal vTreeCtrl As MarkupTreeLib.BelvoRo.VB.TreeAndPanelContorlClass, ByRef vSetting As MarkupTreeLib.BelvoRo.VB.DataClass, ByRef vImageList As ImageList)
         MyBase.New(vForm)
         MyClass.mApp = vApplication
         MyClass.mTreeCtrl = vTreeCtrl
@@ -41,7 +41,7 @@ Public Class AppMarkupMenuClass
     ''' </summary>
     ''' <param name="pClick"></param>
     ''' <remarks></remarks>
-    Public Overrides Sub AddCustomMenu(ByRef pClick As BelvoRo.VB.BaseContextMenuClass.dClick)
+    Public Overrides Sub AddCustomMenu(ByRef pClick As MarkupTreeLib.BelvoRo.VB.BaseContextMenuClass.dClick)
         ' The names passed to AddMenu and AddSubMenu are the keys DisplayMenu looks up through
         ' Items(...) and DropDownItems(...). Renaming one here and not there makes that lookup
         ' return Nothing.

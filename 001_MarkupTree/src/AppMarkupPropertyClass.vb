@@ -546,7 +546,7 @@ Public Class AppMarkupPropertyClass
               gAppLibrary.Search(vWordSearchOption.DataValue("txtPropertyOfWord"), AddressOf SearchResultOfTagAttributeIncremental, True)
 
               mFormIncrementalSearch.MultiWord = False
-              DispWord(mWordData, sender)
+              mFormIncrementalSearch.DispWord(mWordData, sender)
 
 
               Dim vRect As Rectangle = mGridProperty.GetCellDisplayRectangle(mGridProperty.CurrentCell.ColumnIndex, mGridProperty.CurrentCell.RowIndex, True)
@@ -573,13 +573,13 @@ Public Class AppMarkupPropertyClass
               mApp.CssClassList.Clear()
               mApp.CssClassList.GetCssClassList(mApp.Setting, ".")
               mFormIncrementalSearch.MultiWord = True
-              DispWord(mApp.CssClassList.Data, sender)
+              mFormIncrementalSearch.DispWord(mApp.CssClassList.Data, sender)
               ShowIncrementalSearch(sender, sDown)
             ElseIf vTagName.ToUpper = "ID" Then
               mApp.CssClassList.Clear()
               mApp.CssClassList.GetCssClassList(mApp.Setting, "#")
               mFormIncrementalSearch.MultiWord = True
-              DispWord(mApp.CssClassList.Data, sender)
+              mFormIncrementalSearch.DispWord(mApp.CssClassList.Data, sender)
               ShowIncrementalSearch(sender, sDown) '2013/11/19
 
             End If

@@ -15,4 +15,5 @@ Public Interface AppMenuInterface
     Property TreeNode() As TreeNode
     Sub SetMainMenu()
     Sub MainMenuEnabled(ByVal vEnabled As Boolean)
+    ReadOnly Property ContextMenuStrip() As ContextMenuStrip
 End Interface

@@ -43,8 +43,8 @@ Public Class FormIncrementalSearch
     ''' Refills the list from the Text entries of vData that contain the control's text, ignoring
     ''' case. The best match is preselected.
     ''' </summary>
-    Public Sub DispWord(vData As BelvoRo.VB.DataClass, vControl As Control, Optional DeleteChar As String = "")
-        Dim vThread As BelvoRo.VB.DataClass
+    Public Sub DispWord(vData As MarkupTreeLib.BelvoRo.VB.DataClass, vControl As Control, Optional DeleteChar As String = "")
+        Dim vThread As MarkupTreeLib.BelvoRo.VB.DataClass
         Dim vKey As String
         Dim vCount As Integer = 0
         Dim vPlaceIndex As Integer = -1
@@ -66,11 +66,11 @@ Public Class FormIncrementalSearch
 
             If mMultiWord Then
                 ' In multi-word mode only the trailing run of non-space characters is matched.
-                vPlace = BelvoRo.VB.CommonLibClass.GetStringWithRegEx(vPlace, " *([^ ]+?)$", RegexOptions.None)
+                vPlace = MarkupTreeLib.BelvoRo.VB.CommonLibClass.GetStringWithRegEx(vPlace, " *([^ ]+?)$", RegexOptions.None)
             End If
 
             With vData
-                Call .Sort(BelvoRo.VB.DataClass.eSortOrder.Ascendant, BelvoRo.VB.DataClass.eItemType.Thread, BelvoRo.VB.DataClass.eValueType.String)
+                Call .Sort(MarkupTreeLib.BelvoRo.VB.DataClass.eSortOrder.Ascendant, MarkupTreeLib.BelvoRo.VB.DataClass.eItemType.Thread, MarkupTreeLib.BelvoRo.VB.DataClass.eValueType.String)
                 For Each vKey In .Key
                     vThread = .Thread(vKey)
                     ' An empty search string gives index 0, so every word is listed.

@@ -17,7 +17,7 @@ Partial Public Class FormSetting
     End Property
 
 
-    Private Sub FormSetting_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub FormSetting_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Try
             ' The window layout is saved before the shared reference is cleared, so it is still

@@ -9,7 +9,7 @@ Partial Public Class FormSetting
     ''' <summary>
     ''' Errors anywhere in the load sequence are shown through ErrorMessage and not passed on.
     ''' </summary>
-    Private Sub FromSetting_Load(sender As Object, e As EventArgs)
+    Private Sub FromSetting_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             With SplitContainer1
                 ' SplitterDistance 156 must lie between Panel1MinSize and the width left after

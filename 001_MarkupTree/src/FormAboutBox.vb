@@ -1,0 +1,56 @@
+''' <summary>
+''' About dialog: logo, product name, version and copyright from the assembly, and an OK button.
+''' Built in code, without a designer file.
+''' </summary>
+Public Class FormAboutBox
+    Inherits Form
+
+    Private WithEvents btnOK As New Button
+    Private picLogo As New PictureBox
+    Private lblInfo As New Label
+
+    '-----------------------------------------------------------------------
+    '   [Sub] New           コンストラクタ
+    '-----------------------------------------------------------------------
+    Public Sub New()
+        Const cMargin As Integer = 12
+
+        With My.Application.Info
+            Me.Text = .ProductName & " のバージョン情報"
+            lblInfo.Text = .ProductName & Environment.NewLine &
+                           "バージョン " & .Version.ToString & Environment.NewLine &
+                           .Copyright
+        End With
+
+        picLogo.Image = My.Resources.MarkupTreeLogo400
+        picLogo.SizeMode = PictureBoxSizeMode.AutoSize
+        picLogo.Location = New Point(cMargin, cMargin)
+
+        lblInfo.AutoSize = True
+        lblInfo.Location = New Point(cMargin, picLogo.Bottom + cMargin)
+
+        btnOK.Text = "OK"
+        btnOK.DialogResult = DialogResult.OK
+
+        Me.Controls.Add(picLogo)
+        Me.Controls.Add(lblInfo)
+        Me.Controls.Add(btnOK)
+
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.AcceptButton = btnOK
+        Me.CancelButton = btnOK
+
+        Dim xFont As New AppFontSettingClass
+        xFont.SetFont(Me)
+
+        ' 配置はフォント設定後のラベルの大きさで決める
+        Dim xWidth As Integer = Math.Max(Math.Max(picLogo.Width, lblInfo.PreferredWidth), 240)
+        btnOK.Location = New Point(cMargin + xWidth - btnOK.Width, lblInfo.Top + lblInfo.PreferredHeight + cMargin)
+        Me.ClientSize = New Size(xWidth + cMargin * 2, btnOK.Bottom + cMargin)
+    End Sub
+
+End Class
