@@ -70,7 +70,7 @@ Public Class FormIncrementalSearch
             End If
 
             With vData
-                Call .Sort(MarkupTreeLib.BelvoRo.VB.DataClass.eSortOrder.Ascendant, MarkupTreeLib.BelvoRo.VB.DataClass.eItemType.Thread, MarkupTreeLib.BelvoRo.VB.DataClass.eValueType.String)
+                Call .Sort(MarkupTreeLib.BelvoRo.VB.DataClass.eSortOrder.Ascending, MarkupTreeLib.BelvoRo.VB.DataClass.eItemType.Value, MarkupTreeLib.BelvoRo.VB.DataClass.eValueType.String)
                 For Each vKey In .Key
                     vThread = .Thread(vKey)
                     ' An empty search string gives index 0, so every word is listed.
