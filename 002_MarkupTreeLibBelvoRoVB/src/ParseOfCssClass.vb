@@ -166,7 +166,7 @@ Public Class ParseOfCssClass
 
         MoveNext()
 
-        While Not Match(StringTokenizerOfCssClass.TokenDef.eEnd)
+        While Not Match(StringTokenizerOfCssClass.TokenDef.eEOF)
             vOne = RuleSet(mCurrentData)
 
             ret += vOne
@@ -186,7 +186,7 @@ Public Class ParseOfCssClass
         ' branch leaves an empty node and returns "".
         Dim xThread As DataClass = vThread.CreateThread("")
 
-        If Match(StringTokenizerOfCssClass.TokenDef.eAtRuleToken) Then
+        If Match(StringTokenizerOfCssClass.TokenDef.eATKEYWORD) Then
 
             If mAtRuleStringMode Then
                 ' The at token was read before the flag is set, so it is appended by hand. From
@@ -214,7 +214,7 @@ Public Class ParseOfCssClass
                 MoveNext()
                 ' For "@media", ":", "print", the Rule value becomes "@media:print". Any other
                 ' token after the colon is an error.
-                If Match(StringTokenizerOfCssClass.TokenDef.eStringToken) Then
+                If Match(StringTokenizerOfCssClass.TokenDef.eIDENT) Then
 
                     'メディアタイプの情報が付加される。
 
@@ -229,7 +229,7 @@ Public Class ParseOfCssClass
 
             ' The prelude is collected into "Value" until ";", "{" or eEnd. A token that Any does
             ' not accept throws an Exception with an empty message, which reaches Entry unchanged.
-            While Not (Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBLACEOPEN) Or Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+            While Not (Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Or Match(StringTokenizerOfCssClass.TokenDef.eEOF))
                 ret += Any(xThread, "Value")
                 MoveNext()
 
@@ -237,7 +237,7 @@ Public Class ParseOfCssClass
 
             If Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Then
                 ret += mToken.Str
-            ElseIf Match(StringTokenizerOfCssClass.TokenDef.eBLACEOPEN) Then
+            ElseIf Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Then
 
                 ' The test is case-insensitive and only checks the start. These at-rules hold
                 ' declarations directly, while others such as "@media" hold nested rule sets
@@ -259,13 +259,13 @@ Public Class ParseOfCssClass
                 ' The memory is cleared so the next at-rule starts recording from empty.
                 mStringTokenizer.ClearStringMemory()
             End If
-        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eStringToken) OrElse _
-                      Match(StringTokenizerOfCssClass.TokenDef.eSIGN) OrElse _
+        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eIDENT) OrElse _
+                      Match(StringTokenizerOfCssClass.TokenDef.eTILDE) OrElse _
                       Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Then
 
             ret += Selector(xThread)
 
-            If Match(StringTokenizerOfCssClass.TokenDef.eBLACEOPEN) Then
+            If Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Then
                 ret += Declaration(xThread)
             Else
 
@@ -305,7 +305,7 @@ Public Class ParseOfCssClass
 
             ret += mToken.Str
 
-        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eCOMMENTEND) Then
+        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eEXCLUSION_STRING) Then
             With mTempTokenTread
                 .AddData(mToken.LineCount, "LineCount")
                 .AddData(mToken.ColumnCount, "ColumnCount")
@@ -344,10 +344,10 @@ Public Class ParseOfCssClass
 
         Dim vOne As String
 
-        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBLACECLOSE) Or _
-                   Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACE_R) Or _
+                   Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
-            If Match(StringTokenizerOfCssClass.TokenDef.eBLACEOPEN) Then
+            If Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Then
                 vOne = Block(xThread)
                 ret += vOne
             ElseIf Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Then
@@ -373,15 +373,15 @@ Public Class ParseOfCssClass
         ' this rule are siblings under it.
         vThread.CreateThread("Property")
 
-        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBLACECLOSE) Or _
-                   Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACE_R) Or _
+                   Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
             ' The first pass appends "{", and later passes append the ";" or comment that ended
             ' the previous entry. On return the current token is "}" or eEnd.
             ret += mToken.Str
 
             MoveNext()
-            If Match(StringTokenizerOfCssClass.TokenDef.eBLACECLOSE) Then
+            If Match(StringTokenizerOfCssClass.TokenDef.eBRACE_R) Then
                 Exit While
             End If
 
@@ -410,7 +410,7 @@ Public Class ParseOfCssClass
             vThread.AddData(mToken.Str, "Comment")
 
 
-        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eStringToken) Then
+        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eIDENT) Then
 
             vThread.AddData(mToken.LineCount, "LineCount")
             vThread.AddData(mToken.ColumnCount, "ColumnCount")
@@ -464,7 +464,7 @@ Public Class ParseOfCssClass
         ' plain token with no sign before it starts a new node. For "a:hover, div p", SList gets
         ' two entries: the first holds one node with Selector "a:hover", and the second holds two
         ' nodes, "div" and "p".
-        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBLACEOPEN) Or Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+        While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Or Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
             Try
                 ' A comma opens a new SList entry and clears the flag, so the next plain token
@@ -477,8 +477,8 @@ Public Class ParseOfCssClass
                         ' The previous token was a sign, so this token is appended to the same
                         ' node, and the flag is worked out again from this token.
                         flagHaveName = CheckSign()
-                    ElseIf Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACEOPEN) Or Match(StringTokenizerOfCssClass.TokenDef.eASTERIX) _
-                                                Or Match(StringTokenizerOfCssClass.TokenDef.eGreaterThan) Or Match(StringTokenizerOfCssClass.TokenDef.ePARENTHESESOPEN) Then
+                    ElseIf Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_L) Or Match(StringTokenizerOfCssClass.TokenDef.ePLUS) _
+                                                Or Match(StringTokenizerOfCssClass.TokenDef.eGT) Or Match(StringTokenizerOfCssClass.TokenDef.ePAREN_L) Then
 
                         If SelectorTread Is Nothing Then
                             SelectorTread = SelectorOptionalListTread.CreateThread("")
@@ -526,8 +526,8 @@ Public Class ParseOfCssClass
 
     Private Function CheckSign() As Boolean
         Dim flagHaveName As Boolean
-        If Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACEOPEN) Or Match(StringTokenizerOfCssClass.TokenDef.eASTERIX) _
-                                        Or Match(StringTokenizerOfCssClass.TokenDef.eGreaterThan) Then
+        If Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_L) Or Match(StringTokenizerOfCssClass.TokenDef.ePLUS) _
+                                        Or Match(StringTokenizerOfCssClass.TokenDef.eGT) Then
             flagHaveName = True
         Else
             flagHaveName = False
@@ -544,7 +544,7 @@ Public Class ParseOfCssClass
         ' still on.
         mStringTokenizer.SkipSpace = False
 
-        While Not (Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBLACECLOSE) Or Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+        While Not (Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACE_R) Or Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
             Try
                 ret += Any(vThread, "Value")
@@ -567,11 +567,11 @@ Public Class ParseOfCssClass
     Private Function Any(ByVal vThread As DataClass, ByVal vName As String) As String
         Dim ret As String = ""
 
-        If Match(StringTokenizerOfCssClass.TokenDef.eStringToken) Or Match(StringTokenizerOfCssClass.TokenDef.eSTRING) Or _
-                        Match(StringTokenizerOfCssClass.TokenDef.eSQ) Or Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or _
-                        Match(StringTokenizerOfCssClass.TokenDef.eDO_Radius) Or Match(StringTokenizerOfCssClass.TokenDef.eCOMMA) Or _
-                        Match(StringTokenizerOfCssClass.TokenDef.eSIGN) Or Match(StringTokenizerOfCssClass.TokenDef.eASTERIX) Or _
-                        Match(StringTokenizerOfCssClass.TokenDef.eGreaterThan) Or Match(StringTokenizerOfCssClass.TokenDef.eDO_Dollor) Then
+        If Match(StringTokenizerOfCssClass.TokenDef.eIDENT) Or Match(StringTokenizerOfCssClass.TokenDef.eSTRING) Or _
+                        Match(StringTokenizerOfCssClass.TokenDef.eSTRING) Or Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or _
+                        Match(StringTokenizerOfCssClass.TokenDef.eSPACE) Or Match(StringTokenizerOfCssClass.TokenDef.eCOMMA) Or _
+                        Match(StringTokenizerOfCssClass.TokenDef.eTILDE) Or Match(StringTokenizerOfCssClass.TokenDef.ePLUS) Or _
+                        Match(StringTokenizerOfCssClass.TokenDef.eGT) Or Match(StringTokenizerOfCssClass.TokenDef.eCRLF) Then
 
             With vThread
                 If .Exists(vName) Then
@@ -585,7 +585,7 @@ Public Class ParseOfCssClass
 
             ret += mToken.Str
 
-        ElseIf Match(StringTokenizerOfCssClass.TokenDef.ePARENTHESESOPEN) Then
+        ElseIf Match(StringTokenizerOfCssClass.TokenDef.ePAREN_L) Then
             With vThread
                 If .Exists(vName) Then
                     vThread.AddData(.DataValue(vName) & mToken.Str, vName)
@@ -599,14 +599,14 @@ Public Class ParseOfCssClass
             MoveNext()
             ' Contents up to the matching ")" are read recursively, so nested parentheses balance.
             ' Reaching eEnd first is an error.
-            While Not (Match(StringTokenizerOfCssClass.TokenDef.ePARENTHESESCLOSE) Or _
-                       Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+            While Not (Match(StringTokenizerOfCssClass.TokenDef.ePAREN_R) Or _
+                       Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
                 ret += Any(vThread, vName)
                 MoveNext()
             End While
 
-            If Match(StringTokenizerOfCssClass.TokenDef.eEnd) Then
+            If Match(StringTokenizerOfCssClass.TokenDef.eEOF) Then
                 Throw New Exception(GetErrorString("(が閉じられていません。"))
             Else
                 With vThread
@@ -618,7 +618,7 @@ Public Class ParseOfCssClass
                 End With
 
             End If
-        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eBRACEOPEN) Then
+        ElseIf Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_L) Then
             With vThread
                 If .Exists(vName) Then
                     vThread.AddData(.DataValue(vName) & mToken.Str, vName)
@@ -630,14 +630,14 @@ Public Class ParseOfCssClass
             ret += mToken.Str
 
             MoveNext()
-            While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACECLOSE) Or _
-                       Match(StringTokenizerOfCssClass.TokenDef.eEnd))
+            While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_R) Or _
+                       Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
                 ret += Any(vThread, vName)
                 MoveNext()
             End While
 
-            If Match(StringTokenizerOfCssClass.TokenDef.eEnd) Then
+            If Match(StringTokenizerOfCssClass.TokenDef.eEOF) Then
                 Throw New Exception(GetErrorString("[が閉じられていません。"))
             Else
                 With vThread
@@ -650,11 +650,11 @@ Public Class ParseOfCssClass
             End If
 
         ElseIf Match(StringTokenizerOfCssClass.TokenDef.eSEMICOLON) _
-            Or Match(StringTokenizerOfCssClass.TokenDef.eBLACECLOSE) _
+            Or Match(StringTokenizerOfCssClass.TokenDef.eBRACE_R) _
                 Then
             ret += mToken.Str
 
-        ElseIf Not Match(StringTokenizerOfCssClass.TokenDef.eEnd) Then
+        ElseIf Not Match(StringTokenizerOfCssClass.TokenDef.eEOF) Then
             ' Selector and _Value replace this empty message with their own.
             Throw New Exception("")
 

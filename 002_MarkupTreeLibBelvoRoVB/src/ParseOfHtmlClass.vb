@@ -109,7 +109,7 @@ Public Class ParseOfHtmlClass
         sWork = Element()                   'Tag|TEXT|comment
         sRet &= sWork
         MoveNext()
-        While Not Match(StringTokenizerOfHtmlClass.TokenDef.Null)
+        While Not Match(StringTokenizerOfHtmlClass.TokenDef.eEOF)
             sWork = Element()               'Tag|TEXT|comment
             sRet &= sWork
 
@@ -149,9 +149,9 @@ Public Class ParseOfHtmlClass
         Dim work As DataClass
         Dim IsVirtual As Boolean = False
 
-        If Match(StringTokenizerOfHtmlClass.TokenDef.BeginTag) Or Match(StringTokenizerOfHtmlClass.TokenDef.BeginTagWithEndTag) Then
+        If Match(StringTokenizerOfHtmlClass.TokenDef.eLT) Or Match(StringTokenizerOfHtmlClass.TokenDef.eVIRTUAL_TAG_ST) Then
             'StartTag |   EmptyElementTag
-            IsVirtual = Match(StringTokenizerOfHtmlClass.TokenDef.BeginTagWithEndTag)
+            IsVirtual = Match(StringTokenizerOfHtmlClass.TokenDef.eVIRTUAL_TAG_ST)
 
             work = mCurrentData.CreateThread("")
             mTextArea = False
@@ -161,10 +161,10 @@ Public Class ParseOfHtmlClass
 
             sRet &= mToken.Str
             MoveNext()
-            While Match(StringTokenizerOfHtmlClass.TokenDef.BlankCRLF)
+            While Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE)
                 MoveNext()
             End While
-            If Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) Then
+            If Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                 If mStringTokenizer.EnableScript Then
                     If mToken.Str.ToUpper = "SCRIPT" Then
                         ' Only marks that a script tag was named. The tokenizer is switched to
@@ -198,10 +198,10 @@ Public Class ParseOfHtmlClass
 
                 Dim sAttributeName As String = ""
                 work.CreateThread("AttributeName")
-                While Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) _
-                          Or Match(StringTokenizerOfHtmlClass.TokenDef.DoubleQuotValue) _
-                          Or Match(StringTokenizerOfHtmlClass.TokenDef.BlankCRLF) _
-                          Or Match(StringTokenizerOfHtmlClass.TokenDef.TagCharEND)
+                While Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) _
+                          Or Match(StringTokenizerOfHtmlClass.TokenDef.eSTRING) _
+                          Or Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE) _
+                          Or Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH)
 
                     Dim work3 As DataClass
                     ' Names and values go to separate "AttributeName" and "AttributeValue"
@@ -209,21 +209,21 @@ Public Class ParseOfHtmlClass
                     ' needs exactly one value entry, empty when the attribute has none.
                     work3 = work.CreateThread("AttributeName")
 
-                    If Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) Then
+                    If Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                         sAttributeName = mToken.Str
                         ' AddString puts one space before each attribute name, so "<", "div",
                         ' " class" and "=" join to "<div class=" before the value is appended.
                         sRet = AddString(sRet, mToken.Str)
                         MoveNext()
-                        If Match(StringTokenizerOfHtmlClass.TokenDef.equal) Then
+                        If Match(StringTokenizerOfHtmlClass.TokenDef.eEQUAL) Then
                             sRet &= mToken.Str
                             MoveNext()
-                            If Match(StringTokenizerOfHtmlClass.TokenDef.DoubleQuotValue) Then
+                            If Match(StringTokenizerOfHtmlClass.TokenDef.eSTRING) Then
                                 work3.AddData(sAttributeName, "")
                                 work.CreateThread("AttributeValue").AddData(mToken.Str, "")
                                 sRet &= mToken.Str
                                 MoveNext()
-                            ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) Then
+                            ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                                 work3.AddData(sAttributeName, "")
                                 work.CreateThread("AttributeValue").AddData(mToken.Str, "")
                                 sRet &= mToken.Str
@@ -231,20 +231,20 @@ Public Class ParseOfHtmlClass
                             Else
                                 Throw New Exception(GetErrorString("属性の値が不正です。"))
                             End If
-                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) Then
+                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                             work3.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
-                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.DoubleQuotValue) Then
+                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSTRING) Then
                             work3.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
-                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.TagCharEND) Then
+                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
                             work3.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                             If mEmptyElementShashMode Then
                                 mEndTagFlag = True
                                 work.AddData("True", "Empty")
                             End If
-                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.Bracket) Then
+                        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eGT) Then
                             work3.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                             mTextArea = True
@@ -254,13 +254,13 @@ Public Class ParseOfHtmlClass
                         Else
                             Throw New Exception(GetErrorString("属性の記述が不正です。"))
                         End If
-                    ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.TagCharEND) Then
+                    ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
                         MoveNext()
                         If mEmptyElementShashMode Then
                             mEndTagFlag = True
                             work.AddData("True", "Empty")
                         End If
-                    ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.BlankCRLF) Then
+                    ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE) Then
                         MoveNext()
                     Else
                         work3.AddData("", "")
@@ -270,7 +270,7 @@ Public Class ParseOfHtmlClass
 
                     End If
                 End While
-                If Match(StringTokenizerOfHtmlClass.TokenDef.TagCharEND) Then
+                If Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
                     sRet &= mToken.Str
                     MoveNext()
                     If mEmptyElementShashMode Then
@@ -279,8 +279,8 @@ Public Class ParseOfHtmlClass
                     End If
                 End If
 
-                If Match(StringTokenizerOfHtmlClass.TokenDef.Bracket) _
-                              Or Match(StringTokenizerOfHtmlClass.TokenDef.Slush) Then
+                If Match(StringTokenizerOfHtmlClass.TokenDef.eGT) _
+                              Or Match(StringTokenizerOfHtmlClass.TokenDef.eVIRTUAL_TAG_END) Then
 
                     mTextArea = True
 
@@ -340,10 +340,10 @@ Public Class ParseOfHtmlClass
                     Throw New Exception(GetErrorString("タグが閉じられていません。"))
                 End If
 
-            ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.TagCharEND) Then
+            ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
                 sRet &= mToken.Str
                 MoveNext()
-                If Match(StringTokenizerOfHtmlClass.TokenDef.Identifying) Then
+                If Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                     With work
                         .AddData(mToken.Str, "TagName")
                         If IsVirtual Then
@@ -421,11 +421,11 @@ Public Class ParseOfHtmlClass
 
                     sRet = sRet & mToken.Str
                     MoveNext()
-                    While Match(StringTokenizerOfHtmlClass.TokenDef.BlankCRLF)
+                    While Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE)
                         MoveNext()
                     End While
-                    If Match(StringTokenizerOfHtmlClass.TokenDef.Bracket) _
-                          Or Match(StringTokenizerOfHtmlClass.TokenDef.Slush) _
+                    If Match(StringTokenizerOfHtmlClass.TokenDef.eGT) _
+                          Or Match(StringTokenizerOfHtmlClass.TokenDef.eVIRTUAL_TAG_END) _
                     Then
                         mTextArea = True
 
@@ -477,7 +477,7 @@ Public Class ParseOfHtmlClass
                 Throw New Exception(GetErrorString("文法が不正です。"))
             End If
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.CommentTagB) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eCOMMENT) Then
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Comment")
@@ -485,7 +485,7 @@ Public Class ParseOfHtmlClass
             sRet &= mToken.Str
             mCloseTag = True
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.LexicalB) Then '<!
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eEXCLAMATION_DEC) Then '<!
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Exclamation")
@@ -493,7 +493,7 @@ Public Class ParseOfHtmlClass
             sRet &= mToken.Str  '<!
             mCloseTag = True
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.QuestionB) Then '<?
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eQUESTION_DEC) Then '<?
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Question")
@@ -501,7 +501,7 @@ Public Class ParseOfHtmlClass
             sRet &= mToken.Str  '<?
             mCloseTag = True
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.ConditionalSectionB) Then '<![
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eCONDITIONAL_SEC) Then '<![
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#ConditionalSection")
@@ -509,7 +509,7 @@ Public Class ParseOfHtmlClass
             sRet &= mToken.Str  '<![
             mCloseTag = True
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.InnerScript) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eINNER_SCRIPT) Then
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#InnerScript")
@@ -517,7 +517,7 @@ Public Class ParseOfHtmlClass
             sRet &= mToken.Str
             mCloseTag = True
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.Script) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSCRIPT) Then
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Script")
@@ -528,7 +528,7 @@ Public Class ParseOfHtmlClass
             mScriptSubFlag = False
             mScriptFlag = False
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.Style) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSTYLE) Then
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Style")
@@ -539,7 +539,7 @@ Public Class ParseOfHtmlClass
             mStyleSubFlag = False
             mStyleFlag = False
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.TextTag) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eTEXT) Then
 
             work = mCurrentData.CreateThread("")
             SetProperty(work, "#Text")
@@ -548,7 +548,7 @@ Public Class ParseOfHtmlClass
             mCloseTag = False
 
 
-        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.BlanksCRLF) Then
+        ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eCRLF) Then
 
             ' One run of blanks right after a tag, comment or script is dropped instead of
             ' becoming a text node, and mCloseTag is cleared so the next run is kept. Blanks
@@ -703,7 +703,7 @@ Public Class SqlBlockClass
         mRefSqlCreate = vRefSqlCreate
     End Sub
 
-    Public Sub AddOperator(vItemName As String, Optional vOperator As String = "", Optional vValue As String = "", Optional vType As SqlCreateClass.enumDataType = SqlCreateClass.enumDataType.T_STRING, Optional vLikeFormat As String = "")
+    Public Function AddOperator(vItemName As String, Optional vOperator As String = "", Optional vValue As String = "", Optional vType As SqlCreateClass.enumDataType = SqlCreateClass.enumDataType.T_STRING, Optional vLikeFormat As String = "") As SqlBlockClass
         ' With no operator, vItemName is taken as a complete condition and only wrapped in
         ' parentheses.
         If vOperator = "" Then
@@ -732,8 +732,8 @@ Public Class SqlBlockClass
         ' LogicalOperator between calls changes how later items are joined. The one stored
         ' with the first item is never used.
         mOpeData.AddData(mLogicalOperator, "")
-
-    End Sub
+        Return Me
+    End Function
 
     Public Sub Add(vSqlBlockClass As SqlBlockClass)
         ' The nested block is stored by reference and its text is built only when CreateWhere

@@ -47,25 +47,25 @@ Namespace BelvoRo.VB
         Dim SearchString As String
         If vUnLike = False Then
           SearchString = Regex.Replace(vSearchString, "^#", "")
-          Block.AddOperator("Tag1", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
-          Block.AddOperator("Tag2", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
-          Block.AddOperator("Tag3", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
-          Block.AddOperator("Tag4", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
-          Block.AddOperator("Tag5", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
+          Block.AddOperator("Tag1", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
+          Block.AddOperator("Tag2", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
+          Block.AddOperator("Tag3", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
+          Block.AddOperator("Tag4", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
+          Block.AddOperator("Tag5", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
         Else
           SearchString = Regex.Replace(vSearchString, "^#", "")
-          Block.AddOperator("Tag1", "=", SearchString, SqlCreateClass.enumDataType.String, "")
-          Block.AddOperator("Tag2", "=", SearchString, SqlCreateClass.enumDataType.String, "")
-          Block.AddOperator("Tag3", "=", SearchString, SqlCreateClass.enumDataType.String, "")
-          Block.AddOperator("Tag4", "=", SearchString, SqlCreateClass.enumDataType.String, "")
-          Block.AddOperator("Tag5", "=", SearchString, SqlCreateClass.enumDataType.String, "")
+          Block.AddOperator("Tag1", "=", SearchString, SqlCreateClass.enumDataType.T_STRING, "")
+          Block.AddOperator("Tag2", "=", SearchString, SqlCreateClass.enumDataType.T_STRING, "")
+          Block.AddOperator("Tag3", "=", SearchString, SqlCreateClass.enumDataType.T_STRING, "")
+          Block.AddOperator("Tag4", "=", SearchString, SqlCreateClass.enumDataType.T_STRING, "")
+          Block.AddOperator("Tag5", "=", SearchString, SqlCreateClass.enumDataType.T_STRING, "")
         End If
       Else
         ' A plain word matches Name, and TextData as well when FullTextSearch is on.
         Dim SearchString As String = vSearchString
-        Block.AddOperator("Name", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
+        Block.AddOperator("Name", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
         If mFullTextSearch = True Then
-          Block.AddOperator("TextData", "like", SearchString, SqlCreateClass.enumDataType.String, "%{0}%")
+          Block.AddOperator("TextData", "like", SearchString, SqlCreateClass.enumDataType.T_STRING, "%{0}%")
         End If
       End If
       Block = Nothing
@@ -102,11 +102,11 @@ Namespace BelvoRo.VB
         ' Excludes rows where any of the five tags equals "MarkupTree".
         If vWithOutMarkupTree = True Then
           Dim WithOutBlock As SqlBlockClass = SqlCreate.Block("and", "除外", "")
-          WithOutBlock.AddOperator("Tag1", "!=", "MarkupTree", SqlCreateClass.enumDataType.String, "")
-          WithOutBlock.AddOperator("Tag2", "!=", "MarkupTree", SqlCreateClass.enumDataType.String, "")
-          WithOutBlock.AddOperator("Tag3", "!=", "MarkupTree", SqlCreateClass.enumDataType.String, "")
-          WithOutBlock.AddOperator("Tag4", "!=", "MarkupTree", SqlCreateClass.enumDataType.String, "")
-          WithOutBlock.AddOperator("Tag5", "!=", "MarkupTree", SqlCreateClass.enumDataType.String, "")
+          WithOutBlock.AddOperator("Tag1", "!=", "MarkupTree", SqlCreateClass.enumDataType.T_STRING, "")
+          WithOutBlock.AddOperator("Tag2", "!=", "MarkupTree", SqlCreateClass.enumDataType.T_STRING, "")
+          WithOutBlock.AddOperator("Tag3", "!=", "MarkupTree", SqlCreateClass.enumDataType.T_STRING, "")
+          WithOutBlock.AddOperator("Tag4", "!=", "MarkupTree", SqlCreateClass.enumDataType.T_STRING, "")
+          WithOutBlock.AddOperator("Tag5", "!=", "MarkupTree", SqlCreateClass.enumDataType.T_STRING, "")
           WhereBlock.Add(SqlCreate.Block("除外", "SqlBlockClassNullString", ""))
         End If
         WhereBlock = Nothing
