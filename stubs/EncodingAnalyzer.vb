@@ -7,7 +7,8 @@ Namespace Sgry
 
     ''' <summary>
     ''' Detects the encoding of a file or byte buffer among the ones the program handles:
-    ''' Shift_JIS, UTF-8 (with or without BOM), EUC-JP and UTF-16. Empty and pure ASCII input, and
+    ''' Shift_JIS, UTF-8 (with or without BOM), EUC-JP and UTF-16 (BOM, or NULs on one side only).
+    ''' Empty and pure ASCII input, and
     ''' anything else that is not valid EUC-JP, give Shift_JIS, the program's default encoding.
     ''' The instances returned are the shared ones the program compares by reference
     ''' (Encoding.Unicode, Encoding.GetEncoding("Shift_JIS") ...). UTF-8 with a BOM gives
@@ -49,6 +50,17 @@ Namespace Sgry
             If StartsWith(vBuffer, &HFF, &HFE) Then Return Encoding.Unicode
             If StartsWith(vBuffer, &HFE, &HFF) Then Return Encoding.BigEndianUnicode
             vBom = False
+
+            ' BOM 無し UTF-16: NUL(ASCII 文字の上位バイト)が片側の位置にだけ有る
+            Dim xNulEven As Integer = 0
+            Dim xNulOdd As Integer = 0
+            For i As Integer = 0 To vBuffer.Length - 1
+                If vBuffer(i) = 0 Then
+                    If i Mod 2 = 0 Then xNulEven += 1 Else xNulOdd += 1
+                End If
+            Next
+            If xNulOdd > 0 AndAlso xNulEven = 0 Then Return Encoding.Unicode
+            If xNulEven > 0 AndAlso xNulOdd = 0 Then Return Encoding.BigEndianUnicode
 
             ' 7 ビットだけ(空を含む)なら既定の Shift_JIS
             Dim xAscii As Boolean = True
