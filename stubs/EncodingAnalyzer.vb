@@ -1,5 +1,6 @@
 ' Stand-in for Sgry.EncodingAnalyzer (third-party encoding detector, not available here).
-' BOMs are read here; other bytes are handed to the NuGet package UTF.Unknown.
+' BOMs (and BOM-less UTF-16) are read here; other bytes are handed to the NuGet package
+' UTF.Unknown, with an EUC-JP byte check when it names no Japanese candidate.
 Imports System.IO
 Imports System.Text
 
@@ -8,8 +9,8 @@ Namespace Sgry
     ''' <summary>
     ''' Detects the encoding of a file or byte buffer among the ones the program handles:
     ''' Shift_JIS, UTF-8 (with or without BOM), EUC-JP and UTF-16 (BOM, or NULs on one side only).
-    ''' Empty and pure ASCII input, and
-    ''' anything else that is not valid EUC-JP, give Shift_JIS, the program's default encoding.
+    ''' Empty and pure ASCII input, and anything else that is not valid EUC-JP, give Shift_JIS,
+    ''' the program's default encoding.
     ''' The instances returned are the shared ones the program compares by reference
     ''' (Encoding.Unicode, Encoding.GetEncoding("Shift_JIS") ...). UTF-8 with a BOM gives
     ''' Encoding.UTF8 and without one a UTF8Encoding without preamble, so a writer using the
