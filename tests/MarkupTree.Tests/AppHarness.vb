@@ -1,0 +1,49 @@
+Imports System.IO
+
+''' <summary>
+''' Starts main windows the way the program does, in a settings folder of their own, and answers
+''' the product-ID dialog with Cancel as a trial user does. Message boxes are closed and their
+''' texts kept in Messages.
+''' </summary>
+Public Module AppHarness
+
+    Private mTimer As Timer
+    Public Messages As New List(Of String)
+
+    Public Function StartMainWindow() As FormMarkupMain
+        If mTimer Is Nothing Then
+            Dim xHome As String = Path.Combine(Path.GetTempPath(), "mt-home-" & Guid.NewGuid().ToString("N"))
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", xHome)
+            ' The test host is not the program's folder, so the bundled files are put where the
+            ' program keeps its copies.
+            Dim xFolder As String = Path.Combine(xHome, "BelvoRo", "MarkupTree")
+            Directory.CreateDirectory(xFolder)
+            For Each xName As String In {"MarkupTree.xml", "MarkupTreeLib.db"}
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, xName), Path.Combine(xFolder, xName))
+            Next
+            mTimer = New Timer With {.Interval = 50}
+            AddHandler mTimer.Tick, AddressOf AnswerDialogs
+            mTimer.Start()
+        End If
+        If gFileList Is Nothing Then gFileList = New AppFileListClass()
+        Dim xForm As New FormMarkupMain()
+        xForm.Show()
+        Application.DoEvents()
+        Return xForm
+    End Function
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each xForm As Form In Application.OpenForms
+            If TypeOf xForm Is FormProductID Then
+                CType(xForm, FormProductID).btnCancel.PerformClick()
+                Exit For
+            ElseIf xForm.GetType().Name.Contains("MessageBox") Then
+                Dim xText = xForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Messages.Add(If(xText Is Nothing, xForm.Text, CStr(xText.GetValue(xForm))))
+                xForm.Close()
+                Exit For
+            End If
+        Next
+    End Sub
+
+End Module
