@@ -22,8 +22,10 @@ Public Class FormAboutBox
                            .Copyright
         End With
 
-        picLogo.Image = My.Resources.MarkupTreeLogo400
-        picLogo.SizeMode = PictureBoxSizeMode.AutoSize
+        ' Mono では読み込んだままの 24bpp 画像を PictureBox.Image が描かず、AutoSize も表示時まで
+        ' 大きさを変えないので、画像を複製し、大きさはここで画像に合わせる
+        picLogo.Image = New Bitmap(My.Resources.MarkupTreeLogo400)
+        picLogo.Size = picLogo.Image.Size
         picLogo.Location = New Point(cMargin, cMargin)
 
         lblInfo.AutoSize = True

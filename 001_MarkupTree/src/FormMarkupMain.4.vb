@@ -595,7 +595,12 @@ Partial Public Class FormMarkupMain
         Try
 
             If File.Exists(Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm")) Then
-                System.Diagnostics.Process.Start(Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm"))
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    ' Mono 6.8 looks up xdg-open for Process.Start(file) but never starts it
+                    System.Diagnostics.Process.Start("xdg-open", """" & Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm") & """")
+                Else
+                    System.Diagnostics.Process.Start(Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm"))
+                End If
             Else
                 MsgBox(Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm") & "が見つかりません。")
             End If
