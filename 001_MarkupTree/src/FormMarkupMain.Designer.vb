@@ -939,6 +939,7 @@ Partial Class FormMarkupMain
         'StatusLabel1
         '
         Me.StatusLabel1.BackColor = System.Drawing.SystemColors.Control
+        Me.StatusLabel1.DoubleClickEnabled = True
         Me.StatusLabel1.Name = "StatusLabel1"
         Me.StatusLabel1.Size = New System.Drawing.Size(795, 22)
         Me.StatusLabel1.Spring = True
