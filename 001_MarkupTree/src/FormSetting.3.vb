@@ -76,7 +76,7 @@ Partial Public Class FormSetting
                 End With
                 With .Ctrl.Group("WriteSettingType")
                     .AddControlName("txtNotBreakTag")
-                    .AddControlName("chkNotBreakTagRegex")
+                    .AddControlName("chkNotBreakTagRegexp")
                     .AddControlName("txtNotBreakTagLimit")
                     .AddControlName("livNotBreakList")
                     .AddControlName("livEmptyElementList")
