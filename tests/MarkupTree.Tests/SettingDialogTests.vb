@@ -34,6 +34,20 @@ Public Class SettingDialogTests
         If xError IsNot Nothing Then Throw New Exception("in the settings dialog", xError)
     End Sub
 
+    ''' <summary>
+    ''' Starts a main window; the databases are connected again if an earlier test closed the
+    ''' last window, which disconnects them.
+    ''' </summary>
+    Private Shared Function StartWindow() As FormMarkupMain
+        If gSqlWork IsNot Nothing AndAlso gSqlWork.Connect.State <> ConnectionState.Open Then
+            gSqlLib = Nothing
+            gSqlWork = Nothing
+        End If
+        Dim xMain As FormMarkupMain = StartMainWindow()
+        Messages.Clear()
+        Return xMain
+    End Function
+
     Private Shared Function CallPrivate(vObject As Object, vName As String, ParamArray vArgs() As Object) As Object
         Return vObject.GetType().GetMethod(vName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(vObject, vArgs)
     End Function
@@ -121,9 +135,8 @@ Public Class SettingDialogTests
 
     <Fact>
     Public Sub SettingsTreeMenuAddsRenamesCopiesMovesAndDeletesSettings()
-        Dim xMain As FormMarkupMain = StartMainWindow()
+        Dim xMain As FormMarkupMain = StartWindow()
         Dim xBefore As String = File.ReadAllText(gIniFileName)
-        Messages.Clear()
         Try
             InSettingDialog(xMain,
                 Sub(d)
@@ -162,6 +175,140 @@ Public Class SettingDialogTests
             End With
             ' The main window's type-specific setting box lists the new setting.
             Assert.Equal({"xhtml", "標準"}, xMain.ToolStripWriteSetting.Items.Cast(Of String)().ToArray())
+        Finally
+            xMain.Close()
+            RestoreSettings(xBefore)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WriteSettingsChangeHowAFileIsSaved()
+        Dim xMain As FormMarkupMain = StartWindow()
+        Dim xBefore As String = File.ReadAllText(gIniFileName)
+        Dim xFolder As String = Path.Combine(Path.GetTempPath(), "mt-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(xFolder)
+        Dim xFile As String = Path.Combine(xFolder, "page.html")
+        File.WriteAllText(xFile, "<html><body><div class=""a""><p>Hello <span>x</span></p></div></body></html>")
+        Try
+            InSettingDialog(xMain,
+                Sub(d)
+                    SelectNode(d, "")
+                    d.chkBackup.Checked = False
+                    d.chkFirstSaveCheck.Checked = False
+                    SelectNode(d, "マークアップ設定/タイプ別設定/標準/入出力設定")
+                    d.rdoTagUpperCase.Checked = True
+                    d.txtIndentLength.Text = "4"
+                    d.tabWriteSetting.SelectedIndex = 2
+                    d.txtNotBreakTag.Text = "span"
+                    d.btnAddNotBreak.PerformClick()
+                    d.btnOk.PerformClick()
+                End Sub)
+            CallPrivate(xMain, "OpenFile", xFile)
+            Assert.True(xMain.App.Save())
+            Assert.Empty(Messages)
+            Assert.Equal("<HTML>|    <BODY>|        <DIV CLASS=""a"">|            <P>|                Hello|                <SPAN>x</SPAN>|            </P>|        </DIV>|    </BODY>|</HTML>",
+                         String.Join("|", File.ReadAllLines(xFile)))
+            Assert.False(Directory.Exists(Path.Combine(xFolder, "backup_markuptree")))
+        Finally
+            xMain.Close()
+            RestoreSettings(xBefore)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ColourAndFontChangesReachTheMainWindows()
+        Dim xMain As FormMarkupMain = StartWindow()
+        Dim xBefore As String = File.ReadAllText(gIniFileName)
+        Dim xFile As String = Path.Combine(Path.GetTempPath(), "mt-" & Guid.NewGuid().ToString("N") & ".html")
+        File.WriteAllText(xFile, "<html><body></body></html>")
+        Dim xFont As String = Nothing
+        Dim xOther As FormMarkupMain = Nothing
+        Try
+            InSettingDialog(xMain,
+                Sub(d)
+                    SelectNode(d, "")
+                    d.tabCommonSetting.SelectedIndex = 1
+                    d.livFont.Items("メイン画面のツリー").Selected = True
+                    ' Another installed font that GDI+ does not replace (symbol fonts it does).
+                    xFont = d.lstFontName.Items.Cast(Of String)().First(Function(f) f <> d.livFont.Items("メイン画面のツリー").SubItems("TargetFontName").Text AndAlso New Font(f, 12).Name = f)
+                    d.lstFontName.SelectedItem = xFont
+                    d.cboFontSize.SelectedItem = "12"
+                    ' What ColorSelect writes for a colour picked in the colour dialog.
+                    SelectNode(d, "マークアップ設定/タイプ別設定/標準")
+                    d.livColorList.Items("ツリーの要素ノード").SubItems("TargetColor").Text = "FF0000"
+                    d.btnOk.PerformClick()
+                End Sub)
+            CallPrivate(xMain, "OpenFile", xFile)
+            Dim xHtml As TreeNode = xMain.TreeView1.Nodes(0).Nodes(0)
+            Assert.Equal("html", xHtml.Text.Trim())
+            Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), xHtml.ForeColor.ToArgb())
+            Assert.Equal(Color.Black.ToArgb(), xMain.TreeView1.Nodes(0).ForeColor.ToArgb())
+            ' Fonts apply to windows opened afterwards.
+            xOther = StartMainWindow()
+            Assert.Equal(xFont, xOther.TreeView1.Font.Name)
+            Assert.Equal(12.0F, xOther.TreeView1.Font.Size)
+            Assert.Empty(Messages)
+        Finally
+            If xOther IsNot Nothing Then xOther.Close()
+            xMain.Close()
+            RestoreSettings(xBefore)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PanelChecksRefuseBadValuesAndCancelKeepsOnlyTheLayout()
+        Dim xMain As FormMarkupMain = StartWindow()
+        Dim xBefore As String = File.ReadAllText(gIniFileName)
+        Try
+            InSettingDialog(xMain,
+                Sub(d)
+                    Dim xTree As TreeNode = SelectNode(d, "マークアップ設定/タイプ別設定/標準/ツリー設定")
+                    d.txtTreeDispLength.Text = "0"
+                    SelectNode(d, "")
+                    Assert.Same(xTree, d.TreeView1.SelectedNode)
+                    d.txtTreeDispLength.Text = "20"
+                    SelectNode(d, "マークアップ設定/タイプ別設定/標準/入出力設定")
+                    d.txtIndentLength.Text = "x"
+                    d.btnOk.PerformClick()
+                    Assert.True(d.Visible)
+                    d.Width = 700
+                    d.btnCancel.PerformClick()
+                End Sub)
+            Assert.Equal({"表示文字数には1以上の数字を入力してください。", "個数には数字を入力してください。"}, Messages.ToArray())
+            Dim xSaved As DataClass = ReadSettings()
+            Assert.Equal("50", xSaved.ThreadOfPath("\Home\Markup\SettingTypeList\SettingType\TreeSetting\TreeSettingType\txtTreeDispLength").DataValue("Text"))
+            Assert.Equal("700", xSaved.ThreadOfPath("\FormSetting\FormSetting").DataValue("Width"))
+            InSettingDialog(xMain,
+                Sub(d)
+                    Assert.Equal(700, d.Width)
+                    d.btnCancel.PerformClick()
+                End Sub)
+        Finally
+            xMain.Close()
+            RestoreSettings(xBefore)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingInUseIsNotDeleted()
+        Dim xMain As FormMarkupMain = StartWindow()
+        Dim xBefore As String = File.ReadAllText(gIniFileName)
+        Try
+            InSettingDialog(xMain,
+                Sub(d)
+                    Dim xList As TreeNode = SelectNode(d, "マークアップ設定/タイプ別設定")
+                    d.btnAddSetting.PerformClick()
+                    SelectNode(d, "マークアップ設定/タイプ別設定")
+                    d.cboSettingTypeStartup.SelectedValue = "タイプ別設定1"
+                    Assert.True(ClickContextMenu(d, xList.Nodes(1), "Delete"))
+                    Assert.Equal("標準,タイプ別設定1", Texts(xList.Nodes))
+                    d.btnOk.PerformClick()
+                End Sub)
+            Assert.Equal({"起動時に選択する設定に使用されています。" & Environment.NewLine & "削除してからタイプ別設定を削除してください。"}, Messages.ToArray())
+            ' A new window starts with the setting chosen for the start.
+            Dim xOther As FormMarkupMain = StartMainWindow()
+            Assert.Equal("タイプ別設定1", xOther.ToolStripWriteSetting.Text)
+            xOther.Close()
         Finally
             xMain.Close()
             RestoreSettings(xBefore)
