@@ -76,9 +76,24 @@ Public Class TreeViewSaveLoadClass
             .AddData(CStr(vNode.IsSelected), "Selected")
         End With
         If vFlag Then
+            Dim xNames As New List(Of String)
             For Each xNode As TreeNode In vNode.Nodes
                 SaveNode(xNode, vData.CreateThread(xNode.Name), True)
+                xNames.Add(xNode.Name)
             Next
+            ' The node threads take the nodes' order, in the places they hold: a thread made
+            ' before its node was saved (a settings panel, InsertThread) would load elsewhere.
+            Dim xSet As New HashSet(Of String)(xNames)
+            Dim xKeys As List(Of String) = vData.Key.Cast(Of String)().Where(Function(k) xSet.Contains(k)).ToList()
+            If xKeys.Count = xNames.Count Then
+                For xNo As Integer = 0 To xKeys.Count - 1
+                    If xKeys(xNo) <> xNames(xNo) Then
+                        vData.SwapData(xKeys(xNo), xNames(xNo))
+                        xKeys(xKeys.IndexOf(xNames(xNo))) = xKeys(xNo)
+                        xKeys(xNo) = xNames(xNo)
+                    End If
+                Next
+            End If
         End If
     End Sub
     '-----------------------------------------------------------------------

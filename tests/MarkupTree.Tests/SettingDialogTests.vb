@@ -113,12 +113,19 @@ Public Class SettingDialogTests
     End Function
 
     ''' <summary>
-    ''' Puts the settings file and gConfig back to vText.
+    ''' Puts the settings file and gConfig back to vText, leaves no message behind and
+    ''' connects the databases again if the last window closed them.
     ''' </summary>
     Private Shared Sub RestoreSettings(vText As String)
         File.WriteAllText(gIniFileName, vText)
+        Messages.Clear()
         gConfig.Clear()
         Call New DataSaveLoadClass().LoadXml(gConfig, gIniFileName, "config")
+        If gSqlWork.Connect.State <> ConnectionState.Open Then
+            gSqlLib = Nothing
+            gSqlWork = Nothing
+            ConnectDB()
+        End If
     End Sub
 
     ''' <summary>
@@ -172,6 +179,8 @@ Public Class SettingDialogTests
             With Profile(xSaved, "xhtml")
                 Assert.Equal("SettingTypeType", .DataValue("Tag"))
                 Assert.Equal("3", .ThreadOfPath("\WriteSetting\WriteSettingType\txtIndentLength").DataValue("Text"))
+                ' Its parts are read back in the tree's order.
+                Assert.Equal("TreeSetting,Word,WriteSetting", String.Join(",", .Key.Cast(Of String)().Where(Function(k) .DataType(k) = DataClass.eDataType.Thread AndAlso .Thread(k).DataValue("ThreadType") = "Node")))
             End With
             ' The main window's type-specific setting box lists the new setting.
             Assert.Equal({"xhtml", "標準"}, xMain.ToolStripWriteSetting.Items.Cast(Of String)().ToArray())
