@@ -173,11 +173,12 @@ Public Class FormLibrary
         vTag1(2) = ""
         vTag1(3) = ""
         vTag1(4) = ""
-        ' Only the first five whitespace-separated tokens are kept; any further tags are ignored.
-        ' Empty slots stay "". Leading whitespace yields an empty first token, so " a b" fills the
-        ' slots "", "a", "b".
+        ' The whitespace-separated tokens fill five slots; a sixth non-empty token makes the count
+        ' exceed five, and the tags are refused below. Empty slots stay "". Leading whitespace
+        ' yields an empty first token, so " a b" fills the slots "", "a", "b".
         For Each oTag As String In Regex.Split(vTag, "\s+")
             If (vTagCount >= 5) Then
+                If (oTag <> "") Then vTagCount += 1
                 Exit For
             End If
             vTag1(vTagCount) = oTag
@@ -463,6 +464,7 @@ Public Class FormLibrary
         vTag(4) = ""
         For Each oTag As String In Regex.Split(txtTag.Text, "\s+")
             If (vTagCount >= 5) Then
+                If (oTag <> "") Then vTagCount += 1
                 Exit For
             End If
             vTag(vTagCount) = oTag
@@ -1068,7 +1070,7 @@ Public Class FormLibrary
     End Sub
 
 
-    Private Sub mCtrl_eCustomSave(vCtrlSaveLoad As CtrlSaveLoadClass, vData As DataClass, vGroupName As String, vContainer As Form.ControlCollection) Handles mCtrl.eCustomSave
+    Private Sub mCtrl_eCustomSave(vCtrlSaveLoad As CtrlSaveLoadClass, vData As DataClass, vGroupName As String, vContainer As Control.ControlCollection) Handles mCtrl.eCustomSave
         With vData
             ' These menu states are written alongside the control settings and read back in
             ' mCtrl_eCustomLoad.

@@ -221,9 +221,10 @@ Public Class DataClass
         Return wParent.DataNo(LastOfPath(vPath))
     End Function
     ''' <summary>
-    ''' Values only, in key order, joined by vSeparator.
+    ''' Values only, in key order, joined by vSeparator (a space by default: the library's tag
+    ''' list is joined so and split again on whitespace).
     ''' </summary>
-    Public Function GetAllDataValue(Optional vSeparator As String = "") As String
+    Public Function GetAllDataValue(Optional vSeparator As String = " ") As String
         Dim wValues As New List(Of String)
         For Each wKey As String In mKeys
             If mEntries(wKey).DataType = eDataType.Value Then
