@@ -117,7 +117,8 @@ Partial Public Class FormMarkupMain
                 ImageListClass.ImageList_DragMove(Cursor.Position.X - Me.Left, Cursor.Position.Y - Me.Top)
 
                 'Shiftキーが押されているか調べる
-                If e.KeyState = 5 Or e.KeyState = 13 Then
+                ' Mono leaves e.KeyState at 0 while dragging, so Shift is also read from ModifierKeys.
+                If e.KeyState = 5 Or e.KeyState = 13 Or (Control.ModifierKeys And Not Keys.Control) = Keys.Shift Then
                     mDragShiftKey = True
 
                 Else
