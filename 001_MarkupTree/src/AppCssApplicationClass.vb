@@ -1,4 +1,4 @@
-Imports MarkupTreeLib.BelvoRo.VB
+﻿Imports MarkupTreeLib.BelvoRo.VB
 Imports System.Text
 
 Public Class AppCssApplicationClass
@@ -403,10 +403,11 @@ Public Class AppCssApplicationClass
 
                 With mForm.TreeView1
                     .EndUpdate()
-                    ' If the given node is not taken as the selection, the first root node is
+                    ' If the given node is not taken as the selection, or is a node of the
+                    ' cleared tree (Mono keeps such a node as selected), the first root node is
                     ' selected instead.
                     .SelectedNode = vSelectedNode
-                    If .SelectedNode IsNot vSelectedNode Then
+                    If .SelectedNode IsNot vSelectedNode OrElse .SelectedNode.TreeView Is Nothing Then
                         .SelectedNode = .Nodes(0)
                     End If
                     mTreeCtrl.ExpandAllNode(.SelectedNode)
@@ -439,10 +440,8 @@ Public Class AppCssApplicationClass
         If mOpenFilePath = "" Then
             Return SaveAs(System.Text.Encoding.GetEncoding("Shift_JIS"))
         Else
-            Call SaveSub(mOpenFilePath, mEncoding)
+            Return SaveSub(mOpenFilePath, mEncoding)
         End If
-
-        Return True
     End Function
     ''' <summary>@funcction name="SaveAs"</summary>
     ''' <funcction>ファイルを保存する先を選択し、保存します。</funcction>
@@ -465,14 +464,13 @@ Public Class AppCssApplicationClass
 
         ' A cancelled dialog returns False and writes nothing.
         If lSaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            Call SaveSub(lSaveFileDialog1.FileName, vEncoding)
+            Return SaveSub(lSaveFileDialog1.FileName, vEncoding)
         Else
             Return False
         End If
-
-        Return True
     End Function
-    Private Sub SaveSub(ByVal vFilePath As String, ByVal vEncoding As System.Text.Encoding)
+    ''' <summary>Returns False when the file was not written (question declined or error).</summary>
+    Private Function SaveSub(ByVal vFilePath As String, ByVal vEncoding As System.Text.Encoding) As Boolean
         Dim TempFilePath As String = ""
 
         Try
@@ -483,7 +481,7 @@ Public Class AppCssApplicationClass
                     ' or write.
                     If ExistsHistoryOfFilePath(vFilePath) = False Then
                         If CommonLibClass.QuestionBox("MarkupTreeで初めて上書きするファイルです。" & Environment.NewLine & "他のアプリケーションで作成したファイルをMarkupTreeで保存すると、ブラウザで表示したときに、レイアウトが崩れる恐れがあります。" & Environment.NewLine & "保存の前にバックアップを作成することをお勧めいたします。" & Environment.NewLine & Environment.NewLine & "保存してもよろしいですか？") = False Then
-                            Exit Sub
+                            Return False
                         End If
                     End If
                 End If
@@ -536,6 +534,7 @@ Public Class AppCssApplicationClass
 
             mMsg.Clear("プログレスバー")
             mMsg.MessageOut("", "SBar")
+            Return True
         Catch ex As Exception
             If mFs IsNot Nothing Then mFs.CloseWriterHandle()
             mMsg.Clear("プログレスバー")
@@ -550,8 +549,9 @@ Public Class AppCssApplicationClass
                 End If
                 FileSystemClass.MoveFile(TempFilePath, vFilePath)
             End If
+            Return False
         End Try
-    End Sub
+    End Function
 
 
     ''' <summary>

@@ -1,4 +1,4 @@
-Option Explicit On
+﻿Option Explicit On
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Text
@@ -391,8 +391,9 @@ Public Class AppMarkupApplicationClass
                 .SelectedNode = vSelectedNode
 
                 ' If vSelectedNode does not end up selected, for example because it is
-                ' Nothing, the first root node is selected instead.
-                If Not .SelectedNode Is vSelectedNode Then
+                ' Nothing or a node of the cleared tree (Mono keeps such a node as selected),
+                ' the first root node is selected instead.
+                If Not .SelectedNode Is vSelectedNode OrElse .SelectedNode.TreeView Is Nothing Then
                     .SelectedNode = .Nodes(0)
                 End If
                 mTreeCtrl.ExpandAllNode(.SelectedNode)
@@ -1156,8 +1157,7 @@ Public Class AppMarkupApplicationClass
         If mOpenFilePath = "" Then
             Return SaveAs(Encoding.GetEncoding("Shift_JIS"))
         Else
-            SaveSub(mOpenFilePath, mEncoding)
-            Return True
+            Return SaveSub(mOpenFilePath, mEncoding)
         End If
     End Function
     ''' <summary>
@@ -1199,8 +1199,7 @@ Public Class AppMarkupApplicationClass
         End With
         'ダイアログを表示する。
         If vDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            SaveSub(vDialog.FileName, vEncoding)
-            Return True
+            Return SaveSub(vDialog.FileName, vEncoding)
         Else
             Return False
         End If
@@ -1210,9 +1209,9 @@ Public Class AppMarkupApplicationClass
     ''' Writes the tree to vFilePath. An existing file is first copied to a uniquely named
     ''' _Temp_ file in the same folder. That copy is deleted after a successful write. If the
     ''' write fails, the partly written file is replaced by the copy, so the previous content
-    ''' comes back.
+    ''' comes back. Returns False when the file was not written (question declined or error).
     ''' </summary>
-    Private Sub SaveSub(ByVal vFilePath As String, vEncoding As Encoding)
+    Private Function SaveSub(ByVal vFilePath As String, vEncoding As Encoding) As Boolean
         'ファイルを保存する。
 
         Dim vBackupFileName As String = ""
@@ -1227,7 +1226,7 @@ Public Class AppMarkupApplicationClass
                                   "保存の前にバックアップを作成することをお勧めいたします。" & System.Environment.NewLine &
                                   System.Environment.NewLine &
                                   "保存してもよろしいですか？") = False Then
-                        Exit Sub
+                        Return False
                     End If
                 End If
 
@@ -1273,6 +1272,7 @@ Public Class AppMarkupApplicationClass
             End If
             mMsg.Clear("プログレスバー")
             mMsg.MessageOut("", "SBar")
+            Return True
         Catch ex As Exception
             If Not mFs Is Nothing Then
                 mFs.CloseWriterHandle()
@@ -1289,10 +1289,10 @@ Public Class AppMarkupApplicationClass
 
                 FileSystemClass.MoveFile(vBackupFileName, vFilePath)
             End If
-
+            Return False
         End Try
 
-    End Sub
+    End Function
     ''' <summary>
     ''' Writes one data thread and its children, either to mFs (vSaveString False) or into a
     ''' string that is returned (vSaveString True). With TargetChecked only checked nodes write

@@ -665,7 +665,13 @@ Partial Public Class FormMarkupMain
         Try
 
 
-            System.Diagnostics.Process.Start(Path.GetDirectoryName(gIniFileName))
+            ' Mono's shell start does not reach the desktop's opener, so on Linux xdg-open is
+            ' started directly.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", """" & Path.GetDirectoryName(gIniFileName) & """")
+            Else
+                System.Diagnostics.Process.Start(Path.GetDirectoryName(gIniFileName))
+            End If
         Catch ex As Exception
             ErrorMessage(ex)
         End Try

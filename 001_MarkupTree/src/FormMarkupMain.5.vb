@@ -462,8 +462,13 @@ Partial Public Class FormMarkupMain
     Private Sub mnuOpenBrowser_Click(sender As Object, e As EventArgs) Handles mnuOpenBrowser.Click
         Try
             ' The path is passed as a file URL, so the shell opens it with whatever program
-            ' handles that URL.
-            Process.Start("file://" & mApp.OpenFilePath)
+            ' handles that URL. Mono's shell start does not reach the desktop's opener, so on
+            ' Linux xdg-open is started directly.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """file://" & mApp.OpenFilePath & """")
+            Else
+                Process.Start("file://" & mApp.OpenFilePath)
+            End If
         Catch ex As Exception
             ErrorMessage(ex)
         End Try

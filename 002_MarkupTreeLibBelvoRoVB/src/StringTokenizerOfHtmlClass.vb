@@ -1131,9 +1131,10 @@ Public Class StringTokenizerOfHtmlClass
             If (d = "-") Then
                 ' <!--
                 If mEnableVirtualTag Then
-
+                    Dim xSpace As String = ""
                     Do
                         c = GetChar()
+                        If isWhiteSpace(c) Then xSpace &= c
                     Loop While isWhiteSpace(c)
 
                     UnGetChar(c)
@@ -1150,6 +1151,8 @@ Public Class StringTokenizerOfHtmlClass
                         mOutOfTag = False
                         Return
                     End If
+                    ' Not a virtual tag: the white space after "<!--" stays in the comment.
+                    UnGetString(xSpace)
                 End If
 
                 vSt.Append("<!--")
