@@ -325,6 +325,9 @@ Public Class AppCssApplicationClass
             ' earlier value.
             Dim CanPaint As Boolean = .UpdateGrid
             .UpdateGrid = True
+            ' Rows go first: under Mono, clearing columns that still have rows loses the new-row
+            ' line, and the last loaded row is then taken for it.
+            .grdCssProperty.Rows.Clear()
             .grdCssProperty.Columns.Clear()
             SetGridViewColumn(CType(.grdCssProperty, DataGridView))
             .UpdateGrid = CanPaint

@@ -512,10 +512,11 @@ Public Class AppCssDispTreeClass : Inherits AppBaseDispTreeClass
         Next aPropertyComment
     End Sub
     ''' <summary>
-    ''' Scans forward from position vNo in vData for the first "#Selector" entry and uses only its
-    ''' first selector list. For every level except the last it finds or creates the node and writes
-    ''' its grid and txtSelector settings. It then returns the child collection of the last such
-    ''' node. A one-level selector, or no selector after vNo, returns vNodes.
+    ''' Scans forward from position vNo in vData, over comments, for the first "#Selector" entry and
+    ''' uses only its first selector list. For every level except the last it finds or creates the
+    ''' node and writes its grid and txtSelector settings. It then returns the child collection of
+    ''' the last such node. A one-level selector, or no selector before the next at-rule, excluded
+    ''' block or the end, returns vNodes.
     ''' </summary>
     Private Function GetCurrentLevel(ByVal vNodes As TreeNodeCollection, _
                                         ByVal vData As DataClass, _
@@ -591,6 +592,10 @@ Public Class AppCssDispTreeClass : Inherits AppBaseDispTreeClass
                             End With
                         End If
                     End With
+                ElseIf .Thread(CStr(i)).DataValue("TagName") <> "#Comment" Then
+                    ' An at-rule or excluded block comes first: the comment stays before it, in
+                    ' vNodes, so the sheet keeps its order.
+                    Exit For
                 End If
             Next i
         End With

@@ -460,10 +460,11 @@ Public Class ParseOfCssClass
 
         Dim flagHaveName As Boolean
 
-        ' Tokens after a colon, "[", "*", ">" or "(" join the current #SelectorList node, while a
-        ' plain token with no sign before it starts a new node. For "a:hover, div p", SList gets
-        ' two entries: the first holds one node with Selector "a:hover", and the second holds two
-        ' nodes, "div" and "p".
+        ' A colon, "[", "+", "~" or "(" and the token after it join the current #SelectorList
+        ' node, while a plain token with no sign before it starts a new node. ">" is a node of its
+        ' own, which the tree shows as the child-selector mark of the next level. For "a:hover,
+        ' div p", SList gets two entries: the first holds one node with Selector "a:hover", and the
+        ' second holds two nodes, "div" and "p".
         While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Or Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
             Try
@@ -478,7 +479,7 @@ Public Class ParseOfCssClass
                         ' node, and the flag is worked out again from this token.
                         flagHaveName = CheckSign()
                     ElseIf Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_L) Or Match(StringTokenizerOfCssClass.TokenDef.ePLUS) _
-                                                Or Match(StringTokenizerOfCssClass.TokenDef.eGT) Or Match(StringTokenizerOfCssClass.TokenDef.ePAREN_L) Then
+                                                Or Match(StringTokenizerOfCssClass.TokenDef.eTILDE) Or Match(StringTokenizerOfCssClass.TokenDef.ePAREN_L) Then
 
                         If SelectorTread Is Nothing Then
                             SelectorTread = SelectorOptionalListTread.CreateThread("")
@@ -527,7 +528,7 @@ Public Class ParseOfCssClass
     Private Function CheckSign() As Boolean
         Dim flagHaveName As Boolean
         If Match(StringTokenizerOfCssClass.TokenDef.eCOLON) Or Match(StringTokenizerOfCssClass.TokenDef.eBRACKET_L) Or Match(StringTokenizerOfCssClass.TokenDef.ePLUS) _
-                                        Or Match(StringTokenizerOfCssClass.TokenDef.eGT) Then
+                                        Or Match(StringTokenizerOfCssClass.TokenDef.eTILDE) Then
             flagHaveName = True
         Else
             flagHaveName = False
