@@ -194,11 +194,12 @@ Public Class DataClass
         Return Thread(mKeys(vNo - 1))
     End Function
     ''' <summary>
-    ''' Nothing when any segment is missing, and for a path with no segment.
+    ''' Nothing when any segment is missing; a path with no segment is this thread itself (the
+    ''' path of no node, under which a whole Top is put back).
     ''' </summary>
     Public Function ThreadOfPath(vPath As String) As DataClass
         Dim wKeys As List(Of String) = SplitPath(vPath)
-        If wKeys.Count = 0 Then Return Nothing
+        If wKeys.Count = 0 Then Return Me
         Dim wThread As DataClass = Me
         For Each wKey As String In wKeys
             wThread = wThread.Thread(wKey)

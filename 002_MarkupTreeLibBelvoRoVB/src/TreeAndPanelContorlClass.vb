@@ -214,7 +214,7 @@ Public Class TreeAndPanelContorlClass
     End Sub
     Public Sub RemoveNodeAndPanel(ByVal vData As DataClass, ByVal vFullPathKey As String)
         Call RemovePanel(vData, vFullPathKey)
-        mTreeView.Nodes.Remove(GetNode(vFullPathKey))
+        GetNode(vFullPathKey).Remove()
     End Sub
     ''' <summary>
     ''' The node's data is cleared, but its entry is kept.

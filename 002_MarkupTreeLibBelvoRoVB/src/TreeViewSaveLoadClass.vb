@@ -79,6 +79,20 @@ Public Class TreeViewSaveLoadClass
             For Each xNode As TreeNode In vNode.Nodes
                 SaveNode(xNode, vData.CreateThread(xNode.Name), True)
             Next
+            ' A node inserted before its siblings gets its thread at the end; the child threads
+            ' are put in the order of the nodes, as the files are written in data order.
+            Dim xSlots As New List(Of String)
+            For Each xKey As String In vData.Key
+                If vNode.Nodes.ContainsKey(xKey) Then xSlots.Add(xKey)
+            Next
+            For xNo As Integer = 0 To vNode.Nodes.Count - 1
+                Dim xName As String = vNode.Nodes(xNo).Name
+                If xSlots(xNo) <> xName Then
+                    vData.SwapData(xSlots(xNo), xName)
+                    xSlots(xSlots.IndexOf(xName)) = xSlots(xNo)
+                    xSlots(xNo) = xName
+                End If
+            Next
         End If
     End Sub
     '-----------------------------------------------------------------------
@@ -93,7 +107,12 @@ Public Class TreeViewSaveLoadClass
         mSelectedNode = Nothing
         Select Case vMode
             Case eCreateMode.Add
-                xNodes = vNode.Nodes
+                ' No node: the saved nodes become root nodes again (undo of a whole Top).
+                If vNode Is Nothing Then
+                    xNodes = mTreeView.Nodes
+                Else
+                    xNodes = vNode.Nodes
+                End If
             Case eCreateMode.Insert
                 If vNode.Parent Is Nothing Then
                     xNodes = mTreeView.Nodes
