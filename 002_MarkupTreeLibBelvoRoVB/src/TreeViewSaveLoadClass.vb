@@ -108,7 +108,12 @@ Public Class TreeViewSaveLoadClass
         mSelectedNode = Nothing
         Select Case vMode
             Case eCreateMode.Add
-                xNodes = vNode.Nodes
+                ' No node: the saved nodes become root nodes again (undo of a whole Top).
+                If vNode Is Nothing Then
+                    xNodes = mTreeView.Nodes
+                Else
+                    xNodes = vNode.Nodes
+                End If
             Case eCreateMode.Insert
                 If vNode.Parent Is Nothing Then
                     xNodes = mTreeView.Nodes
