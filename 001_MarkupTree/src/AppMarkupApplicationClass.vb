@@ -253,6 +253,9 @@ Public Class AppMarkupApplicationClass
         With mForm
             Dim vUpdateGrid As Boolean = .UpdateGrid
             .UpdateGrid = True
+            ' Mono keeps a "new row being edited" state through Columns.Clear when the current
+            ' cell sits in the new row; the grid then makes no new row and drops its last row.
+            .grdMarkupProperty.CancelEdit()
             .grdMarkupProperty.Columns.Clear()
             SetGridViewColumn(.grdMarkupProperty)
             .UpdateGrid = vUpdateGrid

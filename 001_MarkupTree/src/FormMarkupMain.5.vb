@@ -135,8 +135,10 @@ Partial Public Class FormMarkupMain
             If mUpdateGrid = True Then
                 Exit Sub
             End If
+            ' The caption goes to the node whose panel is shown: just after the selected node was
+            ' deleted, the selection has moved on while the panel still holds the deleted node.
             If TreeView1.SelectedNode Is Nothing = False AndAlso TreeView1.SelectedNode.Parent Is Nothing = False Then
-                mApp.DispTree.UpdateTreeNodeText(Me.mApp.TreeCtrl.GetFullPathOfKey(TreeView1.SelectedNode))
+                mApp.DispTree.UpdateTreeNodeText(Me.mApp.TreeCtrl.PreviousPanelFullPathKey)
             End If
         Catch ex As Exception
             ErrorMessage(ex)

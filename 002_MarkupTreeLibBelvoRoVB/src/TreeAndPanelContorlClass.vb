@@ -214,7 +214,9 @@ Public Class TreeAndPanelContorlClass
     End Sub
     Public Sub RemoveNodeAndPanel(ByVal vData As DataClass, ByVal vFullPathKey As String)
         Call RemovePanel(vData, vFullPathKey)
-        mTreeView.Nodes.Remove(GetNode(vFullPathKey))
+        ' The node leaves its own parent: Mono's Nodes.Remove only looks in the collection it
+        ' is called on (here the top nodes), where .NET removes the node wherever it is.
+        GetNode(vFullPathKey).Remove()
     End Sub
     ''' <summary>
     ''' The node's data is cleared, but its entry is kept.

@@ -76,8 +76,20 @@ Public Class TreeViewSaveLoadClass
             .AddData(CStr(vNode.IsSelected), "Selected")
         End With
         If vFlag Then
+            Dim xNos As New List(Of Integer)
             For Each xNode As TreeNode In vNode.Nodes
                 SaveNode(xNode, vData.CreateThread(xNode.Name), True)
+                xNos.Add(vData.DataNo(xNode.Name))
+            Next
+            ' A thread made for a node before it was saved here (the panel of a node just
+            ' inserted before or after a sibling) sits last; the node threads are put back
+            ' into the tree order.
+            xNos.Sort()
+            For i As Integer = 0 To xNos.Count - 1
+                Dim xKey As String = CStr(vData.Key(xNos(i) - 1))
+                If xKey <> vNode.Nodes(i).Name Then
+                    vData.SwapData(xKey, vNode.Nodes(i).Name)
+                End If
             Next
         End If
     End Sub
