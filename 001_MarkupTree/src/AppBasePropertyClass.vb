@@ -256,7 +256,8 @@ Public MustInherit Class AppBasePropertyClass
                         For Each lValueKey As String In .Key
                             lItemValueWithIndex.AddData(.DataValue(lValueKey), "")
                         Next
-                        lBuf.AppendLine(lItemValueWithIndex.GetAllDataValue(vbTab))
+                        ' CR LF, which CellPaste splits on (AppendLine gives LF alone on Linux).
+                        lBuf.Append(lItemValueWithIndex.GetAllDataValue(vbTab) & vbCrLf)
                     End With
                 Next
             End With

@@ -194,11 +194,11 @@ Public Class DataClass
         Return Thread(mKeys(vNo - 1))
     End Function
     ''' <summary>
-    ''' Nothing when any segment is missing, and for a path with no segment.
+    ''' Nothing when any segment is missing. A path with no segment is this thread itself, as
+    ''' for CreateThreadOfPath (the path of no tree node, above Top).
     ''' </summary>
     Public Function ThreadOfPath(vPath As String) As DataClass
         Dim wKeys As List(Of String) = SplitPath(vPath)
-        If wKeys.Count = 0 Then Return Nothing
         Dim wThread As DataClass = Me
         For Each wKey As String In wKeys
             wThread = wThread.Thread(wKey)

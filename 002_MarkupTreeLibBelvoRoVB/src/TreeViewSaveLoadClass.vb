@@ -105,7 +105,12 @@ Public Class TreeViewSaveLoadClass
         mSelectedNode = Nothing
         Select Case vMode
             Case eCreateMode.Add
-                xNodes = vNode.Nodes
+                ' Without a node (the whole document from Top) the nodes go to the top level.
+                If vNode Is Nothing Then
+                    xNodes = mTreeView.Nodes
+                Else
+                    xNodes = vNode.Nodes
+                End If
             Case eCreateMode.Insert
                 If vNode.Parent Is Nothing Then
                     xNodes = mTreeView.Nodes
