@@ -26,6 +26,11 @@ Public Module AppHarness
             mTimer.Start()
         End If
         If gFileList Is Nothing Then gFileList = New AppFileListClass()
+        ' The last window closing ended the program and its databases; the next window is a new run.
+        If gForms.Count = 0 Then
+            gSqlLib = Nothing
+            gSqlWork = Nothing
+        End If
         Dim xForm As New FormMarkupMain()
         xForm.Show()
         Application.DoEvents()
