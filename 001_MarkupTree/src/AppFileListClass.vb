@@ -55,6 +55,9 @@ Public Class AppFileListClass
         ' form watched before.
         vWatcher = vForm.FileSystemWatcher1
 
+        ' Stopped first: Mono keeps watching the whole old folder when Path and Filter change
+        ' while events are raised, so writes to other files would count as changes.
+        vWatcher.EnableRaisingEvents = False
         vWatcher.Path = Path.GetDirectoryName(vPath)
         vWatcher.Filter = Path.GetFileName(vPath)
 

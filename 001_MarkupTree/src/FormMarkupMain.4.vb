@@ -117,7 +117,8 @@ Partial Public Class FormMarkupMain
                 ImageListClass.ImageList_DragMove(Cursor.Position.X - Me.Left, Cursor.Position.Y - Me.Top)
 
                 'Shiftキーが押されているか調べる
-                ' Mono leaves e.KeyState at 0 while dragging, so Shift is also read from ModifierKeys.
+                ' Mono leaves e.KeyState at 0 while dragging, so Shift and Ctrl are also read from
+                ' ModifierKeys.
                 If e.KeyState = 5 Or e.KeyState = 13 Or (Control.ModifierKeys And Not Keys.Control) = Keys.Shift Then
                     mDragShiftKey = True
 
@@ -128,7 +129,7 @@ Partial Public Class FormMarkupMain
 
                 ' Bit 8 is Ctrl. Copy is chosen only if the source allows it; otherwise this falls
                 ' back to Move, and then to None.
-                If (e.KeyState And 8) = 8 And (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
+                If ((e.KeyState And 8) = 8 Or (Control.ModifierKeys And Keys.Control) = Keys.Control) And (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
                     'Ctrlキーが押されていればDropEffect.Copy
                     'ただし、e.AllowedEffectにCopyが含まれていない場合は、'Ctrlキーが押されていない時の処理をする必要あり   
                     e.Effect = DragDropEffects.Copy
