@@ -314,7 +314,9 @@ Public Class FormSelect
         Try
 
             ''条件削除によるTabの切り替えでなければ
-            If Not mDeleteAfter Then
+            If mSelectTabKey Is Nothing Then
+                ' Mono raises Selected when Load adds the first tab; no tab was shown before it.
+            ElseIf Not mDeleteAfter Then
                 '選択する前のタブをクラスに保存する
                 SavePanel(mSelectTabKey)
             Else
@@ -456,7 +458,8 @@ Public Class FormSelect
             Call CheckAllTag(mTopNode)
 
             '画面終了
-            Me.Hide()
+            ' Hide alone does not end ShowDialog under Mono; setting DialogResult does on both.
+            Me.DialogResult = DialogResult.OK
 
         Catch ex As Exception
             Call ErrorMessage(ex)
