@@ -667,7 +667,7 @@ Public MustInherit Class AppBaseApplicationClass
                 .TreeCtrl = mTreeCtrl
                 .TopNode = mSetting.ThreadOfPath(mTreeCtrl.GetFullPathOfKey(vNode))
                 Dim xD As New DataClass
-                GetNodePath(mContextMenu.TreeNode, xD, False)
+                GetNodePath(vNode, xD, False)
                 .Path = xD.GetAllDataValue("/")
                 .ShowDialog(mForm)
             End With

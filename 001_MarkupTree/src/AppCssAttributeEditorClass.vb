@@ -19,6 +19,8 @@ Public Class AppCssAttributeEditorClass
         mForm.PanelGeneric.Visible = False
 
         mApp.SetGridViewColumn(mForm.grdCssProperty)
+        ' Set once the columns exist: Mono's DataGridView fails adding columns to an auto-sized grid.
+        mForm.grdCssProperty.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         mApp.IdentTextAddHandler(mForm.txtSelector)
         mApp.PropertyClass.GridPropertyAddHandler(mForm.grdCssProperty)
         mAppProperty.GridProperty = mForm.grdCssProperty
@@ -64,7 +66,11 @@ Public Class AppCssAttributeEditorClass
                             Dim vWorkIdx As DataClass = mWorkData.CreateThread("")
                             ' Items are added checked. Idx is the list position, so later edits
                             ' assume the list has not been rebuilt since.
-                            vWorkIdx.AddData(mForm.lstIdent.Items.Add(vIdentText, True), "Idx")
+                            ' One object per row: Mono's CheckedListBox keeps check marks per item
+                            ' value, so two equal selectors would share one mark.
+                            Dim vItem As New ListBoxItemClass
+                            vItem.Add(vIdentText, Nothing)
+                            vWorkIdx.AddData(mForm.lstIdent.Items.Add(vItem, True), "Idx")
                             vWorkIdx.AddData(vIdentText, "Tag")
                             vWorkIdx.AddData(vData.Thread("SelectorType").LevelNo - vTopLevelNo, "Lv")
                             ' Every edit reaches the source data through this reference.

@@ -60,7 +60,6 @@ Public Class AppCssClassListClass
                 '----------------------------------------------------------------------
                 wData = .Thread("TagType")
                 If wData.Thread("txtTag").DataValue("Text").ToUpper = "LINK" Then
-                    mData.AddData(wData.Thread("txtTag").DataValue("Text"), "")
                     If wData.Exists("grdMarkupProperty") Then
                         wFilePath = wData.Thread("grdMarkupProperty").Thread("List")
                         For Each wKey In wFilePath.Key

@@ -623,7 +623,7 @@ ElseIf e.KeyCode = Keys.ControlKey Then
                         ' appends one entry per returned row.
                         mWordData = New DataClass
                         gAppLibrary.FullTextSearch = False
-                        gAppLibrary.Search(vWordType.Thread("txtCssPropertyOfWord").DataValue("Text"), AddressOf SearchResultOfCssPropertyIncremental)
+                        gAppLibrary.Search(vWordType.Thread("txtCssPropertyOfWord").DataValue("Text"), AddressOf SearchResultOfCssPropertyIncremental, True)
                         mFormIncrementalSearch.MultiWord = False
                         Me.FormIncrementalSearch.DispWord(mWordData, sender)
                         ShowIncrementalSearch(sender, vUpDownShow)

@@ -15,6 +15,8 @@ Public Class AppMarkupAttributeEditorClass
         End With
         mForm.PanelCss.Visible = False
         mApp.SetGridViewColumn(mForm.grdMarkupProperty)
+        ' Set once the columns exist: Mono's DataGridView fails adding columns to an auto-sized grid.
+        mForm.grdMarkupProperty.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         mApp.IdentTextAddHandler(mForm.txtTag)
         mApp.PropertyClass.GridPropertyAddHandler(mForm.grdMarkupProperty)
         mAppProperty.GridProperty = mForm.grdMarkupProperty
@@ -77,7 +79,11 @@ Public Class AppMarkupAttributeEditorClass
                         Dim wWork As DataClass = mWorkData.CreateThread("")
                         ' Idx is the list index returned by Add. The edit methods match it against
                         ' the checked indices, so the list and mWorkData must stay in step.
-                        wWork.AddData(mForm.lstIdent.Items.Add(wTagValue, True), "Idx") 'ListBoxにタグを登録・インデックスを記録
+                        ' One object per row: Mono's CheckedListBox keeps check marks per item value,
+                        ' so two equal texts such as <li> would share one mark.
+                        Dim wItem As New ListBoxItemClass
+                        wItem.Add(wTagValue, Nothing)
+                        wWork.AddData(mForm.lstIdent.Items.Add(wItem, True), "Idx") 'ListBoxにタグを登録・インデックスを記録
                         wWork.AddData(wTagValue, "Tag")
                         wWork.AddData(vData.Thread(wTagKey).LevelNo - vTopLevelNo, "Lv")
                         ' A reference, not a copy, so every edit changes the document data itself.

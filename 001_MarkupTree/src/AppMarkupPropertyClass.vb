@@ -538,12 +538,12 @@ Public Class AppMarkupPropertyClass
         With mGridProperty
           If .CurrentCell.ColumnIndex = 0 Then
             '単語登録検索リスト
-            If vWordSearchOption.DataValue("chkPropertyOfWord") = "False" Then
+            If vWordSearchOption.Thread("chkPropertyOfWord").DataValue("Checked") = "False" Then
               ' Results from the previous key are dropped. The search callback adds each result
               ' to this new list.
               mWordData = New DataClass
               gAppLibrary.FullTextSearch = False
-              gAppLibrary.Search(vWordSearchOption.DataValue("txtPropertyOfWord"), AddressOf SearchResultOfTagAttributeIncremental, True)
+              gAppLibrary.Search(vWordSearchOption.Thread("txtPropertyOfWord").DataValue("Text"), AddressOf SearchResultOfTagAttributeIncremental, True)
 
               mFormIncrementalSearch.MultiWord = False
               mFormIncrementalSearch.DispWord(mWordData, sender)

@@ -137,6 +137,7 @@ Partial Public Class FormAttributeEditor
         '
         'lstIdent
         '
+        Me.lstIdent.DisplayMember = "Text"
         Me.lstIdent.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstIdent.Font = New System.Drawing.Font("メイリオ", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.lstIdent.FormattingEnabled = True
@@ -158,7 +159,6 @@ Partial Public Class FormAttributeEditor
         'grdCssProperty
         '
         Me.grdCssProperty.AllowDrop = True
-        Me.grdCssProperty.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdCssProperty.BackgroundColor = System.Drawing.Color.LightGray
         Me.grdCssProperty.ClipboardCopyMode = System.Windows.Forms.DataGridViewClipboardCopyMode.EnableWithoutHeaderText
         Me.grdCssProperty.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
@@ -222,7 +222,6 @@ Partial Public Class FormAttributeEditor
         'grdMarkupProperty
         '
         Me.grdMarkupProperty.AllowDrop = True
-        Me.grdMarkupProperty.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdMarkupProperty.BackgroundColor = System.Drawing.Color.LightGray
         Me.grdMarkupProperty.ClipboardCopyMode = System.Windows.Forms.DataGridViewClipboardCopyMode.EnableWithoutHeaderText
         Me.grdMarkupProperty.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize

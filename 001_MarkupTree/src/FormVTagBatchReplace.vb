@@ -108,13 +108,15 @@ Public Class FormVTagBatchReplace
 
             ' The name attribute is required. A start tag without it does not match, so its end
             ' tag is left unpaired and fails the alternation check.
-            Dim lReg As String = "<!--#tag(?:\s+)vcommon(?:\s+)name=""(.+?)"".+?>"
+            ' The virtual-tag word (default "#tag") is the one the selected write setting names.
+            Dim lVTag As String = System.Text.RegularExpressions.Regex.Escape(CType(mApp, AppMarkupApplicationClass).GetWriteSetting.Thread("txtVirtualTag").DataValue("Text"))
+            Dim lReg As String = "<!--" & lVTag & "(?:\s+)vcommon(?:\s+)name=""(.+?)"".+?>"
             Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(.Data(0), lReg, System.Text.RegularExpressions.RegexOptions.Compiled)
             Do While m.Success
                 lData.AddData(m.Groups(0).ToString, m.Groups(0).Index.ToString)
                 m = m.NextMatch()
             Loop
-            Dim lEndVcommon As String = "<!--#tag(?:\s+)/vcommon(?:\s*)-->"
+            Dim lEndVcommon As String = "<!--" & lVTag & "(?:\s+)/vcommon(?:\s*)-->"
             m = System.Text.RegularExpressions.Regex.Match(.Data(0), lEndVcommon, System.Text.RegularExpressions.RegexOptions.Compiled)
             Do While m.Success
                 lData.AddData(m.Groups(0).ToString, m.Groups(0).Index.ToString)
