@@ -176,6 +176,37 @@ Public Class ToolDialogTests
     End Sub
 
     <Fact>
+    Public Sub BatchEditFromTheTopNodeIsUndoneInOneStep()
+        For Each xCss As Boolean In {False, True}
+            Dim xForm As FormMarkupMain = Start()
+            Try
+                If xCss Then xForm.ToolStripSourceType.Text = "CSS"
+                Assert.True(xForm.LoadSource(If(xCss, WriteFile("u.css", ".a { color: red; }" & vbLf & ".b { color: blue; }" & vbLf), WriteFile("u.html", "<div><p class=""a"">t</p><span>v</span></div>"))))
+                Dim xSource As Func(Of String) = Function() xForm.App.CopySource(xForm.App.TreeCtrl.GetNode("Top"), AppBaseApplicationClass.enumSaveFileCheckMode.None)
+                Dim xBefore As String = xSource()
+                WhenShown(Of FormAttributeEditor)(
+                    Sub(f)
+                        CheckOnly(f.lstIdent, 1)
+                        SetGrid(If(xCss, f.grdCssProperty, f.grdMarkupProperty), If(xCss, "color", "class"), "z")
+                        f.mnuUpdateAttribute.PerformClick()
+                        CheckOnly(f.lstIdent, 1)
+                        If xCss Then f.txtSelector.Text = ".q" Else f.txtTag.Text = "h2"
+                        f.mnuUpdateIdent.PerformClick()
+                        f.btnClose.PerformClick()
+                    End Sub)
+                xForm.mnuAttributeEditor.PerformClick()
+                Assert.Contains(If(xCss, ".q{", "<h2 class=""z"">"), xSource())
+                xForm.TreeView1.Focus()
+                xForm.mnuUndo.PerformClick()
+                Assert.Empty(Messages)
+                Assert.Equal(xBefore, xSource())
+            Finally
+                xForm.Close()
+            End Try
+        Next
+    End Sub
+
+    <Fact>
     Public Sub VirtualTagReplaceRewritesTwoTargetsWithTheSettingsPrefix()
         Dim xForm As FormMarkupMain = Start()
         Dim xWrite As MarkupTreeLib.BelvoRo.VB.DataClass = Nothing
