@@ -14,6 +14,9 @@ Public Module AppHarness
         If mTimer Is Nothing Then
             Dim xHome As String = Path.Combine(Path.GetTempPath(), "mt-home-" & Guid.NewGuid().ToString("N"))
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", xHome)
+            ' Mono's file dialogs open on the desktop folder, which a fresh machine may lack.
+            Directory.CreateDirectory(Path.Combine(xHome, "Desktop"))
+            File.WriteAllText(Path.Combine(xHome, "user-dirs.dirs"), "XDG_DESKTOP_DIR=""" & Path.Combine(xHome, "Desktop") & """" & vbLf)
             ' The test host is not the program's folder, so the bundled files are put where the
             ' program keeps its copies.
             Dim xFolder As String = Path.Combine(xHome, "BelvoRo", "MarkupTree")

@@ -73,6 +73,15 @@ Public Class ToolDialogTests
         Return StartMainWindow()
     End Function
 
+    ''' <summary>The virtual-tag replace runs only with one window open: other tests' windows are closed unsaved.</summary>
+    Private Function StartAlone() As FormMarkupMain
+        For Each xOther As FormMarkupMain In gForms.Values.Cast(Of FormMarkupMain)().ToList()
+            If xOther.App IsNot Nothing Then xOther.App.Undo.UpdateFlag = False
+            xOther.Close()
+        Next
+        Return Start()
+    End Function
+
     <Fact>
     Public Sub CheckByConditionWithAncestorTargetChecksMatchingSubtrees()
         Dim xForm As FormMarkupMain = Start()
@@ -208,7 +217,7 @@ Public Class ToolDialogTests
 
     <Fact>
     Public Sub VirtualTagReplaceRewritesTwoTargetsWithTheSettingsPrefix()
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartAlone()
         Dim xWrite As MarkupTreeLib.BelvoRo.VB.DataClass = Nothing
         Try
             xWrite = CType(xForm.App, AppMarkupApplicationClass).GetWriteSetting().Thread("txtVirtualTag")
@@ -243,7 +252,7 @@ Public Class ToolDialogTests
 
     <Fact>
     Public Sub VirtualTagReplaceRefusesNestedBlocks()
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartAlone()
         Try
             Assert.True(xForm.LoadSource(WriteFile("n.html", "<!--#tag vcommon name=""a"" --><!--#tag vcommon name=""b"" --><i>x</i><!--#tag /vcommon --><!--#tag /vcommon -->")))
             xForm.mnuVTagBatchReplace.PerformClick()
