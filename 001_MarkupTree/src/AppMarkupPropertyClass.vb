@@ -294,6 +294,10 @@ Public Class AppMarkupPropertyClass
       vSelectionColorCode = CommonLibClass.GetStringWithRegEx(CStr(mGridProperty.Item(mClickColumnIndex, mClickRowIndex).Value), "(#[0-9A-Fa-f]{6})", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
     End If
     vSelectionColorCode = mApp.ShowColorDialog(vSelectionColorCode, gConfig, mForm)
+    ' A cancelled dialog returns "" and leaves the cells unchanged.
+    If vSelectionColorCode = "" Then
+      Exit Sub
+    End If
     ' Only selected cells in column 1 change.
     For Each vCell As DataGridViewCell In mGridProperty.SelectedCells
       If vCell.ColumnIndex = 1 Then

@@ -18,6 +18,19 @@ Public Class ColorDialogEx
         End Set
     End Property
 
+    ' Mono's setter throws for more than 16 colours; .NET takes the first 16.
+    Public Shadows Property CustomColors As Integer()
+        Get
+            Return MyBase.CustomColors
+        End Get
+        Set(value As Integer())
+            If value IsNot Nothing AndAlso value.Length > 16 Then
+                ReDim Preserve value(15)
+            End If
+            MyBase.CustomColors = value
+        End Set
+    End Property
+
     '-----------------------------------------------------------------------
     '   [Function] ShowDialog   ParentForm をオーナーにして表示
     '-----------------------------------------------------------------------
