@@ -81,8 +81,9 @@ Partial Public Class FormMarkupMain
                         Exit Sub
                     End If
                     ' Undo data is stored in the target form's App before the paste or insert
-                    ' changes its tree.
-                    gDropForm.App.SetUndoDataOfDelete(AppUndoClass.eBehavior.DeleteChecked, gDragTarget, True)
+                    ' changes its tree. Only a move chains it to the delete above, so one undo
+                    ' takes back the move; a copy is undone alone.
+                    gDropForm.App.SetUndoDataOfDelete(AppUndoClass.eBehavior.DeleteChecked, gDragTarget, (result And DragDropEffects.Move) = DragDropEffects.Move)
                     If gDragAction = enumDragAction.ePaste Then
                         gDropForm.App.PasteSource(gDragTarget, gDragSourceString)
                     ElseIf gDragAction = enumDragAction.eInsert Then
