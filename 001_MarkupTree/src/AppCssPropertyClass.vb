@@ -268,6 +268,10 @@ Public Class AppCssPropertyClass
             vText = GetStringWithRegEx(mGridProperty(mClickColumnIndex, mClickRowIndex).Value, "(#[0-9A-Fa-f]{6})", Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
         vText = mApp.ShowColorDialog(vText, gConfig, mForm)
+        ' A cancelled dialog returns "" and leaves the cells unchanged.
+        If vText = "" Then
+            Exit Sub
+        End If
 
         ' The chosen colour goes into every selected value cell, not only the clicked one.
         ' Every #RRGGBB in the cell is replaced, and a cell with none gets the colour
