@@ -54,4 +54,23 @@ Public Module AppHarness
         Next
     End Sub
 
+    ''' <summary> Closes a window without the save question. </summary>
+    Public Sub Discard(vForm As FormMarkupMain)
+        vForm.App.Undo.UpdateFlag = False
+        vForm.Close()
+        Messages.Clear()
+    End Sub
+
+    ''' <summary> The menu item with that tag, in the items or their submenus. </summary>
+    Public Function Item(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
+        For Each xItem As ToolStripItem In vItems
+            If TypeOf xItem Is ToolStripMenuItem Then
+                If CStr(xItem.Tag) = vTag Then Return CType(xItem, ToolStripMenuItem)
+                Dim xFound As ToolStripMenuItem = Item(CType(xItem, ToolStripMenuItem).DropDownItems, vTag)
+                If xFound IsNot Nothing Then Return xFound
+            End If
+        Next
+        Return Nothing
+    End Function
+
 End Module

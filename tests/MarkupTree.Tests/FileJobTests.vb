@@ -70,11 +70,6 @@ Public Class FileJobTests
     ''' in Dispose. Dialogs are answered from mAnswers from then on.
     ''' </summary>
     Private Function StartWindow() As FormMarkupMain
-        ' A closed last window closed the databases; the next window opens them again.
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
         Dim xForm As FormMarkupMain = StartMainWindow()
         If mTimer IsNot Nothing Then Return xForm
         HarnessTimer.Stop()

@@ -10,10 +10,6 @@ Public Class MarkupCommandTests
     Private Const Doc As String = "<html><body><div id=""main"" class=""c1"" style=""color:#112233"" title=""border:#abcdef""><p>Hello</p><br><img src=""a.png""><!--note --></div><ul><li>one</li></ul></body></html>"
 
     Private Shared Function Open() As FormMarkupMain
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
         Messages.Clear()
         Dim xForm As FormMarkupMain = StartMainWindow()
         Dim xPath As String = Path.Combine(Path.GetTempPath(), "mt-cmd-" & Guid.NewGuid().ToString("N") & ".html")
@@ -23,28 +19,12 @@ Public Class MarkupCommandTests
         Return xForm
     End Function
 
-    Private Shared Sub Discard(vForm As FormMarkupMain)
-        vForm.App.Undo.UpdateFlag = False
-        vForm.Close()
-        Messages.Clear()
-    End Sub
 
     Private Shared Function Find(vNodes As TreeNodeCollection, vText As String) As TreeNode
         For Each xNode As TreeNode In vNodes
             If xNode.Text.Trim() = vText Then Return xNode
             Dim xFound As TreeNode = Find(xNode.Nodes, vText)
             If xFound IsNot Nothing Then Return xFound
-        Next
-        Return Nothing
-    End Function
-
-    Private Shared Function Item(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
-        For Each xItem As ToolStripItem In vItems
-            If TypeOf xItem Is ToolStripMenuItem Then
-                If CStr(xItem.Tag) = vTag Then Return CType(xItem, ToolStripMenuItem)
-                Dim xFound As ToolStripMenuItem = Item(CType(xItem, ToolStripMenuItem).DropDownItems, vTag)
-                If xFound IsNot Nothing Then Return xFound
-            End If
         Next
         Return Nothing
     End Function

@@ -10,12 +10,6 @@ Public Class MarkupEditTests
     Private Const Doc As String = "<html>" & vbLf & "<body>" & vbLf & "<div id=""main"" class=""c1"">" & vbLf & "<p>Hello</p>" & vbLf & "<!--note -->" & vbLf & "</div>" & vbLf & "</body>" & vbLf & "</html>" & vbLf
 
     Private Shared Function Open(vText As String) As FormMarkupMain
-        ' Closing the last window disconnects the databases, as the program then ends; a test
-        ' that follows starts as the program does, with new connections.
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
         Dim xForm As FormMarkupMain = StartMainWindow()
         Dim xPath As String = Path.Combine(Path.GetTempPath(), "mt-edit-" & Guid.NewGuid().ToString("N") & ".html")
         File.WriteAllText(xPath, vText)
@@ -25,12 +19,6 @@ Public Class MarkupEditTests
         Return xForm
     End Function
 
-    ' Closes without the save question.
-    Private Shared Sub Discard(vForm As FormMarkupMain)
-        vForm.App.Undo.UpdateFlag = False
-        vForm.Close()
-        Messages.Clear()
-    End Sub
 
     ' First node, depth first, whose caption starts with vText.
     Private Shared Function Find(vNodes As TreeNodeCollection, vText As String) As TreeNode
@@ -38,17 +26,6 @@ Public Class MarkupEditTests
             If xNode.Text.StartsWith(vText) Then Return xNode
             Dim xFound As TreeNode = Find(xNode.Nodes, vText)
             If xFound IsNot Nothing Then Return xFound
-        Next
-        Return Nothing
-    End Function
-
-    Private Shared Function Item(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
-        For Each xItem As ToolStripItem In vItems
-            If TypeOf xItem Is ToolStripMenuItem Then
-                If CStr(xItem.Tag) = vTag Then Return CType(xItem, ToolStripMenuItem)
-                Dim xFound As ToolStripMenuItem = Item(CType(xItem, ToolStripMenuItem).DropDownItems, vTag)
-                If xFound IsNot Nothing Then Return xFound
-            End If
         Next
         Return Nothing
     End Function

@@ -63,12 +63,7 @@ Public Class ToolDialogTests
         Next
     End Sub
 
-    ''' <summary>The program closes both databases with its last window; a new one opens them again.</summary>
     Private Function Start() As FormMarkupMain
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
         Messages.Clear()
         Return StartMainWindow()
     End Function
