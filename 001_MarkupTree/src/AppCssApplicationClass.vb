@@ -1,4 +1,4 @@
-﻿Imports MarkupTreeLib.BelvoRo.VB
+Imports MarkupTreeLib.BelvoRo.VB
 Imports System.Text
 
 Public Class AppCssApplicationClass

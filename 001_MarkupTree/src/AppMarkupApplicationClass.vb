@@ -1,4 +1,4 @@
-﻿Option Explicit On
+Option Explicit On
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Text
