@@ -747,8 +747,8 @@ Public MustInherit Class AppBaseApplicationClass
         xColorDialog.AnyColor = True
         xColorDialog.SolidColorOnly = True
 
-        ' The dialog's 16 custom colours, indices 0 to 15. Each stored value is converted to Integer.
-        Dim xStringArray(15) As Integer
+        ' Holds 17 entries, with indices 0 to 16. Each stored value is converted to Integer.
+        Dim xStringArray(16) As Integer
         If vConfig.Exists("CustomColors") Then
             Dim xC As DataClass = vConfig.Thread("CustomColors")
             Dim xCount As Integer = 0
