@@ -1,18 +1,15 @@
 ''' <summary>
 ''' About dialog: logo, product name, version and copyright from the assembly, and an OK button.
-''' Built in code, without a designer file.
 ''' </summary>
 Public Class FormAboutBox
-    Inherits Form
-
-    Private WithEvents btnOK As New Button
-    Private picLogo As New PictureBox
-    Private lblInfo As New Label
 
     '-----------------------------------------------------------------------
     '   [Sub] New           コンストラクタ
     '-----------------------------------------------------------------------
     Public Sub New()
+        ' この呼び出しはデザイナーで必要です。
+        InitializeComponent()
+
         Const cMargin As Integer = 12
 
         With My.Application.Info
@@ -26,25 +23,8 @@ Public Class FormAboutBox
         ' 大きさを変えないので、画像を複製し、大きさはここで画像に合わせる
         picLogo.Image = New Bitmap(My.Resources.MarkupTreeLogo400)
         picLogo.Size = picLogo.Image.Size
-        picLogo.Location = New Point(cMargin, cMargin)
 
-        lblInfo.AutoSize = True
         lblInfo.Location = New Point(cMargin, picLogo.Bottom + cMargin)
-
-        btnOK.Text = "OK"
-        btnOK.DialogResult = DialogResult.OK
-
-        Me.Controls.Add(picLogo)
-        Me.Controls.Add(lblInfo)
-        Me.Controls.Add(btnOK)
-
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnOK
 
         Dim xFont As New AppFontSettingClass
         xFont.SetFont(Me)
