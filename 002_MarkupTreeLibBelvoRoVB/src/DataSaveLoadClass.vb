@@ -9,10 +9,10 @@ Imports System.Xml
 ''' Keys may be any text, so they are never used as element names. References are not saved.
 ''' </summary>
 Public Class DataSaveLoadClass
-    Private Const mDefaultRootName As String = "config"
-    Private Const mThreadElement As String = "Thread"
-    Private Const mDataElement As String = "Data"
-    Private Const mKeyAttribute As String = "Key"
+    Private Const DEFAULT_ROOT_NAME As String = "config"
+    Private Const THREAD_ELEMENT As String = "Thread"
+    Private Const DATA_ELEMENT As String = "Data"
+    Private Const KEY_ATTRIBUTE As String = "Key"
     '-----------------------------------------------------------------------
     '   [Sub] New           コンストラクタ
     '-----------------------------------------------------------------------
@@ -75,7 +75,7 @@ Public Class DataSaveLoadClass
     End Function
     Private Sub WriteDocument(vWriter As XmlWriter, vData As DataClass, vRootName As String)
         Dim wRootName As String = vRootName
-        If wRootName = "" Then wRootName = mDefaultRootName
+        If wRootName = "" Then wRootName = DEFAULT_ROOT_NAME
         vWriter.WriteStartDocument()
         vWriter.WriteStartElement(wRootName)
         WriteThread(vWriter, vData)
@@ -86,13 +86,13 @@ Public Class DataSaveLoadClass
         For Each wKey As String In vData.Key
             Select Case vData.DataType(wKey)
                 Case DataClass.eDataType.Thread
-                    vWriter.WriteStartElement(mThreadElement)
-                    vWriter.WriteAttributeString(mKeyAttribute, wKey)
+                    vWriter.WriteStartElement(THREAD_ELEMENT)
+                    vWriter.WriteAttributeString(KEY_ATTRIBUTE, wKey)
                     WriteThread(vWriter, vData.Thread(wKey))
                     vWriter.WriteEndElement()
                 Case DataClass.eDataType.Value
-                    vWriter.WriteStartElement(mDataElement)
-                    vWriter.WriteAttributeString(mKeyAttribute, wKey)
+                    vWriter.WriteStartElement(DATA_ELEMENT)
+                    vWriter.WriteAttributeString(KEY_ATTRIBUTE, wKey)
                     vWriter.WriteString(vData.DataValue(wKey))
                     vWriter.WriteEndElement()
             End Select
@@ -106,10 +106,10 @@ Public Class DataSaveLoadClass
             If wNode.NodeType = XmlNodeType.Element Then
                 Dim wElement As XmlElement = CType(wNode, XmlElement)
                 Select Case wElement.Name
-                    Case mThreadElement
-                        LoadElement(vData.CreateThread(wElement.GetAttribute(mKeyAttribute)), wElement)
-                    Case mDataElement
-                        vData.AddData(wElement.InnerText, wElement.GetAttribute(mKeyAttribute))
+                    Case THREAD_ELEMENT
+                        LoadElement(vData.CreateThread(wElement.GetAttribute(KEY_ATTRIBUTE)), wElement)
+                    Case DATA_ELEMENT
+                        vData.AddData(wElement.InnerText, wElement.GetAttribute(KEY_ATTRIBUTE))
                 End Select
             End If
         Next
