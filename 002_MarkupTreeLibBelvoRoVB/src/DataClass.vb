@@ -303,17 +303,22 @@ Public Class DataClass
                 wText.Add(SortValue(wKey))
             End If
         Next
-        Dim wOrder As List(Of Integer) = Enumerable.Range(0, mKeys.Count).ToList()
-        wOrder.Sort(Function(a As Integer, b As Integer) As Integer
-                        Dim wResult As Integer
-                        If vValueType = eValueType.Numeric Then
-                            wResult = Val(wText(a)).CompareTo(Val(wText(b)))
-                        Else
-                            wResult = String.Compare(wText(a), wText(b), StringComparison.CurrentCulture)
-                        End If
-                        If wResult = 0 Then wResult = a.CompareTo(b)
-                        Return wResult
-                    End Function)
+        ' 各項目を、それより大きい最初の項目の前に入れる (同じ値は元の順のまま)
+        Dim wOrder As New List(Of Integer)
+        For wNo As Integer = 0 To mKeys.Count - 1
+            Dim wAt As Integer = 0
+            For Each wDone As Integer In wOrder
+                Dim wResult As Integer
+                If vValueType = eValueType.Numeric Then
+                    wResult = Val(wText(wDone)).CompareTo(Val(wText(wNo)))
+                Else
+                    wResult = String.Compare(wText(wDone), wText(wNo), StringComparison.CurrentCulture)
+                End If
+                If wResult > 0 Then Exit For
+                wAt += 1
+            Next
+            wOrder.Insert(wAt, wNo)
+        Next
         Dim wKeys As New List(Of String)
         For Each wNo As Integer In wOrder
             wKeys.Add(mKeys(wNo))

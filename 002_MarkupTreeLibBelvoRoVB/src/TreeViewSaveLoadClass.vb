@@ -83,8 +83,10 @@ Public Class TreeViewSaveLoadClass
             Next
             ' The node threads take the nodes' order, in the places they hold: a thread made
             ' before its node was saved (a settings panel, InsertThread) would load elsewhere.
-            Dim xSet As New HashSet(Of String)(xNames)
-            Dim xKeys As List(Of String) = vData.Key.Cast(Of String)().Where(Function(k) xSet.Contains(k)).ToList()
+            Dim xKeys As New List(Of String)
+            For Each xKey As String In vData.Key
+                If xNames.Contains(xKey) Then xKeys.Add(xKey)
+            Next
             If xKeys.Count = xNames.Count Then
                 For xNo As Integer = 0 To xKeys.Count - 1
                     If xKeys(xNo) <> xNames(xNo) Then
