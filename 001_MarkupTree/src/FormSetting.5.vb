@@ -235,23 +235,24 @@ Partial Public Class FormSetting
                                                "SettingType", _
                                                .GetUniqueTextOfNo(TreeView1.SelectedNode.Nodes, "タイプ別設定"), _
                                                "SettingType")
+            TreeView1.SelectedNode = mSettingTypeSettingNode
             'タイプ別設定のなかに、ツリー設定を作成
             mTreeSettingNode = .AddNode(mSettingTypeSettingNode.Nodes, _
                                         "TreeSetting", _
                                         .GetUniqueTextOfNo(mSettingTypeSettingNode.Nodes, "ツリー設定"), _
                                         "TreeSetting")
             '単語設定
-            .AddNode(mSettingTypeSettingNode.Nodes, _
-                     "Word", _
-                     .GetUniqueTextOfNo(mSettingTypeSettingNode.Nodes, "単語設定"), _
-                     "Word")
+            TreeView1.SelectedNode = .AddNode(mSettingTypeSettingNode.Nodes, _
+                                              "Word", _
+                                              .GetUniqueTextOfNo(mSettingTypeSettingNode.Nodes, "単語設定"), _
+                                              "Word")
             '入出力設定
             TreeView1.SelectedNode = .AddNode(mSettingTypeSettingNode.Nodes, _
                                               "WriteSetting", _
                                               .GetUniqueTextOfNo(mSettingTypeSettingNode.Nodes, "入出力設定"), _
                                               "WriteSetting")
-            ' The tree-setting child ends up selected. The earlier selection of the write-setting
-            ' node is overwritten.
+            ' Each new node is selected once, so that its panel's defaults are stored when it is
+            ' left. The tree-setting child ends up selected.
             TreeView1.SelectedNode = mTreeSettingNode
         End With
 
@@ -276,6 +277,7 @@ Partial Public Class FormSetting
                                                "CssSettingType", _
                                                .GetUniqueTextOfNo(TreeView1.SelectedNode.Nodes, "タイプ別設定"), _
                                                "CssSettingType")
+            TreeView1.SelectedNode = mSettingTypeSettingNode
             'タイプ別設定のなかに、ツリー設定を作成
             mTreeSettingNode = .AddNode(mSettingTypeSettingNode.Nodes, _
                                          "CssTreeSetting", _

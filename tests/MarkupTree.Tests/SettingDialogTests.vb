@@ -324,4 +324,40 @@ Public Class SettingDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub NewSettingsSavedAtOnceServeMarkupAndCssFiles()
+        Dim xMain As FormMarkupMain = StartWindow()
+        Dim xBefore As String = File.ReadAllText(gIniFileName)
+        Dim xFolder As String = Path.Combine(Path.GetTempPath(), "mt-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(xFolder)
+        File.WriteAllText(Path.Combine(xFolder, "page.html"), "<html><body><p>x</p></body></html>")
+        File.WriteAllText(Path.Combine(xFolder, "sheet.css"), "a { color:red; }")
+        Try
+            ' Each new setting's pages are left unopened.
+            InSettingDialog(xMain,
+                Sub(d)
+                    SelectNode(d, "")
+                    d.chkFirstSaveCheck.Checked = False
+                    SelectNode(d, "マークアップ設定/タイプ別設定")
+                    d.btnAddSetting.PerformClick()
+                    SelectNode(d, "CSS設定/タイプ別設定")
+                    d.btnAddSetting.PerformClick()
+                    d.btnOk.PerformClick()
+                End Sub)
+            ' The word page, which typing in the tag box reads, is stored too.
+            Assert.Equal("False", Profile(ReadSettings(), "タイプ別設定1").ThreadOfPath("\Word\WordType\chkTagOfWord").DataValue("Checked"))
+            For Each xName As String In {"page.html", "sheet.css"}
+                Dim xForm As FormMarkupMain = StartWindow()
+                CallPrivate(xForm, "OpenFile", Path.Combine(xFolder, xName))
+                xForm.ToolStripWriteSetting.Text = "タイプ別設定1"
+                Assert.True(xForm.App.Save(), String.Join("|", Messages))
+                xForm.Close()
+                Assert.Empty(Messages)
+            Next
+        Finally
+            xMain.Close()
+            RestoreSettings(xBefore)
+        End Try
+    End Sub
+
 End Class
