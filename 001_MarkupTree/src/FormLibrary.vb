@@ -31,7 +31,8 @@ Public Class FormLibrary
     End Sub
 
     Private Sub FormLibrary_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
-        mIme.Dispose()
+        ' Mono's Application.Exit (全て終了) disposes the closed form a second time.
+        If mIme IsNot Nothing Then mIme.Dispose()
         mIme = Nothing
         mMsg = Nothing
         mCtrl = Nothing

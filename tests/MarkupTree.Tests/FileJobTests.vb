@@ -467,4 +467,39 @@ Public Class FileJobTests
         Assert.Equal("", xForm.StatusLabel1.Text)
     End Sub
 
+    <Fact>
+    Public Sub DroppedFilesOpenHtmlHereCssInNewWindowAndPassOverPng()
+        Dim xForm As FormMarkupMain = StartWindow()
+        Dim xFiles As String() = {MakeFile("drop.html", "<html><p>1</p></html>", SJIS, vbCrLf), MakeFile("drop.css", "a { color: red; }", SJIS, vbCrLf), MakeFile("drop.png", "x", SJIS, vbCrLf)}
+        Dim xArgs As New DragEventArgs(New DataObject(DataFormats.FileDrop, xFiles), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+        For Each xEvent As String In {"OnDragEnter", "OnDragDrop"}
+            GetType(Control).GetMethod(xEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm, {xArgs})
+        Next
+        Assert.Equal(DragDropEffects.Copy, xArgs.Effect)
+        Assert.Equal(xFiles(0), xForm.App.OpenFilePath)
+        Dim xOther As FormMarkupMain = gForms.Values.Cast(Of FormMarkupMain).Single(Function(f) f IsNot xForm)
+        Assert.Equal(xFiles(1), xOther.App.OpenFilePath)
+        Assert.Equal("CSS", xOther.ToolStripSourceType.Text)
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ExitAllClosesEveryWindowAskingForTheModifiedOne()
+        Dim xForm As FormMarkupMain = StartWindow()
+        xForm.mnuFileNew.PerformClick()
+        Dim xPath As String = MakeFile("page.html", "<html><body><p>x</p></body></html>", SJIS, vbCrLf)
+        OpenByMenu(xForm, xPath)
+        RenameTag(xForm, "p", "div")
+        xForm.mnuToolLibrary.PerformClick()
+        mAnswers.Enqueue(DialogResult.No)
+        xForm.mnuAllFileExit.PerformClick()
+        ' Mono's Application.Exit raises no FormClosed, so the windows' bookkeeping is left as
+        ' the ended program would leave it; it is dropped for the tests that follow.
+        gForms.Clear()
+        gFileList = Nothing
+        gFormLibrary = Nothing
+        Assert.Equal({"page.htmlは更新されています。保存しますか？"}, Messages)
+        Assert.Empty(Application.OpenForms)
+    End Sub
+
 End Class
