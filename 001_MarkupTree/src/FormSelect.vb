@@ -70,9 +70,6 @@ Public Class FormSelect
     ''' <summary>/// フォームロード処理</summary>
     Private Sub frmSelect_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            'フォームサイズ設定
-            Me.Size = New Size(640, 460)
-
             'フォント設定
             Dim ofontsetting As New AppFontSettingClass()
             ofontsetting.SetFont(Me)

@@ -291,4 +291,52 @@ Public Class ToolDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DeletedConditionIsDroppedFromTheCheck()
+        Dim xForm As FormMarkupMain = Start()
+        Try
+            Assert.True(xForm.LoadSource(WriteFile("d.html", "<html><body><ul><li>a</li></ul><ol><li>b</li></ol></body></html>")))
+            Dim xTabs As String() = Nothing
+            WhenShown(Of FormSelect)(
+                Sub(f)
+                    f.chkTag.Checked = True
+                    f.txtSearchString.Text = "li"
+                    f.btnAddCondition.PerformClick()
+                    f.chkTag.Checked = True
+                    f.txtSearchString.Text = "ul"
+                    Assert.True(f.Panel2.ClientRectangle.Contains(f.btnDeleteCondition.Bounds), "条件削除 is out of sight")
+                    f.btnDeleteCondition.PerformClick()
+                    xTabs = f.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).Concat({CStr(f.btnDeleteCondition.Enabled)}).ToArray()
+                    f.cboAction.SelectedValue = "AllOn"
+                    f.btnOk.PerformClick()
+                End Sub)
+            xForm.mnuCheckCondition.PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal({"条件1", "False"}, xTabs)
+            Assert.Equal({"li", "a", "li", "b"}, CheckedNodes(xForm.TreeView1.Nodes).ToArray())
+        Finally
+            xForm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WordPickedFromCompletionListGoesIntoTheBox()
+        Dim xForm As FormMarkupMain = Start()
+        Try
+            Assert.True(xForm.LoadSource(WriteFile("w.html", "<html><body></body></html>")))
+            Dim xSearch As FormIncrementalSearch = xForm.App.FormIncrementalSearch
+            xForm.TreeView1.SelectedNode = xForm.TreeView1.Nodes(0).Nodes(0)
+            xForm.txtTag.Text = "di"
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.txtTag, {New KeyEventArgs(Keys.I)})
+            Assert.True(xSearch.Visible)
+            xSearch.lstWords.SelectedItem = "div"
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xSearch.lstWords, {EventArgs.Empty})
+            Assert.Equal("div", xForm.txtTag.Text)
+            Assert.False(xSearch.Visible)
+            Assert.Empty(Messages)
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
 End Class
