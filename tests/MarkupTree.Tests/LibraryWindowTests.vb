@@ -271,4 +271,71 @@ Public Class LibraryWindowTests
         Return xList
     End Function
 
+    <Fact>
+    Public Sub ItemDraggedOntoTheTreeIsPastedThere()
+        Dim xMain As FormMarkupMain = Start()
+        Dim xLib As FormLibrary = OpenLibrary(xMain)
+        Try
+            Register(xLib, "i8drag", "html", "<p>lib</p>")
+            xLib.txtSearch.Text = "i8drag"
+            Dim xTop As TreeNode = xMain.TreeView1.Nodes("Top")
+            ' Posted once DoDragDrop's loop runs: the dragged data is dropped on the top node and the loop ends.
+            Threading.ThreadPool.QueueUserWorkItem(
+                Sub()
+                    Threading.Thread.Sleep(100)
+                    xMain.BeginInvoke(
+                        Sub()
+                            Dim xDnd As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Dnd", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                            Dim xAt As Point = xMain.TreeView1.PointToScreen(New Point(xTop.Bounds.X + 2, xTop.Bounds.Y + 2))
+                            Dim xData As IDataObject = CType(xDnd.GetType().GetField("data", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(xDnd), IDataObject)
+                            GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(xMain.TreeView1, {New DragEventArgs(xData, 0, xAt.X, xAt.Y, DragDropEffects.All, DragDropEffects.Copy)})
+                            xDnd.GetType().GetField("tracking", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(xDnd, False)
+                        End Sub)
+                End Sub)
+            GetType(ListView).GetMethod("OnItemDrag", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(xLib.livResult, {New ItemDragEventArgs(MouseButtons.Left, xLib.livResult.Items(0))})
+            Assert.Empty(Messages)
+            Assert.Equal({"p", "lib"}, {xTop.Nodes(0).Text.Trim(), xTop.Nodes(0).Nodes(0).Text.Trim()})
+        Finally
+            Discard(xMain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAllDataEmptiesTheLibrary()
+        Dim xMain As FormMarkupMain = Start()
+        Dim xLib As FormLibrary = OpenLibrary(xMain)
+        ' The bundled words are kept for the other tests: the delete runs in a transaction that is rolled back.
+        gSqlLib.BeginTransaction()
+        Try
+            Register(xLib, "i8all", "html", "x")
+            xLib.txtSearch.Text = ""
+            Assert.NotEmpty(Listed(xLib))
+            AnswerYes(Sub() xLib.mnuAllDataDelete.PerformClick())
+            Assert.Equal({"データの削除が完了しました。"}, Messages)
+            Assert.Empty(Listed(xLib))
+            Assert.Equal(0, gSqlLib.GetRecordCount("select count(*) from Library"))
+        Finally
+            gSqlLib.Rollback()
+            CloseAll(xMain, xLib)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionWithoutMarkupTreeHidesTheBundledWords()
+        Dim xMain As FormMarkupMain = Start()
+        Dim xLib As FormLibrary = OpenLibrary(xMain)
+        Try
+            Register(xLib, "i8mtdiv", "html", "x")
+            xLib.mnuFullTextSearch.Checked = False
+            xLib.mnuWithOutMarkupTree.Checked = False
+            xLib.txtSearch.Text = "di"
+            Assert.Contains("div|MarkupTree Tag", Listed(xLib))
+            xLib.mnuWithOutMarkupTree.PerformClick()
+            xLib.txtSearch.Text = "div"
+            Assert.Equal({"i8mtdiv|html"}, Listed(xLib))
+        Finally
+            CloseAll(xMain, xLib)
+        End Try
+    End Sub
+
 End Class
