@@ -382,8 +382,8 @@ Partial Public Class FormMarkupMain
 #Region "ファイル"
     Private Sub mnuFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpen.Click
         Try
-            ' The flag stays set while the dialog is open and is cleared before
-            ' CheckOtherProgramEdit runs.
+            ' The flag stays set only while the dialog is open, so a window that OpenFile
+            ' creates loads as usual.
             gDaialogFlag = True
             Dim OpenFileDialog1 As New OpenFileDialog
             OpenFileDialog1.FileName = ""
@@ -398,6 +398,7 @@ Partial Public Class FormMarkupMain
             OpenFileDialog1.CheckPathExists = True
             'ダイアログを表示する
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+                gDaialogFlag = False
                 OpenFile(OpenFileDialog1.FileName)
             End If
         Catch ex As Exception

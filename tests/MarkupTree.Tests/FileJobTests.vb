@@ -467,4 +467,17 @@ Public Class FileJobTests
         Assert.Equal("", xForm.StatusLabel1.Text)
     End Sub
 
+    <Fact>
+    Public Sub OpeningFromWindowWithFileOpensSecondWindow()
+        Dim xForm As FormMarkupMain = StartWindow()
+        Dim xFirst As String = MakeFile("first.html", "<html><p>1</p></html>", SJIS, vbCrLf)
+        Dim xSecond As String = MakeFile("second.html", "<html><p>2</p></html>", SJIS, vbCrLf)
+        OpenByMenu(xForm, xFirst)
+        OpenByMenu(xForm, xSecond)
+        Assert.Empty(Messages)
+        Dim xNew As FormMarkupMain = gForms.Values.Cast(Of FormMarkupMain).Single(Function(f) f IsNot xForm)
+        Assert.True(xNew.Visible)
+        Assert.Equal(xSecond, xNew.App.OpenFilePath)
+    End Sub
+
 End Class
