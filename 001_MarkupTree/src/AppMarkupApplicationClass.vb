@@ -1504,9 +1504,9 @@ Public Class AppMarkupApplicationClass
                 If .Exists("ScriptType") Then
                     With .Thread("ScriptType")
                         If vSaveString Then
-                            vSB.Append(.Thread("txtScript").DataValue("Text"))
+                            vSB.Append(RawText(.Thread("txtScript").DataValue("Text")))
                         Else
-                            mFs.WriteNow(.Thread("txtScript").DataValue("Text"))
+                            mFs.WriteNow(RawText(.Thread("txtScript").DataValue("Text")))
                         End If
                     End With
 
@@ -1518,9 +1518,9 @@ Public Class AppMarkupApplicationClass
                 If .Exists("StyleType") Then
                     With .Thread("StyleType")
                         If vSaveString Then
-                            vSB.Append(.Thread("txtStyle").DataValue("Text"))
+                            vSB.Append(RawText(.Thread("txtStyle").DataValue("Text")))
                         Else
-                            mFs.WriteNow(.Thread("txtStyle").DataValue("Text"))
+                            mFs.WriteNow(RawText(.Thread("txtStyle").DataValue("Text")))
                         End If
                     End With
 
@@ -1632,6 +1632,17 @@ Public Class AppMarkupApplicationClass
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Script or style text as written after its start tag. The text keeps the line break read
+    ''' after the start tag, and WriteData has already ended that line unless a no-break or no-edit
+    ''' region is open, so one leading CRLF is then dropped.
+    ''' </summary>
+    Private Function RawText(ByVal vText As String) As String
+        If mNotBreakStack.Count = 0 And mNoEditTagFlag.Count = 0 And Left(vText, 2) = vbCrLf Then
+            Return Mid(vText, 3)
+        End If
+        Return vText
+    End Function
     ''' <summary>
     ''' Returns True when the tag should open a no-break region. Regex entries are matched
     ''' case-insensitively against the full start tag. Plain entries are compared with the tag

@@ -480,4 +480,20 @@ Public Class FileJobTests
         Assert.Equal(xSecond, xNew.App.OpenFilePath)
     End Sub
 
+    <Fact>
+    Public Sub SavingTwiceKeepsScriptAndStyleText()
+        Dim xForm As FormMarkupMain = StartWindow()
+        Dim xPath As String = MakeFile("page.html", "<html>" & vbLf & "<style>" & vbLf & "p { color: red; }" & vbLf & "</style>" & vbLf & "<script>" & vbLf & "x = 1;" & vbLf & "</script>" & vbLf & "</html>" & vbLf, SJIS, vbCrLf)
+        OpenByMenu(xForm, xPath)
+        mAnswers.Enqueue(DialogResult.Yes)
+        xForm.mnuFileSave.PerformClick()
+        Dim xSaved As String = File.ReadAllText(xPath, SJIS)
+        Assert.Contains("<style>" & vbCrLf & "p { color: red; }" & vbCrLf & "</style>", xSaved)
+        Assert.Contains("<script>" & vbCrLf & "x = 1;" & vbCrLf & "</script>", xSaved)
+        mAnswers.Enqueue(DialogResult.Yes)
+        xForm.mnuReload.PerformClick()
+        xForm.mnuFileSave.PerformClick()
+        Assert.Equal(xSaved, File.ReadAllText(xPath, SJIS))
+    End Sub
+
 End Class
