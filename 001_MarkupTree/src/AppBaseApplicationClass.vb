@@ -923,6 +923,8 @@ Public MustInherit Class AppBaseApplicationClass
                 mUndo = Nothing
                 mTree = Nothing
                 mForm = Nothing
+                ' The menu is cleared, or its shortcuts would still fire on the form.
+                CType(mContextMenu, BaseContextMenuClass).AllClear()
                 mContextMenu = Nothing
                 mFs = Nothing
                 mPropertyClass = Nothing

@@ -496,4 +496,18 @@ Public Class FileJobTests
         Assert.Equal(xSaved, File.ReadAllText(xPath, SJIS))
     End Sub
 
+    <Fact>
+    Public Sub CssShortcutsWorkAfterSwitchingFromMarkup()
+        Dim xForm As FormMarkupMain = StartWindow()
+        xForm.ToolStripSourceType.Text = "CSS"
+        Dim xTop As TreeNode = xForm.TreeView1.Nodes(0)
+        xForm.TreeView1.SelectedNode = xTop
+        xForm.SaveAndShowNodeAndPanel(xTop)
+        ' Ctrl+A in the selector box, as the key reaches the window's shortcuts.
+        Dim xKey As Message = Message.Create(xForm.txtSelector.Handle, &H100, New IntPtr(Keys.A), IntPtr.Zero)
+        GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.txtSelector, {xKey, Keys.Control Or Keys.A})
+        Assert.Empty(Messages)
+        Assert.True(xTop.Checked)
+    End Sub
+
 End Class
