@@ -330,11 +330,7 @@ Public Class FormVTagBatchReplace
     ''' <remarks></remarks>
     Private Sub btnTargetClear_Click(sender As Object, e As EventArgs) Handles btnTargetClear.Click
         Try
-            With livTarget
-                For Each lItem As ListViewItem In .Items
-                    .Items.Remove(lItem)
-                Next
-            End With
+            livTarget.Items.Clear()
         Catch ex As Exception
 
         End Try

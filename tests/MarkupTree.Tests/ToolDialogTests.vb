@@ -291,4 +291,29 @@ Public Class ToolDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub VirtualTagReplaceClearEmptiesTheTargetList()
+        Dim xForm As FormMarkupMain = StartAlone()
+        Try
+            Assert.True(xForm.LoadSource(WriteFile("s.html", "<!--#tag vcommon name=""m"" --><b>x</b><!--#tag /vcommon -->")))
+            Dim xTargets As String() = {WriteFile("t1.html", "<p>1</p>"), WriteFile("t2.html", "<p>2</p>"), WriteFile("t3.html", "<p>3</p>")}
+            Dim xCounts As New List(Of Integer)
+            WhenShown(Of FormVTagBatchReplace)(
+                Sub(f)
+                    Dim xDrop As New DragEventArgs(New DataObject(DataFormats.FileDrop, xTargets), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+                    f.GetType().GetMethod("livTarget_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.livTarget, xDrop})
+                    xCounts.Add(f.livTarget.Items.Count)
+                    f.btnTargetClear.PerformClick()
+                    xCounts.Add(f.livTarget.Items.Count)
+                    f.btnCancel.PerformClick()
+                End Sub)
+            xForm.mnuVTagBatchReplace.PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal({3, 0}, xCounts.ToArray())
+        Finally
+            gFormVTagBatchReplace = Nothing
+            xForm.Close()
+        End Try
+    End Sub
+
 End Class
