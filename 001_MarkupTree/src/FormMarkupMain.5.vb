@@ -331,6 +331,10 @@ Partial Public Class FormMarkupMain
             Else
                 mApp = New AppCssApplicationClass(Me, txtSelector)
             End If
+            ' The top node is selected and shown, as Windows' TreeView selects it when it gets the
+            ' focus, so the keyboard commands have a node at once.
+            TreeView1.SelectedNode = TreeView1.Nodes(0)
+            SaveAndShowNodeAndPanel(TreeView1.SelectedNode)
             If ToolStripSourceType.Text = "Markup" AndAlso Me.mApp Is Nothing = False Then
                 mApp.DispTree.SetDispAttributeList()
             End If

@@ -255,4 +255,21 @@ Public Class MarkupCommandTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub NewWindowTakesKeyboardCommandsAtOnce()
+        Messages.Clear()
+        Dim xForm As FormMarkupMain = StartMainWindow()
+        Try
+            Dim xTop As TreeNode = xForm.TreeView1.Nodes(0)
+            Assert.Same(xTop, xForm.TreeView1.SelectedNode)
+            ' Shift+Ctrl+I inserts a tag inside the selected node.
+            Dim xKey As Message = Message.Create(xForm.TreeView1.Handle, &H100, New IntPtr(Keys.I), IntPtr.Zero)
+            GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.TreeView1, {xKey, Keys.Shift Or Keys.Control Or Keys.I})
+            Assert.Empty(Messages)
+            Assert.Equal("NewTag", xTop.Nodes(0).Text.Trim())
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
 End Class
