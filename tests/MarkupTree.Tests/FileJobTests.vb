@@ -502,4 +502,47 @@ Public Class FileJobTests
         Assert.Empty(Application.OpenForms)
     End Sub
 
+    <Fact>
+    Public Sub OpeningFromWindowWithFileOpensSecondWindow()
+        Dim xForm As FormMarkupMain = StartWindow()
+        Dim xFirst As String = MakeFile("first.html", "<html><p>1</p></html>", SJIS, vbCrLf)
+        Dim xSecond As String = MakeFile("second.html", "<html><p>2</p></html>", SJIS, vbCrLf)
+        OpenByMenu(xForm, xFirst)
+        OpenByMenu(xForm, xSecond)
+        Assert.Empty(Messages)
+        Dim xNew As FormMarkupMain = gForms.Values.Cast(Of FormMarkupMain).Single(Function(f) f IsNot xForm)
+        Assert.True(xNew.Visible)
+        Assert.Equal(xSecond, xNew.App.OpenFilePath)
+    End Sub
+
+    <Fact>
+    Public Sub SavingTwiceKeepsScriptAndStyleText()
+        Dim xForm As FormMarkupMain = StartWindow()
+        Dim xPath As String = MakeFile("page.html", "<html>" & vbLf & "<style>" & vbLf & "p { color: red; }" & vbLf & "</style>" & vbLf & "<script>" & vbLf & "x = 1;" & vbLf & "</script>" & vbLf & "</html>" & vbLf, SJIS, vbCrLf)
+        OpenByMenu(xForm, xPath)
+        mAnswers.Enqueue(DialogResult.Yes)
+        xForm.mnuFileSave.PerformClick()
+        Dim xSaved As String = File.ReadAllText(xPath, SJIS)
+        Assert.Contains("<style>" & vbCrLf & "p { color: red; }" & vbCrLf & "</style>", xSaved)
+        Assert.Contains("<script>" & vbCrLf & "x = 1;" & vbCrLf & "</script>", xSaved)
+        mAnswers.Enqueue(DialogResult.Yes)
+        xForm.mnuReload.PerformClick()
+        xForm.mnuFileSave.PerformClick()
+        Assert.Equal(xSaved, File.ReadAllText(xPath, SJIS))
+    End Sub
+
+    <Fact>
+    Public Sub CssShortcutsWorkAfterSwitchingFromMarkup()
+        Dim xForm As FormMarkupMain = StartWindow()
+        xForm.ToolStripSourceType.Text = "CSS"
+        Dim xTop As TreeNode = xForm.TreeView1.Nodes(0)
+        xForm.TreeView1.SelectedNode = xTop
+        xForm.SaveAndShowNodeAndPanel(xTop)
+        ' Ctrl+A in the selector box, as the key reaches the window's shortcuts.
+        Dim xKey As Message = Message.Create(xForm.txtSelector.Handle, &H100, New IntPtr(Keys.A), IntPtr.Zero)
+        GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.txtSelector, {xKey, Keys.Control Or Keys.A})
+        Assert.Empty(Messages)
+        Assert.True(xTop.Checked)
+    End Sub
+
 End Class
