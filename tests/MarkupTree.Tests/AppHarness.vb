@@ -3,12 +3,13 @@ Imports System.IO
 ''' <summary>
 ''' Starts main windows the way the program does, in a settings folder of their own, and answers
 ''' the product-ID dialog with Cancel as a trial user does. Message boxes are closed and their
-''' texts kept in Messages.
+''' texts kept in Messages; message boxes and file dialogs take the answers queued in Answers.
 ''' </summary>
 Public Module AppHarness
 
     Private mTimer As Timer
     Public Messages As New List(Of String)
+    Public Answers As New Queue(Of Object)
 
     Public Function StartMainWindow() As FormMarkupMain
         If mTimer Is Nothing Then
@@ -48,11 +49,32 @@ Public Module AppHarness
             ElseIf xForm.GetType().Name.Contains("MessageBox") Then
                 Dim xText = xForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Messages.Add(If(xText Is Nothing, xForm.Text, CStr(xText.GetValue(xForm))))
-                xForm.Close()
+                If Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is DialogResult Then
+                    xForm.DialogResult = CType(Answers.Dequeue(), DialogResult)
+                Else
+                    xForm.Close()
+                End If
                 Exit For
+            ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
+                Dim xCombo = FindControls(xForm).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                Dim xButton = FindControls(xForm).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Open")
+                If xCombo IsNot Nothing AndAlso xButton IsNot Nothing Then
+                    xCombo.Text = CStr(Answers.Dequeue())
+                    xButton.PerformClick()
+                    Exit For
+                End If
             End If
         Next
     End Sub
+
+    Private Iterator Function FindControls(vParent As Control) As IEnumerable(Of Control)
+        For Each xControl As Control In vParent.Controls
+            Yield xControl
+            For Each xChild In FindControls(xControl)
+                Yield xChild
+            Next
+        Next
+    End Function
 
     ''' <summary> Closes a window without the save question. </summary>
     Public Sub Discard(vForm As FormMarkupMain)

@@ -72,21 +72,10 @@ Public Class CssCommandTests
     Private Sub ClickMenu(vNode As TreeNode, vTag As String)
         Choose(vNode)
         mForm.App.CreateContextMenu(vNode)
-        Dim xItem As ToolStripMenuItem = FindItem(mForm.App.ContextMenu.ContextMenuStrip.Items, vTag)
+        Dim xItem As ToolStripMenuItem = Item(mForm.App.ContextMenu.ContextMenuStrip.Items, vTag)
         Assert.NotNull(xItem)
         xItem.PerformClick()
     End Sub
-
-    Private Shared Function FindItem(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
-        For Each xItem As ToolStripItem In vItems
-            If TypeOf xItem Is ToolStripMenuItem Then
-                If CStr(xItem.Tag) = vTag AndAlso CType(xItem, ToolStripMenuItem).DropDownItems.Count = 0 Then Return xItem
-                Dim xFound As ToolStripMenuItem = FindItem(CType(xItem, ToolStripMenuItem).DropDownItems, vTag)
-                If xFound IsNot Nothing Then Return xFound
-            End If
-        Next
-        Return Nothing
-    End Function
 
     Private Function Grid() As DataGridView
         Return mForm.grdCssProperty
@@ -103,7 +92,7 @@ Public Class CssCommandTests
             Grid().CurrentCell = Grid()(vCell, vRow)
             mForm.App.PropertyClass.CreateCellMenu(Nothing, vCell, vRow)
         End If
-        Dim xItem As ToolStripMenuItem = FindItem(Grid().ContextMenuStrip.Items, vTag)
+        Dim xItem As ToolStripMenuItem = Item(Grid().ContextMenuStrip.Items, vTag)
         Assert.NotNull(xItem)
         xItem.PerformClick()
     End Sub

@@ -28,16 +28,6 @@ Public Class CssDocumentTests
         Return xForm
     End Function
 
-    ''' <summary>
-    ''' Closing the last window ends the program and its database connections; the next test
-    ''' starts the program again.
-    ''' </summary>
-    Private Shared Sub CloseWindow(vForm As FormMarkupMain)
-        vForm.Close()
-        gSqlLib = Nothing
-        gSqlWork = Nothing
-    End Sub
-
     Private Shared Function Top(vForm As FormMarkupMain) As TreeNode
         Return vForm.TreeView1.Nodes(0)
     End Function
@@ -57,21 +47,10 @@ Public Class CssDocumentTests
     Private Shared Sub ClickMenu(vForm As FormMarkupMain, vNode As TreeNode, vTag As String)
         Choose(vForm, vNode)
         vForm.App.CreateContextMenu(vNode)
-        Dim xItem As ToolStripMenuItem = FindItem(vForm.App.ContextMenu.ContextMenuStrip.Items, vTag)
+        Dim xItem As ToolStripMenuItem = Item(vForm.App.ContextMenu.ContextMenuStrip.Items, vTag)
         Assert.NotNull(xItem)
         xItem.PerformClick()
     End Sub
-
-    Private Shared Function FindItem(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
-        For Each xItem As ToolStripItem In vItems
-            If TypeOf xItem Is ToolStripMenuItem Then
-                If CStr(xItem.Tag) = vTag Then Return xItem
-                Dim xFound As ToolStripMenuItem = FindItem(CType(xItem, ToolStripMenuItem).DropDownItems, vTag)
-                If xFound IsNot Nothing Then Return xFound
-            End If
-        Next
-        Return Nothing
-    End Function
 
     ''' <summary>
     ''' Saves with the first-overwrite question off, as a user who turned it off.
@@ -116,7 +95,7 @@ Public Class CssDocumentTests
             Assert.Equal(3, xForm.grdCssProperty.Rows.Count)
             Assert.Equal("margin", xForm.grdCssProperty.Rows(1).Cells(0).Value)
         Finally
-            CloseWindow(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -127,7 +106,7 @@ Public Class CssDocumentTests
             Assert.Contains(Messages, Function(m) m.Contains("プロパティの名前の後ろのコロンがありません。"))
             Assert.True(xForm.ToolStripSourceType.Enabled)
         Finally
-            CloseWindow(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -151,7 +130,7 @@ Public Class CssDocumentTests
             xForm.txtSelector.Text = "b"
             Assert.True(xForm.SelectorValidating())
         Finally
-            CloseWindow(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -181,7 +160,7 @@ Public Class CssDocumentTests
             Assert.Equal("NewSelector01|a|NewSelector|b", Captions(Top(xForm).Nodes))
             Assert.Empty(Messages)
         Finally
-            CloseWindow(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -205,7 +184,7 @@ Public Class CssDocumentTests
             Assert.DoesNotContain("a{", xText)
             Assert.Contains("a b,a c{", xText)
         Finally
-            CloseWindow(xForm)
+            xForm.Close()
         End Try
     End Sub
 

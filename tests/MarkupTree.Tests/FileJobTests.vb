@@ -56,8 +56,7 @@ Public Class FileJobTests
         "</html>" & vbLf
 
     Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "mt-files-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mAnswers As New Queue(Of Object)
-    Private mTimer As Timer
+    Private ReadOnly mAnswers As Queue(Of Object) = Answers
     Private mConfigBytes As Byte()
 
     Public Sub New()
@@ -67,15 +66,11 @@ Public Class FileJobTests
     ''' <summary>
     ''' Starts a main window with a profile that tells every node kind apart and knows META and BR
     ''' as empty elements (as a user sets it in the settings dialog); the settings file is put back
-    ''' in Dispose. Dialogs are answered from mAnswers from then on.
+    ''' in Dispose.
     ''' </summary>
     Private Function StartWindow() As FormMarkupMain
         Dim xForm As FormMarkupMain = StartMainWindow()
-        If mTimer IsNot Nothing Then Return xForm
-        HarnessTimer.Stop()
-        mTimer = New Timer With {.Interval = 20}
-        AddHandler mTimer.Tick, AddressOf AnswerDialogs
-        mTimer.Start()
+        If mConfigBytes IsNot Nothing Then Return xForm
         mConfigBytes = File.ReadAllBytes(gIniFileName)
         With gConfig.ThreadOfPath("\Home\Markup\SettingTypeList\SettingType")
             With .Thread("SettingTypeType")
@@ -97,12 +92,6 @@ Public Class FileJobTests
         Return xForm
     End Function
 
-    Private Shared ReadOnly Property HarnessTimer As Timer
-        Get
-            Return CType(GetType(AppHarness).GetField("mTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Timer)
-        End Get
-    End Property
-
     Public Sub Dispose() Implements IDisposable.Dispose
         mAnswers.Clear()
         For Each xForm As FormMarkupMain In gForms.Values.Cast(Of FormMarkupMain).ToList()
@@ -113,50 +102,9 @@ Public Class FileJobTests
         gSqlLib = Nothing
         gSqlWork = Nothing
         gCommand = Nothing
-        If mTimer IsNot Nothing Then
-            mTimer.Dispose()
-            HarnessTimer.Start()
-            File.WriteAllBytes(gIniFileName, mConfigBytes)
-        End If
+        If mConfigBytes IsNot Nothing Then File.WriteAllBytes(gIniFileName, mConfigBytes)
         Messages.Clear()
     End Sub
-
-    ' Answers the product-ID dialog with Cancel, a message box with the next DialogResult in
-    ' mAnswers (or closes it), and a file dialog with the next path in mAnswers.
-    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
-        For Each xForm As Form In Application.OpenForms
-            If TypeOf xForm Is FormProductID Then
-                CType(xForm, FormProductID).btnCancel.PerformClick()
-                Exit For
-            ElseIf xForm.GetType().Name.Contains("MessageBox") Then
-                Dim xText = xForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Messages.Add(If(xText Is Nothing, xForm.Text, CStr(xText.GetValue(xForm))))
-                If mAnswers.Count > 0 AndAlso TypeOf mAnswers.Peek() Is DialogResult Then
-                    xForm.DialogResult = CType(mAnswers.Dequeue(), DialogResult)
-                Else
-                    xForm.Close()
-                End If
-                Exit For
-            ElseIf mAnswers.Count > 0 AndAlso TypeOf mAnswers.Peek() Is String Then
-                Dim xCombo = FindControls(xForm).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                Dim xButton = FindControls(xForm).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Open")
-                If xCombo IsNot Nothing AndAlso xButton IsNot Nothing Then
-                    xCombo.Text = CStr(mAnswers.Dequeue())
-                    xButton.PerformClick()
-                    Exit For
-                End If
-            End If
-        Next
-    End Sub
-
-    Private Shared Iterator Function FindControls(vParent As Control) As IEnumerable(Of Control)
-        For Each xControl As Control In vParent.Controls
-            Yield xControl
-            For Each xChild In FindControls(xControl)
-                Yield xChild
-            Next
-        Next
-    End Function
 
     Private Function MakeFile(vName As String, vText As String, vEncoding As Encoding, vNewLine As String, Optional vBom As Boolean = False) As String
         Dim xPath As String = Path.Combine(mFolder, vName)

@@ -31,32 +31,13 @@ Public Class HelpStatusTests
         mMaxSeen = Math.Max(mMaxSeen, mProgressBar.Value)
     End Sub
 
-    ' The program closes its databases with its last window (it then ends); so that a later
-    ' window in this test run opens them again, they are dropped once no window is left.
-    Private Shared Function Start() As FormMarkupMain
-        ForgetClosedDatabases()
-        Return StartMainWindow()
-    End Function
-
-    Private Shared Sub Close(vForm As FormMarkupMain)
-        vForm.Close()
-        ForgetClosedDatabases()
-    End Sub
-
-    Private Shared Sub ForgetClosedDatabases()
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
-    End Sub
-
     Private Shared Function Lines(vCount As Integer) As String
         Return String.Join(vbCrLf, Enumerable.Range(1, vCount).Select(Function(i) "<p>" & i & "</p>"))
     End Function
 
     <Fact>
     Public Sub AboutShowsLogoThenNameAndVersion()
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartMainWindow()
         Try
             mAboutTimer.Start()
             xForm.mnuAbout.PerformClick()
@@ -66,7 +47,7 @@ Public Class HelpStatusTests
             Assert.True(mInfo.Top >= mLogo.Bottom)
             Assert.True(mInfo.Bottom <= mInfo.Parent.ClientSize.Height)
         Finally
-            Close(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -79,7 +60,7 @@ Public Class HelpStatusTests
         Dim xPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("XDG_OPEN_LOG", xLog)
         Environment.SetEnvironmentVariable("PATH", xStubs & ":" & xPath)
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartMainWindow()
         Try
             Messages.Clear()
             xForm.mnuHelpIndex.PerformClick()
@@ -96,7 +77,7 @@ Public Class HelpStatusTests
                 Assert.Equal({xChm & "が見つかりません。"}, Messages.ToArray())
             End If
         Finally
-            Close(xForm)
+            xForm.Close()
             Messages.Clear()
             Environment.SetEnvironmentVariable("PATH", xPath)
         End Try
@@ -104,7 +85,7 @@ Public Class HelpStatusTests
 
     <Fact>
     Public Sub StatusMessageIsClearedByDoubleClick()
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartMainWindow()
         Try
             xForm.App.Msg.MessageOut("メッセージ", "SBar")
             Assert.Equal("メッセージ", xForm.StatusLabel1.Text)
@@ -113,7 +94,7 @@ Public Class HelpStatusTests
                 Invoke(xForm.StatusLabel1, New Object() {2, EventArgs.Empty})
             Assert.Equal("", xForm.StatusLabel1.Text)
         Finally
-            Close(xForm)
+            xForm.Close()
         End Try
     End Sub
 
@@ -121,7 +102,7 @@ Public Class HelpStatusTests
     Public Sub ProgressBarRunsDuringLoad()
         Dim xFile As String = Path.GetTempFileName() & ".html"
         File.WriteAllText(xFile, "<html><body>" & vbCrLf & Lines(3000) & vbCrLf & "</body></html>")
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartMainWindow()
         mProgressBar = xForm.ToolStripProgressBar1
         Try
             mProgressTimer.Start()
@@ -132,14 +113,14 @@ Public Class HelpStatusTests
             Assert.Equal("", xForm.StatusLabel1.Text)
         Finally
             mProgressTimer.Stop()
-            Close(xForm)
+            xForm.Close()
             File.Delete(xFile)
         End Try
     End Sub
 
     <Fact>
     Public Sub F1MovesFocusToTree()
-        Dim xForm As FormMarkupMain = Start()
+        Dim xForm As FormMarkupMain = StartMainWindow()
         Try
             xForm.Activate()
             xForm.ToolStripWriteSetting.Focus()
@@ -148,7 +129,7 @@ Public Class HelpStatusTests
             Application.DoEvents()
             Assert.True(xForm.TreeView1.Focused)
         Finally
-            Close(xForm)
+            xForm.Close()
         End Try
     End Sub
 

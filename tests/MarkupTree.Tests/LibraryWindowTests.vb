@@ -9,7 +9,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub RegisterFindsByWordAndByTag()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8fbox", "html div", "<div class=""box""></div>")
@@ -42,7 +42,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub RegisterRefusesDuplicateAndMoreThanFiveTags()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8dup", "b a", "1")
@@ -58,7 +58,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub SelectAndUpdateReplacesTheRow()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8upd", "p html", "<p>old</p>")
@@ -79,7 +79,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub DeleteThenRemoveUnusedTags()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8del", "i8tagonly html", "x")
@@ -104,7 +104,7 @@ Public Class LibraryWindowTests
         Dim xCsv As String = Path.Combine(xFolder, "lib.csv")
         File.WriteAllText(xCsv, """i8imp"",""html"",""table"","""","""","""",""<table>" & vbLf & "</table>""" & vbLf _
                           & """i8bad"",""html"",""<b>x</b>""" & vbLf, Text.Encoding.GetEncoding(932))
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             AnswerFileDialog(xCsv, Sub() xLib.mnuImport.PerformClick())
@@ -126,7 +126,7 @@ Public Class LibraryWindowTests
     <Fact>
     Public Sub ExportWritesEveryRowQuoted()
         Dim xOut As String = Path.Combine(NewFolder(), "out.csv")
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8exp", "html", "say ""hi""")
@@ -141,7 +141,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub OptionsAreKeptWhenTheWindowIsReopened()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Dim xFullText As Boolean = xLib.mnuFullTextSearch.Checked
@@ -168,25 +168,10 @@ Public Class LibraryWindowTests
         Return gFormLibrary
     End Function
 
-    ' The program closes its databases with its last window (it then ends); so that a later
-    ' window in this test run opens them again, they are dropped once no window is left.
-    Private Function Start() As FormMarkupMain
-        ForgetClosedDatabases()
-        Return StartMainWindow()
-    End Function
-
     Private Sub CloseAll(xMain As FormMarkupMain, xLib As FormLibrary)
         If Not xLib.IsDisposed Then xLib.Close()
         xMain.Close()
         Application.DoEvents()
-        ForgetClosedDatabases()
-    End Sub
-
-    Private Sub ForgetClosedDatabases()
-        If gForms.Count = 0 Then
-            gSqlLib = Nothing
-            gSqlWork = Nothing
-        End If
     End Sub
 
     Private Sub Register(xLib As FormLibrary, xName As String, xTag As String, xData As String)

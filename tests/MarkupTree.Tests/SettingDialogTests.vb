@@ -86,20 +86,11 @@ Public Class SettingDialogTests
             Case Else : CallPrivate(vDialog, "CreateContextMenuSetting", vNode)
         End Select
         Dim xMenu As BaseContextMenuClass = GetPrivate(vDialog, "mContextMenu")
-        Dim xItem As ToolStripMenuItem = FindItem(xMenu.ContextMenuStrip.Items, vTag)
+        Dim xItem As ToolStripMenuItem = Item(xMenu.ContextMenuStrip.Items, vTag)
         If xItem Is Nothing Then Return False
         xItem.PerformClick()
         Application.DoEvents()
         Return True
-    End Function
-
-    Private Shared Function FindItem(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
-        For Each xItem As ToolStripMenuItem In vItems.OfType(Of ToolStripMenuItem)()
-            If CStr(xItem.Tag) = vTag Then Return xItem
-            Dim xSub As ToolStripMenuItem = FindItem(xItem.DropDownItems, vTag)
-            If xSub IsNot Nothing Then Return xSub
-        Next
-        Return Nothing
     End Function
 
     Private Shared Function Texts(vNodes As TreeNodeCollection) As String
