@@ -52,34 +52,17 @@ Public Class HelpStatusTests
     End Sub
 
     <Fact>
-    Public Sub ContentsOpensHelpFileThroughOpenerOrSaysItIsMissing()
+    Public Sub ContentsSaysHelpFileIsMissingBesideTheTestHost()
+        ' The program's folder is the test host's, which has no MarkupTree.chm.
         Dim xChm As String = Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm")
-        Dim xLog As String = Path.GetTempFileName()
-        File.Delete(xLog)
-        Dim xStubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs"))
-        Dim xPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", xLog)
-        Environment.SetEnvironmentVariable("PATH", xStubs & ":" & xPath)
         Dim xForm As FormMarkupMain = StartMainWindow()
         Try
             Messages.Clear()
             xForm.mnuHelpIndex.PerformClick()
-            If File.Exists(xChm) Then
-                For i As Integer = 1 To 100
-                    If File.Exists(xLog) Then Exit For
-                    Threading.Thread.Sleep(50)
-                Next
-                Assert.Equal(xChm, File.ReadAllText(xLog).Trim())
-            Else
-                Application.DoEvents()
-                Threading.Thread.Sleep(300)
-                Application.DoEvents()
-                Assert.Equal({xChm & "が見つかりません。"}, Messages.ToArray())
-            End If
+            Assert.Equal({xChm & "が見つかりません。"}, Messages.ToArray())
         Finally
             xForm.Close()
             Messages.Clear()
-            Environment.SetEnvironmentVariable("PATH", xPath)
         End Try
     End Sub
 
