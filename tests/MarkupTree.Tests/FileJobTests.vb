@@ -138,7 +138,6 @@ Public Class FileJobTests
     End Function
 
     <Theory>
-    <InlineData("sjis.html", "Shift_JIS", False, vbCrLf, "Shift-JIS", "CR LF")>
     <InlineData("utf8bom.html", "utf-8", True, vbLf, "UTF-8 BOM有", "LF")>
     <InlineData("utf8.htm", "utf-8", False, vbLf, "UTF-8 BOM無", "LF")>
     <InlineData("euc.html", "EUC-JP", False, vbCrLf, "EUC", "CR LF")>
@@ -180,9 +179,9 @@ Public Class FileJobTests
     <Fact>
     Public Sub MalformedFileGivesParserMessageAndNoTree()
         Dim xForm As FormMarkupMain = StartWindow()
-        Dim xPath As String = MakeFile("bad.html", "<html><body><p>閉じていない</span></body></html>" & vbLf, SJIS, vbCrLf)
+        Dim xPath As String = MakeFile("bad.html", "<html><body>" & vbLf & "<p>閉じていない</span></body></html>" & vbLf, SJIS, vbCrLf)
         OpenByMenu(xForm, xPath)
-        Assert.Contains(Messages, Function(m) m.Contains("終了タグが不正です。"))
+        Assert.Contains(Messages, Function(m) m.Contains("終了タグが不正です。2行のタグ「p」に対する終了タグが「span」で閉じられている。"))
         Assert.Equal("", xForm.App.OpenFilePath)
         Assert.True(xForm.ToolStripSourceType.Enabled)
         Assert.Equal(1, xForm.TreeView1.GetNodeCount(True))

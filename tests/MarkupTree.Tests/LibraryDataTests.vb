@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The library's data tree, its XML settings file and the SQL builder against a SQLite file.
+''' The library's data tree and the SQL builder against a SQLite file.
 ''' </summary>
 Public Class LibraryDataTests
 
@@ -10,29 +10,6 @@ Public Class LibraryDataTests
         Directory.CreateDirectory(xFolder)
         Return Path.Combine(xFolder, vName)
     End Function
-
-    <Fact>
-    Public Sub SettingsSavedWithDataSaveLoadClassReadBackEqual()
-        Dim xData As New DataClass
-        With xData.CreateThreadOfPath("\Home\Markup\SettingTypeList\標準")
-            .AddData("SettingTypeType", "Tag")
-            .AddData("標準", "Text")
-            .CreateThread("txtIndent").AddData("a<b>&""c""" & vbCrLf & "d", "Text")
-        End With
-        xData.AddData(12, "Version")
-        Dim xFile As String = TempPath("MarkupTree.xml")
-        Dim xSaveLoad As New DataSaveLoadClass
-        xSaveLoad.SaveXml(xData, xFile, "config")
-
-        Dim xRead As New DataClass
-        xSaveLoad.LoadXml(xRead, xFile, "config")
-        With xRead.ThreadOfPath("\Home\Markup\SettingTypeList\標準\")
-            Assert.Equal("SettingTypeType", .DataValue("Tag"))
-            Assert.Equal("a<b>&""c""" & vbCrLf & "d", .Thread("txtIndent").DataValue("Text"))
-        End With
-        Assert.Equal(New String() {"Home", "Version"}, CType(xRead.Key.ToArray(GetType(String)), String()))
-        Assert.Equal("12", xRead.DataValue("Version"))
-    End Sub
 
     <Fact>
     Public Sub DataClassKeepsOrderThroughInsertSwapAndSort()

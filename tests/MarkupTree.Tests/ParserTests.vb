@@ -52,10 +52,7 @@ Public Class ParserTests
 
     <Fact>
     Public Sub MalformedHtmlGivesTheParsersMessage()
-        Dim xError As Exception = Assert.ThrowsAny(Of Exception)(
-            Function() ParseHtml("<html>" & vbCrLf & "<body>" & vbCrLf & "<div><p>text</div></body></html>"))
-        Assert.Contains("終了タグが不正です。3行のタグ「p」に対する終了タグが「div」で閉じられている。", xError.Message)
-        xError = Assert.ThrowsAny(Of Exception)(Function() ParseHtml("<p class=>"))
+        Dim xError As Exception = Assert.ThrowsAny(Of Exception)(Function() ParseHtml("<p class=>"))
         Assert.Contains("属性の値が不正です。", xError.Message)
     End Sub
 
