@@ -3,7 +3,8 @@ Imports System.IO
 ''' <summary>
 ''' Starts main windows the way the program does, in a settings folder of their own, and answers
 ''' the product-ID dialog with Cancel as a trial user does. Message boxes are closed and their
-''' texts kept in Messages; message boxes and file dialogs take the answers queued in Answers.
+''' texts kept in Messages. The topmost dialog is answered first; the product-ID dialog, message
+''' boxes and file dialogs take the answers queued in Answers.
 ''' </summary>
 Public Module AppHarness
 
@@ -30,8 +31,10 @@ Public Module AppHarness
             mTimer.Start()
         End If
         If gFileList Is Nothing Then gFileList = New AppFileListClass()
-        ' The last window closing ended the program and its databases; the next window is a new run.
+        ' The last window closing ended the program, its databases and its message loop (the quit
+        ' message is let through); the next window is a new run.
         If gForms.Count = 0 Then
+            Application.DoEvents()
             gSqlLib = Nothing
             gSqlWork = Nothing
         End If
@@ -42,9 +45,17 @@ Public Module AppHarness
     End Function
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
-        For Each xForm As Form In Application.OpenForms
+        For Each xForm As Form In Application.OpenForms.Cast(Of Form)().Reverse()
             If TypeOf xForm Is FormProductID Then
-                CType(xForm, FormProductID).btnCancel.PerformClick()
+                With CType(xForm, FormProductID)
+                    If Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
+                        .txtProductID.Text = CStr(Answers.Dequeue())
+                        ' Clicked after this tick, so that the timer answers the message box it shows.
+                        .BeginInvoke(New MethodInvoker(AddressOf .btnOK.PerformClick))
+                    Else
+                        .btnCancel.PerformClick()
+                    End If
+                End With
                 Exit For
             ElseIf xForm.GetType().Name.Contains("MessageBox") Then
                 Dim xText = xForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)

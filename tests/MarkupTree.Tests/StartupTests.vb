@@ -19,11 +19,22 @@ Public Class StartupTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TypedProductIdIsRefused()
-        Dim xID As String = AppProductIdClass.FormatProductID(" abcd-1234 efgh ")
-        Assert.Equal("ABCD1234EFGH", xID)
-        Assert.False(AppProductIdClass.ValidProductID(xID))
+    <Theory>
+    <InlineData("", "プロダクトIDを入力してください。")>
+    <InlineData(" abcd-1234 efgh ", "プロダクトIDが間違っています。")>
+    <InlineData(Nothing, Nothing)>
+    Public Sub ProductIdDialogRefusesEmptyAndTypedIdsAndCancelRunsAsTrial(vID As String, vMessage As String)
+        ' The dialog shows once a run; this start is a new run's.
+        GetType(AppProductIdClass).GetField("mAsked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
+        If vID IsNot Nothing Then Answers.Enqueue(vID)
+        Messages.Clear()
+        Dim xForm As FormMarkupMain = StartMainWindow()
+        Try
+            Assert.Equal(If(vMessage Is Nothing, New String() {}, {vMessage}), Messages.ToArray())
+            Assert.Equal("", gConfig.DataValue("ProductID"))
+        Finally
+            xForm.Close()
+        End Try
     End Sub
 
 End Class
