@@ -151,7 +151,7 @@ Public Class ToolDialogTests
             Dim xDiv As TreeNode = xForm.TreeView1.Nodes(0).Nodes(0)
             Assert.Equal("h2", xDiv.Nodes(0).Text.Trim())
         Finally
-            xForm.Close()
+            Discard(xForm)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Public Class ToolDialogTests
             Assert.StartsWith(".b", xList(1))
             Assert.Contains(Messages, Function(m) m.StartsWith("重複するセレクタがあったため"))
         Finally
-            xForm.Close()
+            Discard(xForm)
         End Try
     End Sub
 
@@ -205,7 +205,7 @@ Public Class ToolDialogTests
                 Assert.Empty(Messages)
                 Assert.Equal(xBefore, xSource())
             Finally
-                xForm.Close()
+                Discard(xForm)
             End Try
         Next
     End Sub
@@ -254,7 +254,7 @@ Public Class ToolDialogTests
             Assert.Contains(Messages, Function(m) m.StartsWith("仮想タグ「vcommon」が入れ子になっているか"))
             Assert.Null(gFormVTagBatchReplace)
         Finally
-            xForm.Close()
+            Discard(xForm)
         End Try
     End Sub
 
