@@ -258,7 +258,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub ItemDraggedOntoTheTreeIsPastedThere()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8drag", "html", "<p>lib</p>")
@@ -287,7 +287,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub DeleteAllDataEmptiesTheLibrary()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         ' The bundled words are kept for the other tests: the delete runs in a transaction that is rolled back.
         gSqlLib.BeginTransaction()
@@ -307,7 +307,7 @@ Public Class LibraryWindowTests
 
     <Fact>
     Public Sub OptionWithoutMarkupTreeHidesTheBundledWords()
-        Dim xMain As FormMarkupMain = Start()
+        Dim xMain As FormMarkupMain = StartMainWindow()
         Dim xLib As FormLibrary = OpenLibrary(xMain)
         Try
             Register(xLib, "i8mtdiv", "html", "x")
