@@ -358,10 +358,13 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub OpenInBrowserAndSettingsFolderGoToDesktopOpener()
+    Public Sub OpenInBrowserSettingsFolderAndHelpGoToDesktopOpener()
         Dim xLog As String = Path.Combine(mFolder, "xdg-open.log")
         Dim xStubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs"))
         Dim xOldPath As String = Environment.GetEnvironmentVariable("PATH")
+        ' The program looks for its help file beside the running exe, here the test host.
+        Dim xChm As String = Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MarkupTree.chm"), xChm, True)
         Environment.SetEnvironmentVariable("XDG_OPEN_LOG", xLog)
         Environment.SetEnvironmentVariable("PATH", xStubs & ":" & xOldPath)
         Try
@@ -370,14 +373,16 @@ Public Class FileJobTests
             OpenByMenu(xForm, xPath)
             xForm.mnuOpenBrowser.PerformClick()
             xForm.mnuOpenConfigFolder.PerformClick()
+            xForm.mnuHelpIndex.PerformClick()
             For i As Integer = 1 To 100
-                If File.Exists(xLog) AndAlso File.ReadAllLines(xLog).Length = 2 Then Exit For
+                If File.Exists(xLog) AndAlso File.ReadAllLines(xLog).Length = 3 Then Exit For
                 Threading.Thread.Sleep(50)
             Next
-            Assert.Equal({"file://" & xPath, Path.GetDirectoryName(gIniFileName)}, File.ReadAllLines(xLog).OrderBy(Function(l) If(l.StartsWith("file:"), 0, 1)).ToArray())
+            Assert.Equal({"file://" & xPath, Path.GetDirectoryName(gIniFileName), xChm}.OrderBy(Function(l) l), File.ReadAllLines(xLog).OrderBy(Function(l) l))
             Assert.Empty(Messages)
         Finally
             Environment.SetEnvironmentVariable("PATH", xOldPath)
+            File.Delete(xChm)
         End Try
     End Sub
 

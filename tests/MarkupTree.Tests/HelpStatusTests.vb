@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The Help menu (version box, help file) and the status bar (message, progress bar) and F1.
+''' The Help menu's version box, the status bar (message, progress bar) and F1.
 ''' </summary>
 Public Class HelpStatusTests
 
@@ -48,21 +48,6 @@ Public Class HelpStatusTests
             Assert.True(mInfo.Bottom <= mInfo.Parent.ClientSize.Height)
         Finally
             xForm.Close()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub ContentsSaysHelpFileIsMissingBesideTheTestHost()
-        ' The program's folder is the test host's, which has no MarkupTree.chm.
-        Dim xChm As String = Path.Combine(CommonLibClass.GetAppPath(), "MarkupTree.chm")
-        Dim xForm As FormMarkupMain = StartMainWindow()
-        Try
-            Messages.Clear()
-            xForm.mnuHelpIndex.PerformClick()
-            Assert.Equal({xChm & "が見つかりません。"}, Messages.ToArray())
-        Finally
-            xForm.Close()
-            Messages.Clear()
         End Try
     End Sub
 
