@@ -211,7 +211,8 @@ Public Class CtrlSaveLoadClass
     End Sub
     '-----------------------------------------------------------------------
     '   [Sub] SaveDataGridView  列幅("Header")と行("List")(行番号)(列番号)
-    '       Rows and columns are numbered from "0"; the new-row line is not saved.
+    '       Rows and columns are numbered from "0"; the new-row line is not saved. An unset
+    '       check-box cell is saved as "False".
     '-----------------------------------------------------------------------
     Private Sub SaveDataGridView(ByVal vGrid As DataGridView, ByVal vData As DataClass)
         Dim xOption As DataGridViewOptionClass = mDataGridViewOption(vGrid.Name)
@@ -227,7 +228,9 @@ Public Class CtrlSaveLoadClass
                 If xRow.IsNewRow = False Then
                     Dim xRowData As DataClass = xList.CreateThread(CStr(xRow.Index))
                     For Each xCell As DataGridViewCell In xRow.Cells
-                        If xCell.Value Is Nothing Then
+                        If xCell.Value Is Nothing AndAlso TypeOf xCell Is DataGridViewCheckBoxCell Then
+                            xRowData.AddData("False", CStr(xCell.ColumnIndex))
+                        ElseIf xCell.Value Is Nothing Then
                             xRowData.AddData("", CStr(xCell.ColumnIndex))
                         Else
                             xRowData.AddData(CStr(xCell.Value), CStr(xCell.ColumnIndex))
@@ -254,7 +257,10 @@ Public Class CtrlSaveLoadClass
                     Dim xRow As DataGridViewRow = vGrid.Rows(vGrid.Rows.Add())
                     With .Thread(xKey)
                         For Each xColumn As String In .Key
-                            If CInt(xColumn) < xRow.Cells.Count Then
+                            ' A check-box cell gets a Boolean: "True" ticks it, "False" or "" (unset) doesn't.
+                            If CInt(xColumn) < xRow.Cells.Count AndAlso TypeOf xRow.Cells(CInt(xColumn)) Is DataGridViewCheckBoxCell Then
+                                xRow.Cells(CInt(xColumn)).Value = (.DataValue(xColumn) = "True")
+                            ElseIf CInt(xColumn) < xRow.Cells.Count Then
                                 xRow.Cells(CInt(xColumn)).Value = .DataValue(xColumn)
                             End If
                         Next

@@ -275,4 +275,13 @@ Public Class CssCommandTests
         Assert.Empty(Messages)
     End Sub
 
+    <Fact>
+    Public Sub CommentedPropertyShowsItsTick()
+        OpenSheet("a { color:red; /* width:10px; */ }" & vbLf)
+        Choose(Top().Nodes(0))
+        ' The check-box cell holds a Boolean, which is what Mono paints as ticked.
+        Assert.Equal(Of Object)(True, Grid()(2, 1).Value)
+        Assert.Empty(Messages)
+    End Sub
+
 End Class

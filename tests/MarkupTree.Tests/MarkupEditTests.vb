@@ -260,4 +260,33 @@ Public Class MarkupEditTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TypedAttributeRowSurvivesLeavingAndReselectingTheNode()
+        Dim xForm As FormMarkupMain = Open(Doc)
+        Try
+            Dim xP As TreeNode = Find(xForm.TreeView1.Nodes, "p")
+            xForm.TreeView1.SelectedNode = xP
+            xForm.SaveAndShowNodeAndPanel(xP)
+            ' id / sec1 typed into the new-row line, 空の値 left untouched.
+            Dim xGrid As DataGridView = xForm.grdMarkupProperty
+            For Each xCell As String() In {({"0", "id"}), ({"1", "sec1"})}
+                xGrid.CurrentCell = xGrid.Rows(0).Cells(CInt(xCell(0)))
+                xGrid.BeginEdit(False)
+                xGrid.EditingControl.Text = xCell(1)
+                xGrid.EndEdit()
+            Next
+            For Each xNode As TreeNode In {xP.Parent, xP, xP.Parent}
+                xForm.TreeView1.SelectedNode = xNode
+                xForm.SaveAndShowNodeAndPanel(xNode)
+            Next
+            Assert.Empty(Messages)
+            Assert.Equal({"p", "div"}, {xP.Text.Trim(), xP.Parent.Text.Trim()})
+            Assert.Contains("<p id=""sec1"">", Source(xForm))
+            Undo(xForm, 1)
+            Assert.Equal(Original, Source(xForm))
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
 End Class
