@@ -142,10 +142,13 @@ Public Class AppMarkupAttributeEditorClass
                                     .Clear()
                                 End With
                                 wClone.Thread("List").RemoveData(wHash(mForm.grdMarkupProperty.Item(0, wRowNo).Value))
+                                wHash.Remove(mForm.grdMarkupProperty.Item(0, wRowNo).Value)
                                 Dim wCnt As Integer = 0
                                 With wClone.Thread("List")
                                     For Each wRemain As String In .Key
                                         CType(mWorkData.Thread(wKey).DataReference("Ref"), DataClass).Thread("grdMarkupProperty").Thread("List").SetThread(wCnt, .Thread(wRemain).Clone(False, Nothing))
+                                        ' The name table follows the new keys.
+                                        wHash(.Thread(wRemain).DataValue("0")) = CStr(wCnt)
                                         wCnt += 1
                                     Next
                                 End With

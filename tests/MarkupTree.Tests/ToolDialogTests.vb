@@ -291,4 +291,26 @@ Public Class ToolDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BatchEditErasesEveryNamedAttributeAndNoOther()
+        Dim xForm As FormMarkupMain = Start()
+        Try
+            Assert.True(xForm.LoadSource(WriteFile("e.html", "<div id=""a"" class=""b"" lang=""c""><img src=""s"" alt=""t"" title=""u"" width=""1""></div>")))
+            Dim xList As String = Nothing
+            WhenShown(Of FormAttributeEditor)(
+                Sub(f)
+                    CheckOnly(f.lstIdent, 0, 1)
+                    SetGrid(f.grdMarkupProperty, "id", "", "class", "", "src", "", "alt", "", "title", "")
+                    f.mnuDeleteAttribute.PerformClick()
+                    xList = String.Join("", Items(f.lstIdent))
+                    f.btnClose.PerformClick()
+                End Sub)
+            xForm.mnuAttributeEditor.PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal("<div lang=""c""><img width=""1"">", xList)
+        Finally
+            xForm.Close()
+        End Try
+    End Sub
+
 End Class
