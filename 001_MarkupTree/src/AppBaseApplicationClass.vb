@@ -687,7 +687,7 @@ Public MustInherit Class AppBaseApplicationClass
                 .TreeData = mSetting
                 .Save(Nothing)
             End With
-            mTreeCtrl.SavePanelOfSelectedNode(mForm, mSetting, vNode)
+            mTreeCtrl.SavePanelOfSelectedNode(mForm, mSetting, mForm.TreeView1.SelectedNode)
             ' This is recorded as DeleteChecked, so one undo restores the parent subtree as it was
             ' before the editor opened.
             SetUndoDataOfDelete(AppUndoClass.eBehavior.DeleteChecked, vNode, False)
@@ -714,11 +714,12 @@ Public MustInherit Class AppBaseApplicationClass
                 mPropertyClass.GridProperty = mForm.grdCssProperty
             End If
             With mTreeCtrl
-                ' The previous panel key is cleared before ChangePanel, as in DoUndo.
+                ' The previous panel key is cleared before ChangePanel, as in DoUndo. The panel shown
+                ' is the selected node's, which may be below vNode (the top node from the Edit menu).
                 .PreviousPanelFullPathKey = ""
-                .ChangePanel(mForm, vNode, mSetting)
+                .ChangePanel(mForm, mForm.TreeView1.SelectedNode, mSetting)
             End With
-            DisplayNodePath(vNode)
+            DisplayNodePath(mForm.TreeView1.SelectedNode)
             mDispTree.UpdateAllTreeNodeText(mTreeCtrl.GetFullPathOfKey(vNode))
 
         Catch ex As Exception

@@ -313,4 +313,41 @@ Public Class ToolDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BatchEditFromTheTopIsKeptOnTheSelectedNodeWhenSaved()
+        Dim xForm As FormMarkupMain = Start()
+        ' Saved with no first-save question.
+        Dim xAsk As String = gConfig.Thread("Home").Thread("HomeType").Thread("chkFirstSaveCheck").DataValue("Checked")
+        Try
+            Dim xPath As String = WriteFile("k.html", "<div><p>t</p><span>v</span></div>")
+            Assert.True(xForm.LoadSource(xPath))
+            Dim xDiv As TreeNode = xForm.TreeView1.Nodes(0).Nodes(0)
+            xForm.TreeView1.SelectedNode = xDiv
+            xForm.SaveAndShowNodeAndPanel(xDiv)
+            Dim xSource As Func(Of String) = Function() xForm.App.CopySource(xForm.App.TreeCtrl.GetNode("Top"), AppBaseApplicationClass.enumSaveFileCheckMode.None)
+            Dim xBefore As String = xSource()
+            WhenShown(Of FormAttributeEditor)(
+                Sub(f)
+                    CheckOnly(f.lstIdent, 0, 1, 2)
+                    SetGrid(f.grdMarkupProperty, "data-k", "1")
+                    f.mnuUpdateAttribute.PerformClick()
+                    f.btnClose.PerformClick()
+                End Sub)
+            xForm.mnuAttributeEditor.PerformClick()
+            gConfig.Thread("Home").Thread("HomeType").Thread("chkFirstSaveCheck").AddData("False", "Checked")
+            xForm.mnuFileSave.PerformClick()
+            Dim xSaved As String = File.ReadAllText(xPath)
+            For Each xTag As String In {"div", "p", "span"}
+                Assert.Contains("<" & xTag & " data-k=""1"">", xSaved)
+            Next
+            xForm.TreeView1.Focus()
+            xForm.mnuUndo.PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal(xBefore, xSource())
+        Finally
+            gConfig.Thread("Home").Thread("HomeType").Thread("chkFirstSaveCheck").AddData(xAsk, "Checked")
+            xForm.Close()
+        End Try
+    End Sub
+
 End Class
