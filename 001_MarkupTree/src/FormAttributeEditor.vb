@@ -25,6 +25,10 @@ Public Class FormAttributeEditor
 
         '通常のコード。
         InitializeComponent()
+        ' Mono sizes a ToolStripTextBox to its text (1 px while empty), so the designed widths
+        ' are kept as minimums.
+        txtTargetString.TextBox.MinimumSize = New Size(200, 0)
+        txtTargetLevel.TextBox.MinimumSize = New Size(100, 0)
         mFormMain = vForm
         mApp = vApp
         ' Any source type other than "Markup" gets the CSS editor. vForm must not be Nothing,

@@ -350,4 +350,32 @@ Public Class ToolDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BatchEditFilterBoxesHaveTheirWidthAndNarrowTheList()
+        Dim xForm As FormMarkupMain = Start()
+        Try
+            Assert.True(xForm.LoadSource(WriteFile("w.html", "<div><p>t</p><span>v</span></div>")))
+            Dim xWidths As Integer() = Nothing
+            Dim xList As String() = Nothing
+            WhenShown(Of FormAttributeEditor)(
+                Sub(f)
+                    xWidths = {f.txtTargetString.Width, f.txtTargetLevel.Width}
+                    f.txtTargetString.Text = "span"
+                    f.ToolStripButton2.PerformClick()
+                    xList = Items(f.lstIdent)
+                    f.txtTargetString.Text = ""
+                    f.txtTargetLevel.Text = "2"
+                    f.ToolStripButton2.PerformClick()
+                    xList = xList.Concat(Items(f.lstIdent)).ToArray()
+                    f.btnClose.PerformClick()
+                End Sub)
+            xForm.mnuAttributeEditor.PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal({200, 100}, xWidths)
+            Assert.Equal({"<span>", "<div>"}, xList)
+        Finally
+            xForm.Close()
+        End Try
+    End Sub
+
 End Class
