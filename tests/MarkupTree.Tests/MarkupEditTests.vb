@@ -289,4 +289,21 @@ Public Class MarkupEditTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BlankRowIsInsertedOnATagWithNoAttributes()
+        Dim xForm As FormMarkupMain = Open(Doc)
+        Try
+            Dim xP As TreeNode = Find(xForm.TreeView1.Nodes, "p")
+            xForm.TreeView1.SelectedNode = xP
+            xForm.SaveAndShowNodeAndPanel(xP)
+            Dim xGrid As DataGridView = xForm.grdMarkupProperty
+            xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, 0)
+            Item(xGrid.ContextMenuStrip.Items, "InsertSpace").PerformClick()
+            Assert.Empty(Messages)
+            Assert.Equal(2, xGrid.Rows.Count)
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
 End Class
