@@ -234,7 +234,7 @@ Public Class AppCssAttributeEditorClass
 
                                     ' An empty flag cell clears the flag in every mode.
                                     If mForm.grdCssProperty(2, vRow).Value Is Nothing Then
-                                        .AddData("", "2")
+                                        .AddData("False", "2")
                                     Else
                                         If aUpdateMode = eUpdateMode.partialDelete Then
                                             ' vDeleteValue is also empty when the value cell is
@@ -259,7 +259,7 @@ Public Class AppCssAttributeEditorClass
                                         With .CreateThread(.Count)
                                             For vColumn As Integer = 0 To mForm.grdCssProperty.ColumnCount - 1
                                                 If mForm.grdCssProperty(vColumn, vRow).Value Is Nothing Then
-                                                    .AddData("", vColumn)
+                                                    .AddData(If(vColumn = 2, "False", ""), vColumn)
                                                 Else
                                                     .AddData(mForm.grdCssProperty(vColumn, vRow).Value, vColumn)
                                                 End If

@@ -222,7 +222,7 @@ Public Class AppMarkupAttributeEditorClass
                                         End If
                                     End If
                                     If mForm.grdMarkupProperty.Item(2, wRowNo).Value Is Nothing Then
-                                        .AddData("", "2")
+                                        .AddData("False", "2")
                                     Else
                                         If aUpdateMode = eUpdateMode.partialDelete Then
                                             ' When nothing remains, the flag is set so the
@@ -243,7 +243,7 @@ Public Class AppMarkupAttributeEditorClass
                                     With .CreateThread(.Count)
                                         For wNo As Integer = 0 To mForm.grdMarkupProperty.ColumnCount - 1
                                             If mForm.grdMarkupProperty.Item(wNo, wRowNo).Value Is Nothing Then
-                                                .AddData("", wNo)
+                                                .AddData(If(wNo = 2, "False", ""), wNo)
                                             Else
                                                 .AddData(mForm.grdMarkupProperty.Item(wNo, wRowNo).Value, wNo)
                                             End If

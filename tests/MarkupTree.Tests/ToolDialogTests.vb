@@ -186,12 +186,23 @@ Public Class ToolDialogTests
             Try
                 If xCss Then xForm.ToolStripSourceType.Text = "CSS"
                 Assert.True(xForm.LoadSource(If(xCss, WriteFile("u.css", ".a { color: red; }" & vbLf & ".b { color: blue; }" & vbLf), WriteFile("u.html", "<div><p class=""a"">t</p><span>v</span></div>"))))
+                ' A tag (or selector) is selected: its panel is compared with the node before undoing.
+                Dim xTag As TreeNode = xForm.TreeView1.Nodes(0).Nodes(0)
+                xForm.TreeView1.SelectedNode = xTag
+                xForm.SaveAndShowNodeAndPanel(xTag)
                 Dim xSource As Func(Of String) = Function() xForm.App.CopySource(xForm.App.TreeCtrl.GetNode("Top"), AppBaseApplicationClass.enumSaveFileCheckMode.None)
                 Dim xBefore As String = xSource()
                 WhenShown(Of FormAttributeEditor)(
                     Sub(f)
-                        CheckOnly(f.lstIdent, 1)
-                        SetGrid(If(xCss, f.grdCssProperty, f.grdMarkupProperty), If(xCss, "color", "class"), "z")
+                        CheckOnly(f.lstIdent, 0, 1)
+                        ' Typed into the new-row line, 空の値 left untouched: an existing name and a new one.
+                        Dim xGrid As DataGridView = If(xCss, f.grdCssProperty, f.grdMarkupProperty)
+                        For Each xCell As String() In {({"0", "0", If(xCss, "color", "class")}), ({"0", "1", "z"}), ({"1", "0", If(xCss, "margin", "data-n")}), ({"1", "1", "7"})}
+                            xGrid.CurrentCell = xGrid.Rows(CInt(xCell(0))).Cells(CInt(xCell(1)))
+                            xGrid.BeginEdit(False)
+                            xGrid.EditingControl.Text = xCell(2)
+                            xGrid.EndEdit()
+                        Next
                         f.mnuUpdateAttribute.PerformClick()
                         CheckOnly(f.lstIdent, 1)
                         If xCss Then f.txtSelector.Text = ".q" Else f.txtTag.Text = "h2"
@@ -199,7 +210,7 @@ Public Class ToolDialogTests
                         f.btnClose.PerformClick()
                     End Sub)
                 xForm.mnuAttributeEditor.PerformClick()
-                Assert.Contains(If(xCss, ".q{", "<h2 class=""z"">"), xSource())
+                Assert.Contains(If(xCss, ".q{", "<h2 class=""z"" data-n=""7"">"), xSource())
                 xForm.TreeView1.Focus()
                 xForm.mnuUndo.PerformClick()
                 Assert.Empty(Messages)
