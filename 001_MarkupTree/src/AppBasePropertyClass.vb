@@ -375,6 +375,17 @@ Public MustInherit Class AppBasePropertyClass
         Return mFormIncrementalSearch.CommonKeyDownProc(vKeys)
     End Function
 
+    ''' <summary>
+    ''' The selected rows, read one by one, as Mono's SelectedRows leaves out a selected new row.
+    ''' </summary>
+    Protected Function SelectedRows() As List(Of DataGridViewRow)
+        Dim xRows As New List(Of DataGridViewRow)
+        For Each xRow As DataGridViewRow In mGridProperty.Rows
+            If xRow.Selected Then xRows.Add(xRow)
+        Next
+        Return xRows
+    End Function
+
     Protected Sub InsertSpaceLine()
         Dim xInt As Integer = 999999
         ' The blank row is inserted above the topmost selected row, with empty key and value and

@@ -327,7 +327,7 @@ Public Class AppCssPropertyClass
     Private Function TagAttributeInsert(ByVal vText As String, ByVal vIndex As Integer, Optional ByVal vComment As Boolean = False) As Integer
         Dim vSelectIndex As Integer = 0
 
-        If mGridProperty.SelectedRows.Count = 0 Then
+        If SelectedRows().Count = 0 Then
             Return vSelectIndex
         End If
         Dim vParentData As DataClass = GetProperty(vText)
@@ -340,7 +340,7 @@ Public Class AppCssPropertyClass
             If vIndex = 0 Then
                 'Ctrl + Vによる入力				
                 vSelectIndex = 999999			'ダミー値をセットして、最も小さな値を取得する
-                For Each vRow As DataGridViewRow In mGridProperty.SelectedRows
+                For Each vRow As DataGridViewRow In SelectedRows()
                     If vSelectIndex > vRow.Index Then
                         vSelectIndex = vRow.Index
                     End If
@@ -458,7 +458,7 @@ Public Class AppCssPropertyClass
     ''' </summary>
     Private Function TagAttributePaste(ByVal vText As String, ByVal vIndex As Integer, Optional ByVal vComment As Boolean = False) As Integer
         Dim vSelectIndex As Integer
-        If mGridProperty.SelectedRows.Count = 0 Then
+        If SelectedRows().Count = 0 Then
             Return vSelectIndex
         End If
 
@@ -469,7 +469,7 @@ Public Class AppCssPropertyClass
             If vIndex = 0 Then
                 'Ctrl + Vによる入力				
                 vSelectIndex = 999999			'ダミー値をセットして、最も小さな値を取得する
-                For Each vRow As DataGridViewRow In mGridProperty.SelectedRows
+                For Each vRow As DataGridViewRow In SelectedRows()
                     If vSelectIndex > vRow.Index Then
                         vSelectIndex = vRow.Index
                     End If

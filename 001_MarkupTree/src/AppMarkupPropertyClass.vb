@@ -368,7 +368,7 @@ Public Class AppMarkupPropertyClass
   '*　属性名をペースト
   '**********************************************
   Private Sub TagAttributeInsert()
-    If mGridProperty.SelectedRows.Count = 0 Then Exit Sub
+    If SelectedRows().Count = 0 Then Exit Sub
 
     ' The clipboard text is wrapped in a dummy element so the markup parser reads it as that
     ' element's attribute list. Top\1 is that element, and it is absent if nothing parsed.
@@ -381,7 +381,7 @@ Public Class AppMarkupPropertyClass
       ' The starting value is larger than any row index, so the loop leaves the smallest
       ' selected index.
       Dim vInsertRow As Integer = 999999
-      For Each vRow As DataGridViewRow In mGridProperty.SelectedRows
+      For Each vRow As DataGridViewRow In SelectedRows()
         If vInsertRow > vRow.Index Then vInsertRow = vRow.Index
       Next
       ' Unlike paste, insert pushes the existing rows down, adding one new row per parsed
@@ -410,7 +410,7 @@ Public Class AppMarkupPropertyClass
   '*　属性名をペースト
   '**********************************************
   Private Sub TagAttributePaste()
-    If mGridProperty.SelectedRows.Count = 0 OrElse Clipboard.ContainsText = False Then Exit Sub
+    If SelectedRows().Count = 0 OrElse Clipboard.ContainsText = False Then Exit Sub
 
     Dim vAttributeName As DataClass = GetAttribute("<xxx " & Clipboard.GetText() & "></xxx>", mApp.EmptyElement)
 
@@ -419,7 +419,7 @@ Public Class AppMarkupPropertyClass
       Dim vTempData As DataClass = vAttributeName.ThreadOfPath("Top\1")
 
       Dim vInsertRow As Integer = 999999
-      For Each vRow As DataGridViewRow In mGridProperty.SelectedRows
+      For Each vRow As DataGridViewRow In SelectedRows()
         If vInsertRow > vRow.Index Then vInsertRow = vRow.Index
       Next
 

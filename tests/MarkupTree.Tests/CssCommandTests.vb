@@ -197,6 +197,17 @@ Public Class CssCommandTests
     End Sub
 
     <Fact>
+    Public Sub RowMenuPasteAndInsertOnASelectorWithNoProperties()
+        OpenSheet("a { }" & vbLf)
+        Choose(Top().Nodes(0))
+        Clipboard.SetText("color:red;")
+        ClickGridMenu(-1, 0, "Paste")
+        ClickGridMenu(-1, 1, "Insert")
+        Assert.Equal("color:red|color:red", Rows())
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
     Public Sub CellMenuAndColourPicker()
         OpenSheet("a { color:red; border:1px solid #FF0000; }" & vbLf)
         Choose(Top().Nodes(0))

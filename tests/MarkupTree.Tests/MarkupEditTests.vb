@@ -290,7 +290,7 @@ Public Class MarkupEditTests
     End Sub
 
     <Fact>
-    Public Sub BlankRowIsInsertedOnATagWithNoAttributes()
+    Public Sub BlankRowPasteAndInsertWorkOnATagWithNoAttributes()
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xP As TreeNode = Find(xForm.TreeView1.Nodes, "p")
@@ -301,6 +301,13 @@ Public Class MarkupEditTests
             Item(xGrid.ContextMenuStrip.Items, "InsertSpace").PerformClick()
             Assert.Empty(Messages)
             Assert.Equal(2, xGrid.Rows.Count)
+            ' Paste and insert from the new-row line.
+            Clipboard.SetText("style=""color:red""")
+            For Each xTag As String In {"Paste", "Insert"}
+                xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, xGrid.Rows.Count - 1)
+                Item(xGrid.ContextMenuStrip.Items, xTag).PerformClick()
+            Next
+            Assert.Equal({"", "style", "style"}, {CStr(xGrid.Rows(0).Cells(0).Value), CStr(xGrid.Rows(1).Cells(0).Value), CStr(xGrid.Rows(2).Cells(0).Value)})
         Finally
             Discard(xForm)
         End Try
