@@ -38,7 +38,7 @@ Public Class BaseContextMenuClass
     '                   vShortcutKeys   ショートカットキー
     '-----------------------------------------------------------------------
     Protected Function AddMenu(pClick As dClick, vItems As ToolStripItemCollection, vName As String, vText As String, vTag As String, vImageKey As String, vShortcutKeys As Keys) As ToolStripMenuItem
-        Dim xItem As New ToolStripMenuItem
+        Dim xItem As New ShortcutMenuItem(mContextMenuStrip)
         xItem.Name = vName
         xItem.Text = vText
         xItem.Tag = vTag
@@ -90,6 +90,26 @@ Public Class BaseContextMenuClass
         mContextMenuStrip.ImageList = Nothing
         mContextMenuStrip.Dispose()
     End Sub
+
+    '-----------------------------------------------------------------------
+    '   [Class] ShortcutMenuItem    ショートカットキーを持つ項目
+    '       As on Windows, its shortcut keys act only while the focused control is one that this
+    '       menu belongs to (Mono offers them to every menu of the window).
+    '-----------------------------------------------------------------------
+    Private Class ShortcutMenuItem
+        Inherits ToolStripMenuItem
+        Private mMenu As ContextMenuStrip
+
+        Public Sub New(vMenu As ContextMenuStrip)
+            mMenu = vMenu
+        End Sub
+
+        Protected Overrides Function ProcessCmdKey(ByRef m As Message, keyData As Keys) As Boolean
+            Dim xControl As Control = Control.FromHandle(m.HWnd)
+            If xControl Is Nothing OrElse xControl.ContextMenuStrip IsNot mMenu Then Return False
+            Return MyBase.ProcessCmdKey(m, keyData)
+        End Function
+    End Class
 
     Private Sub SetImage(vItem As ToolStripMenuItem, vImageKey As String)
         If vImageKey <> "" AndAlso mContextMenuStrip.ImageList IsNot Nothing Then

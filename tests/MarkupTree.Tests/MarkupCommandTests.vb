@@ -44,6 +44,20 @@ Public Class MarkupCommandTests
         Return vForm.grdMarkupProperty
     End Function
 
+    ' A key as it reaches the window's shortcuts from the focused control.
+    Private Shared Function Press(vControl As Control, vKeys As Keys) As Boolean
+        Dim xKey As Message = Message.Create(vControl.Handle, &H100, New IntPtr(vKeys And Keys.KeyCode), IntPtr.Zero)
+        Return CBool(GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vControl, {xKey, vKeys}))
+    End Function
+
+    ' Lets the form's timers run, as they do before a user's next key.
+    Private Shared Sub Wait()
+        For i As Integer = 1 To 10
+            Threading.Thread.Sleep(20)
+            Application.DoEvents()
+        Next
+    End Sub
+
     Private Shared Sub Raise(vControl As Control, vMethod As String, vArgs As EventArgs)
         Dim xType As Type = vControl.GetType()
         Dim xMethod As Reflection.MethodInfo = Nothing
@@ -262,11 +276,36 @@ Public Class MarkupCommandTests
         Try
             Dim xTop As TreeNode = xForm.TreeView1.Nodes(0)
             Assert.Same(xTop, xForm.TreeView1.SelectedNode)
-            ' Shift+Ctrl+I inserts a tag inside the selected node.
-            Dim xKey As Message = Message.Create(xForm.TreeView1.Handle, &H100, New IntPtr(Keys.I), IntPtr.Zero)
-            GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.TreeView1, {xKey, Keys.Shift Or Keys.Control Or Keys.I})
+            ' Shift+Ctrl+I inserts a tag inside the selected node, once the timer has shown its panel.
+            Wait()
+            Press(xForm.TreeView1, Keys.Shift Or Keys.Control Or Keys.I)
             Assert.Empty(Messages)
             Assert.Equal("NewTag", xTop.Nodes(0).Text.Trim())
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuShortcutKeysActOnlyInTheirOwnControl()
+        Dim xForm As FormMarkupMain = Open()
+        Try
+            Dim xGrid As DataGridView = ShowDiv(xForm)
+            Dim xCount As Integer = xForm.TreeView1.GetNodeCount(True)
+            ' Ctrl+A, Ctrl+C and Ctrl+V in the Tag box are the box's own.
+            For Each xKeys As Keys In {Keys.Control Or Keys.A, Keys.Control Or Keys.C, Keys.Control Or Keys.V}
+                Assert.False(Press(xForm.txtTag, xKeys))
+            Next
+            Assert.False(xForm.TreeView1.Nodes(0).Checked)
+            ' A row selected by its header: Ctrl+C copies the attribute, not the node.
+            xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, 0)
+            Assert.True(Press(xGrid, Keys.Control Or Keys.C))
+            Assert.Equal("id=""main""", Clipboard.GetText().Trim())
+            ' In the tree, Ctrl+C and Ctrl+V copy and paste the node.
+            Assert.True(Press(xForm.TreeView1, Keys.Control Or Keys.C))
+            Assert.True(Press(xForm.TreeView1, Keys.Control Or Keys.V))
+            Assert.Equal(xCount + Find(xForm.TreeView1.Nodes, "div").GetNodeCount(True) + 1, xForm.TreeView1.GetNodeCount(True))
+            Assert.Empty(Messages)
         Finally
             Discard(xForm)
         End Try
