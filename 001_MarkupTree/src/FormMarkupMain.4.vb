@@ -236,7 +236,12 @@ Partial Public Class FormMarkupMain
     End Sub
     Private Sub mnuAllFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllFileExit.Click
         Try
-
+            ' Each window is closed as 終了 closes it (Mono's Application.Exit raises no FormClosed,
+            ' where the layout is saved); a window left open by キャンセル stops the exit.
+            For Each frm As FormMarkupMain In New ArrayList(gForms.Values)
+                frm.Close()
+                If frm.Visible Then Exit Sub
+            Next
             Application.Exit()
 
         Catch ex As Exception

@@ -443,15 +443,22 @@ Public Class FileJobTests
         OpenByMenu(xForm, xPath)
         RenameTag(xForm, "p", "div")
         xForm.mnuToolLibrary.PerformClick()
+        ' キャンセル on the modified window stops the exit; No lets it end.
+        mAnswers.Enqueue(DialogResult.Cancel)
+        xForm.mnuAllFileExit.PerformClick()
+        Assert.True(xForm.Visible)
+        For Each xWindow As FormMarkupMain In gForms.Values
+            xWindow.Size = New Size(800, 560)
+        Next
         mAnswers.Enqueue(DialogResult.No)
         xForm.mnuAllFileExit.PerformClick()
-        ' Mono's Application.Exit raises no FormClosed, so the windows' bookkeeping is left as
-        ' the ended program would leave it; it is dropped for the tests that follow.
-        gForms.Clear()
-        gFileList = Nothing
-        gFormLibrary = Nothing
-        Assert.Equal({"page.htmlは更新されています。保存しますか？"}, Messages)
+        Assert.Equal({"page.htmlは更新されています。保存しますか？", "page.htmlは更新されています。保存しますか？"}, Messages)
         Assert.Empty(Application.OpenForms)
+        ' Each window kept its layout as 終了 keeps it, and the library window closed as it does.
+        Dim xSaved As New MarkupTreeLib.BelvoRo.VB.DataClass
+        Call New MarkupTreeLib.BelvoRo.VB.DataSaveLoadClass().LoadXml(xSaved, gIniFileName, "config")
+        Assert.Equal("800", xSaved.Thread("FormMarkupMain").Thread("FormMarkupMain").DataValue("Width"))
+        Assert.Null(gFormLibrary)
     End Sub
 
     <Fact>
