@@ -301,6 +301,10 @@ Public Class MarkupCommandTests
             xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, 0)
             Assert.True(Press(xGrid, Keys.Control Or Keys.C))
             Assert.Equal("id=""main""", Clipboard.GetText().Trim())
+            ' The key's release leaves the cell out of edit mode, so a Ctrl+V that follows is the menu's too.
+            Dim xUp As Message = Message.Create(xGrid.Handle, &H101, New IntPtr(Keys.C), IntPtr.Zero)
+            GetType(Control).GetMethod("ProcessKeyEventArgs", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xGrid, {xUp})
+            Assert.False(xGrid.IsCurrentCellInEditMode)
             ' In the tree, Ctrl+C and Ctrl+V copy and paste the node.
             Assert.True(Press(xForm.TreeView1, Keys.Control Or Keys.C))
             Assert.True(Press(xForm.TreeView1, Keys.Control Or Keys.V))
