@@ -389,10 +389,9 @@ Public MustInherit Class AppBasePropertyClass
     Protected Sub InsertSpaceLine()
         Dim xInt As Integer = 999999
         ' The blank row is inserted above the topmost selected row, with empty key and value and
-        ' an unchecked flag. Rows are read one by one, as Mono's SelectedRows leaves out a
-        ' selected new row.
-        For Each lSelRow As DataGridViewRow In mGridProperty.Rows
-            If lSelRow.Selected AndAlso xInt > lSelRow.Index Then
+        ' an unchecked flag.
+        For Each lSelRow As DataGridViewRow In SelectedRows()
+            If xInt > lSelRow.Index Then
                 xInt = lSelRow.Index
             End If
         Next
