@@ -94,6 +94,20 @@ Public Module AppHarness
         Messages.Clear()
     End Sub
 
+    ''' <summary> A key as it reaches the window's shortcuts from the focused control; True when one took it. </summary>
+    Public Function Press(vControl As Control, vKeys As Keys) As Boolean
+        Dim xKey As Message = Message.Create(vControl.Handle, &H100, New IntPtr(vKeys And Keys.KeyCode), IntPtr.Zero)
+        Return CBool(GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vControl, {xKey, vKeys}))
+    End Function
+
+    ''' <summary> Lets the form's timers run, as they do before a user's next click or key. </summary>
+    Public Sub Wait()
+        For i As Integer = 1 To 10
+            Threading.Thread.Sleep(20)
+            Application.DoEvents()
+        Next
+    End Sub
+
     ''' <summary> The menu item with that tag, in the items or their submenus. </summary>
     Public Function Item(vItems As ToolStripItemCollection, vTag As String) As ToolStripMenuItem
         For Each xItem As ToolStripItem In vItems

@@ -497,13 +497,9 @@ Public Class FileJobTests
         Dim xTop As TreeNode = xForm.TreeView1.Nodes(0)
         xForm.TreeView1.SelectedNode = xTop
         xForm.SaveAndShowNodeAndPanel(xTop)
-        ' Ctrl+A in the tree, as the key reaches the window's shortcuts once the timer has set the tree's menu.
-        For i As Integer = 1 To 10
-            Threading.Thread.Sleep(20)
-            Application.DoEvents()
-        Next
-        Dim xKey As Message = Message.Create(xForm.TreeView1.Handle, &H100, New IntPtr(Keys.A), IntPtr.Zero)
-        GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(xForm.TreeView1, {xKey, Keys.Control Or Keys.A})
+        ' Ctrl+A in the tree, once the timer has set the tree's menu.
+        Wait()
+        Press(xForm.TreeView1, Keys.Control Or Keys.A)
         Assert.Empty(Messages)
         Assert.True(xTop.Checked)
     End Sub

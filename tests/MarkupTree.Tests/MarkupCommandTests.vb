@@ -37,26 +37,9 @@ Public Class MarkupCommandTests
         Dim xDiv As TreeNode = Find(vForm.TreeView1.Nodes, "div")
         ' Selecting shows the panel from a timer, as a click does.
         vForm.TreeView1.SelectedNode = xDiv
-        For i As Integer = 1 To 10
-            Threading.Thread.Sleep(20)
-            Application.DoEvents()
-        Next
+        Wait()
         Return vForm.grdMarkupProperty
     End Function
-
-    ' A key as it reaches the window's shortcuts from the focused control.
-    Private Shared Function Press(vControl As Control, vKeys As Keys) As Boolean
-        Dim xKey As Message = Message.Create(vControl.Handle, &H100, New IntPtr(vKeys And Keys.KeyCode), IntPtr.Zero)
-        Return CBool(GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vControl, {xKey, vKeys}))
-    End Function
-
-    ' Lets the form's timers run, as they do before a user's next key.
-    Private Shared Sub Wait()
-        For i As Integer = 1 To 10
-            Threading.Thread.Sleep(20)
-            Application.DoEvents()
-        Next
-    End Sub
 
     Private Shared Sub Raise(vControl As Control, vMethod As String, vArgs As EventArgs)
         Dim xType As Type = vControl.GetType()
