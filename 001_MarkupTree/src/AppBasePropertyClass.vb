@@ -353,13 +353,15 @@ Public MustInherit Class AppBasePropertyClass
             ' to the key of the next row. Shift+Enter is left to the text box.
             If e.KeyCode = Keys.Tab Or (((e.Modifiers And Keys.Shift) <> Keys.Shift) AndAlso e.KeyCode = Keys.Enter) Then
                 With mGridProperty
+                    ' Read before EndEdit: under Mono, committing the new-row line moves the current cell to the next new row.
+                    Dim xCell As DataGridViewCell = .CurrentCell
                     .EndEdit()
-                    If .CurrentCell.ColumnIndex = 0 Then
-                        mGridProperty.CurrentCell = mGridProperty(.CurrentCell.ColumnIndex + 1, .CurrentCell.RowIndex)
+                    If xCell.ColumnIndex = 0 Then
+                        mGridProperty.CurrentCell = mGridProperty(xCell.ColumnIndex + 1, xCell.RowIndex)
                     Else
                         ' On the last row the current cell stays where it is.
-                        If (.RowCount - 1) >= (.CurrentCell.RowIndex + 1) Then
-                            mGridProperty.CurrentCell = mGridProperty(0, .CurrentCell.RowIndex + 1)
+                        If (.RowCount - 1) >= (xCell.RowIndex + 1) Then
+                            mGridProperty.CurrentCell = mGridProperty(0, xCell.RowIndex + 1)
                         End If
                     End If
                 End With

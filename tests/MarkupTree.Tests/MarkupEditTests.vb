@@ -290,6 +290,28 @@ Public Class MarkupEditTests
     End Sub
 
     <Fact>
+    Public Sub TabAndEnterInTheNewRowLineKeepNameAndValueInOneRow()
+        Dim xForm As FormMarkupMain = Open(Doc)
+        Try
+            Dim xBody As TreeNode = Find(xForm.TreeView1.Nodes, "body")
+            xForm.TreeView1.SelectedNode = xBody
+            xForm.SaveAndShowNodeAndPanel(xBody)
+            ' lang, Tab, ja, Enter typed from the new-row line, each key as the message loop hands it on.
+            Dim xGrid As DataGridView = xForm.grdMarkupProperty
+            xGrid.CurrentCell = xGrid.Rows(0).Cells(0)
+            For Each xTyped As Object() In {({"lang", Keys.Tab}), ({"ja", Keys.Enter})}
+                xGrid.BeginEdit(False)
+                xGrid.EditingControl.Text = CStr(xTyped(0))
+                xGrid.EditingControl.PreProcessControlMessage(Message.Create(xGrid.EditingControl.Handle, &H100, New IntPtr(CInt(xTyped(1))), IntPtr.Zero))
+            Next
+            Assert.Empty(Messages)
+            Assert.Equal({"lang", "ja", 2, 0, 1}, {CStr(xGrid.Rows(0).Cells(0).Value), CStr(xGrid.Rows(0).Cells(1).Value), xGrid.Rows.Count, xGrid.CurrentCell.ColumnIndex, xGrid.CurrentCell.RowIndex})
+        Finally
+            Discard(xForm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BlankRowPasteAndInsertWorkOnATagWithNoAttributes()
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
