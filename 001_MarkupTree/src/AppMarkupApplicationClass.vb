@@ -841,7 +841,7 @@ Public Class AppMarkupApplicationClass
                 Case "Paste"
                     ' Without text on the clipboard nothing changes. The item is re-enabled
                     ' and the menu rebuilt before leaving.
-                    If System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) = False Then
+                    If System.Windows.Forms.Clipboard.ContainsText = False Then
                         MenuEnabled(vMenuSender, True)
                         CreateContextMenu(mContextMenu.TreeNode)
                         Exit Sub
@@ -853,7 +853,7 @@ Public Class AppMarkupApplicationClass
                     MenuEnabled(vMenuSender, True)
                     CreateContextMenu(mContextMenu.TreeNode)
                 Case "PrevPaste", "NextPaste"
-                    If System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) = False Then
+                    If System.Windows.Forms.Clipboard.ContainsText = False Then
                         MenuEnabled(vMenuSender, True)
                         CreateContextMenu(mContextMenu.TreeNode)
                         Exit Sub

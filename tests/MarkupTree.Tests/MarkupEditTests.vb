@@ -80,6 +80,13 @@ Public Class MarkupEditTests
     Public Sub CutCopyPasteDeleteAndMoveAreUndone()
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
+            ' With nothing on the clipboard the pastes change nothing and show nothing.
+            Clipboard.Clear()
+            For Each xTag As String In {"Paste", "PrevPaste", "NextPaste"}
+                Command(xForm, Find(xForm.TreeView1.Nodes, "div"), xTag)
+            Next
+            Assert.Empty(Messages)
+            Assert.Equal(Original, Source(xForm))
             Command(xForm, Find(xForm.TreeView1.Nodes, "p"), "Copy")
             Assert.Equal(Lines("<p>", "  Hello", "</p>"), Clipboard.GetText().Replace(vbCrLf, vbLf))
             Command(xForm, Find(xForm.TreeView1.Nodes, "div"), "PrevPaste")
