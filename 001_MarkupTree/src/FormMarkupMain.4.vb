@@ -236,11 +236,19 @@ Partial Public Class FormMarkupMain
     End Sub
     Private Sub mnuAllFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllFileExit.Click
         Try
-            ' Each window is closed as 終了 closes it (Mono's Application.Exit raises no FormClosed,
-            ' where the layout is saved); a window left open by キャンセル stops the exit.
-            For Each frm As FormMarkupMain In New ArrayList(gForms.Values)
+            ' Every window is asked first, as Application.Exit asks on Windows; キャンセル on any
+            ' one leaves them all open.
+            Dim xForms As New ArrayList(gForms.Values)
+            For Each frm As FormMarkupMain In xForms
+                Dim xClosing As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+                frm.FormMarkupMain_FormClosing(frm, xClosing)
+                If xClosing.Cancel Then Exit Sub
+            Next
+            ' Then each is closed as 終了 closes it, without its question again (Mono's
+            ' Application.Exit raises no FormClosed, where the layout is saved).
+            For Each frm As FormMarkupMain In xForms
+                RemoveHandler frm.FormClosing, AddressOf frm.FormMarkupMain_FormClosing
                 frm.Close()
-                If frm.Visible Then Exit Sub
             Next
             Application.Exit()
 

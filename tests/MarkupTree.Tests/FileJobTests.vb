@@ -443,10 +443,10 @@ Public Class FileJobTests
         OpenByMenu(xForm, xPath)
         RenameTag(xForm, "p", "div")
         xForm.mnuToolLibrary.PerformClick()
-        ' キャンセル on the modified window stops the exit; No lets it end.
+        ' キャンセル on the modified window leaves both windows open, the unchanged one too; No lets it end.
         mAnswers.Enqueue(DialogResult.Cancel)
         xForm.mnuAllFileExit.PerformClick()
-        Assert.True(xForm.Visible)
+        Assert.Equal({True, True}, gForms.Values.Cast(Of FormMarkupMain).Select(Function(f) f.Visible))
         For Each xWindow As FormMarkupMain In gForms.Values
             xWindow.Size = New Size(800, 560)
         Next
