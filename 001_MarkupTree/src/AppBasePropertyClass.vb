@@ -353,7 +353,8 @@ Public MustInherit Class AppBasePropertyClass
             ' to the key of the next row. Shift+Enter is left to the text box.
             If e.KeyCode = Keys.Tab Or (((e.Modifiers And Keys.Shift) <> Keys.Shift) AndAlso e.KeyCode = Keys.Enter) Then
                 With mGridProperty
-                    ' Read before EndEdit: under Mono, committing the new-row line moves the current cell to the next new row.
+                    ' Read before EndEdit: under Mono, committing the new-row line moves the current
+                    ' cell to the next new row.
                     Dim xCell As DataGridViewCell = .CurrentCell
                     .EndEdit()
                     If xCell.ColumnIndex = 0 Then
