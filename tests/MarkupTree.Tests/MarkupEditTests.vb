@@ -38,6 +38,12 @@ Public Class MarkupEditTests
         Application.DoEvents()
     End Sub
 
+    ' Click on the node: it is selected and its panel shown.
+    Private Shared Sub Show(vForm As FormMarkupMain, vNode As TreeNode)
+        vForm.TreeView1.SelectedNode = vNode
+        vForm.SaveAndShowNodeAndPanel(vNode)
+    End Sub
+
     Private Shared Sub Undo(vForm As FormMarkupMain, vTimes As Integer)
         vForm.TreeView1.Focus()
         For i As Integer = 1 To vTimes
@@ -142,14 +148,12 @@ Public Class MarkupEditTests
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xDiv As TreeNode = Find(xForm.TreeView1.Nodes, "div")
-            xForm.TreeView1.SelectedNode = xDiv
-            xForm.SaveAndShowNodeAndPanel(xDiv)
+            Show(xForm, xDiv)
             ' Both attribute rows are shown (the new-row line comes last).
             Assert.Equal(3, xForm.grdMarkupProperty.Rows.Count)
             xForm.txtTag.Text = "section"
             Dim xP As TreeNode = Find(xDiv.Nodes, "p")
-            xForm.TreeView1.SelectedNode = xP
-            xForm.SaveAndShowNodeAndPanel(xP)
+            Show(xForm, xP)
             Assert.StartsWith("section", xDiv.Text)
             Assert.Contains("<section id=""main"" class=""c1"">", Source(xForm))
             Undo(xForm, 1)
@@ -164,8 +168,7 @@ Public Class MarkupEditTests
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xDiv As TreeNode = Find(xForm.TreeView1.Nodes, "div")
-            xForm.TreeView1.SelectedNode = xDiv
-            xForm.SaveAndShowNodeAndPanel(xDiv)
+            Show(xForm, xDiv)
             Dim xGrid As DataGridView = xForm.grdMarkupProperty
             xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, 1)
             Item(xGrid.ContextMenuStrip.Items, "Copy").PerformClick()
@@ -206,8 +209,7 @@ Public Class MarkupEditTests
                 xBitmap.Save(xImage, Imaging.ImageFormat.Png)
             End Using
             Dim xDiv As TreeNode = Find(xForm.TreeView1.Nodes, "div")
-            xForm.TreeView1.SelectedNode = xDiv
-            xForm.SaveAndShowNodeAndPanel(xDiv)
+            Show(xForm, xDiv)
             Dim xData As New DataObject(DataFormats.FileDrop, New String() {xImage})
             xForm.App.PropertyClass.DragDrop(xForm.grdMarkupProperty, New DragEventArgs(xData, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
             Assert.Empty(Messages)
@@ -272,8 +274,7 @@ Public Class MarkupEditTests
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xP As TreeNode = Find(xForm.TreeView1.Nodes, "p")
-            xForm.TreeView1.SelectedNode = xP
-            xForm.SaveAndShowNodeAndPanel(xP)
+            Show(xForm, xP)
             ' id / sec1 typed into the new-row line, 空の値 left untouched.
             Dim xGrid As DataGridView = xForm.grdMarkupProperty
             For Each xCell As String() In {({"0", "id"}), ({"1", "sec1"})}
@@ -283,8 +284,7 @@ Public Class MarkupEditTests
                 xGrid.EndEdit()
             Next
             For Each xNode As TreeNode In {xP.Parent, xP, xP.Parent}
-                xForm.TreeView1.SelectedNode = xNode
-                xForm.SaveAndShowNodeAndPanel(xNode)
+                Show(xForm, xNode)
             Next
             Assert.Empty(Messages)
             Assert.Equal({"p", "div"}, {xP.Text.Trim(), xP.Parent.Text.Trim()})
@@ -301,8 +301,7 @@ Public Class MarkupEditTests
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xBody As TreeNode = Find(xForm.TreeView1.Nodes, "body")
-            xForm.TreeView1.SelectedNode = xBody
-            xForm.SaveAndShowNodeAndPanel(xBody)
+            Show(xForm, xBody)
             ' lang, Tab, ja, Enter typed from the new-row line, each key as the message loop hands it on.
             Dim xGrid As DataGridView = xForm.grdMarkupProperty
             xGrid.CurrentCell = xGrid.Rows(0).Cells(0)
@@ -323,8 +322,7 @@ Public Class MarkupEditTests
         Dim xForm As FormMarkupMain = Open(Doc)
         Try
             Dim xP As TreeNode = Find(xForm.TreeView1.Nodes, "p")
-            xForm.TreeView1.SelectedNode = xP
-            xForm.SaveAndShowNodeAndPanel(xP)
+            Show(xForm, xP)
             Dim xGrid As DataGridView = xForm.grdMarkupProperty
             xForm.App.PropertyClass.CreateRowHeaderMenu(Nothing, -1, 0)
             Item(xGrid.ContextMenuStrip.Items, "InsertSpace").PerformClick()
