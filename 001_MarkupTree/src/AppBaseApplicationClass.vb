@@ -65,9 +65,9 @@ Public MustInherit Class AppBaseApplicationClass
         mIdentText = vText
         mTreeCtrl = New TreeAndPanelContorlClass(mForm, mForm.TreeView1)
         mTree = New TreeViewSaveLoadClass(mForm.TreeView1)
-        mTree.TreeData = mSetting
         mIme = New ImeClass
         mSetting = New DataClass
+        mTree.TreeData = mSetting
         mUndo = New AppUndoClass
         Dim F As New AppFontSettingClass
         F.SetFont(vForm)
