@@ -148,15 +148,15 @@ Public MustInherit Class AppBaseAttributeEditorClass
 
     ''' <summary>
     ''' Builds the set of levels the user asked for from the comma-separated text. Each key is the
-    ''' raw split string, so spaces stay in the key. Parts that are not numeric are dropped. A
-    ''' repeated level such as "1,1" makes Hashtable.Add throw ArgumentException.
+    ''' split string with surrounding spaces removed. Parts that are not numeric are dropped. A
+    ''' repeated level such as "1,1" is stored once.
     ''' </summary>
     Protected Sub SetTargetLevelList()
         mTargetLevelList = New Hashtable
         Dim TargetLevel As String() = mForm.txtTargetLevel.Text.Split(","c)
         For Each Level In TargetLevel
             If IsNumeric(Level) Then
-                mTargetLevelList.Add(Level, "")
+                mTargetLevelList(Level.Trim()) = ""
             End If
         Next
     End Sub
