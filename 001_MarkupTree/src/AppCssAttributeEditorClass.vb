@@ -227,7 +227,7 @@ Public Class AppCssAttributeEditorClass
                                             ' word, every time it occurs. For "1px solid red",
                                             ' removing "solid" gives "1px red" and removing "red"
                                             ' gives "1px solid", but "sol" matches nothing.
-                                            vDeleteValue = Regex.Replace(.DataValue("1"), "^" & vEscape & "$| " & vEscape & "$|(( |^)" & vEscape & " )", "")
+                                            vDeleteValue = Regex.Replace(.DataValue("1"), "^(?:" & vEscape & "(?: |$))+| " & vEscape & "(?= |$)", "")
                                             .AddData(vDeleteValue, "1")
                                         End If
                                     End If
