@@ -105,7 +105,9 @@ Public Class AppCssClassListClass
                 'STYLEタグからCSSを取得
                 '----------------------------------------------------------------------
                 wData = .Thread("StyleType")
+                mCssFilePath.Push(mApp.OpenFilePath)
                 AddCss(wData.Thread("txtStyle").DataValue("Text"))
+                mCssFilePath.Pop()
             End If
 
             '----------------------------------------------------------------------
