@@ -254,6 +254,9 @@ Public Class AppCssMenuClass
                 ' list.
                 MenuItemSwitch(vMenu.Items("AttributeEditorSeparator"), True)
                 MenuItemSwitch(vMenu.Items("AttributeEditor"), True)
+            Else
+                MenuItemSwitch(vMenu.Items("AttributeEditorSeparator"), False)
+                MenuItemSwitch(vMenu.Items("AttributeEditor"), False)
             End If
         Else
             '挿入関係
