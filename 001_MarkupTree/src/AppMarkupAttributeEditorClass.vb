@@ -195,6 +195,7 @@ Public Class AppMarkupAttributeEditorClass
                             If wHash.ContainsKey(mForm.grdMarkupProperty.Item(0, wRowNo).Value) Then
                                 With CType(.DataReference("Ref"), DataClass).Thread("grdMarkupProperty").Thread("List").Thread(wHash(mForm.grdMarkupProperty.Item(0, wRowNo).Value))
                                     Dim wDeleted As String = ""
+                                    Dim wBefore As String = .DataValue("1")
                                     ' An empty value cell clears the value only in update mode;
                                     ' adding and partial delete leave it as it is.
                                     If mForm.grdMarkupProperty.Item(1, wRowNo).Value Is Nothing Then
@@ -217,7 +218,7 @@ Public Class AppMarkupAttributeEditorClass
                                             ' removes one space-separated word, e.g. "b" taken
                                             ' from "a b c" leaves "a c".
                                             Dim wTarget As String = Regex.Escape(mForm.grdMarkupProperty.Item(1, wRowNo).Value)
-                                            wDeleted = New Regex("^" & wTarget & "$| " & wTarget & "$|" & wTarget & " ").Replace(.DataValue("1"), "")
+                                            wDeleted = New Regex("^" & wTarget & "$| " & wTarget & "$|(?<=^| )" & wTarget & " ").Replace(.DataValue("1"), "")
                                             .AddData(wDeleted, "1")
                                         End If
                                     End If
@@ -225,10 +226,10 @@ Public Class AppMarkupAttributeEditorClass
                                         .AddData("False", "2")
                                     Else
                                         If aUpdateMode = eUpdateMode.partialDelete Then
-                                            ' When nothing remains, the flag is set so the
-                                            ' attribute is written as name="" rather than as a
-                                            ' bare name.
-                                            If wDeleted = "" Then
+                                            ' When the delete leaves nothing of a value that
+                                            ' had text, the flag is set so the attribute is
+                                            ' written as name="" rather than as a bare name.
+                                            If wDeleted = "" AndAlso wBefore <> "" Then
                                                 .AddData("True", "2")
                                             Else
                                                 .AddData(mForm.grdMarkupProperty.Item(2, wRowNo).Value, "2")
