@@ -405,6 +405,9 @@ Public Class AppMarkupMenuClass
                     ' switch the attribute editor on in this branch.
                     Call MenuItemSwitch(.Items("AttributeEditorSeparator"), True)
                     Call MenuItemSwitch(.Items("AttributeEditor"), True)
+                Else
+                    Call MenuItemSwitch(.Items("AttributeEditorSeparator"), False)
+                    Call MenuItemSwitch(.Items("AttributeEditor"), False)
                 End If
 
                 '-----------------
@@ -532,15 +535,15 @@ Public Class AppMarkupMenuClass
                 If tmp6 = True Then
                     'スクリプト以外は表示しない
                     Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("ScriptInsert"), True)
-                    Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("StyleInsert"), False)
                 End If
+                Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("StyleInsert"), False)
             ElseIf vTreeNode.Tag = "TagType" AndAlso mTextType = "STYLE" Then
                 If tmp7 = True Then
                     'スタイルシートの場合
                     'スタイル以外は表示しない
                     Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("StyleInsert"), True)
-                    Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("ScriptInsert"), False)
                 End If
+                Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("ScriptInsert"), False)
             Else
                 'スクリプトタグではない場合
                 Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("ScriptInsert"), False)
