@@ -555,7 +555,7 @@ Public Class AppMarkupPropertyClass
 
               Dim vRect As Rectangle = mGridProperty.GetCellDisplayRectangle(mGridProperty.CurrentCell.ColumnIndex, mGridProperty.CurrentCell.RowIndex, True)
 
-              mFormIncrementalSearch.Location = mGridProperty.PointToScreen(New Point(2, vRect.Bottom - vRect.Top))	'(2013/10/16T)依頼04-1  Dd 2017/08/06
+              mFormIncrementalSearch.Location = mGridProperty.PointToScreen(New Point(2, vRect.Bottom))	'(2013/10/16T)依頼04-1  Dd 2017/08/06
 
               ShowIncrementalSearch(sender, sDown)
             End If
