@@ -207,6 +207,7 @@ Partial Public Class FormMarkupMain
             If mFlgProductIdOK = False Then
             Else
                 If gDaialogFlag Then
+                    gForms.Remove(Me.Tag)
                 Else
                     mApp.CloseIncrementalSearchForm()
 
