@@ -39,7 +39,10 @@ Partial Public Class FormMarkupMain
             Dim g As Graphics = Graphics.FromImage(img)
             g.DrawImage(ImageList1.Images(mDragNode.ImageKey), 0, 0)
             '文字列を描く
-            g.DrawString(mDragNode.Text, TreeView1.Font, New SolidBrush(TreeView1.ForeColor), TreeView1.Indent, 1)
+            Using vBrush As New SolidBrush(TreeView1.ForeColor)
+                g.DrawString(mDragNode.Text, TreeView1.Font, vBrush, TreeView1.Indent, 1)
+            End Using
+            g.Dispose()
             ImageListOfDrag.Images.Add(img)
             '現在のマウスポインタの位置にドラッグ時の画像を表示する
             Dim x As Integer = (vMouse.X + TreeView1.Indent) - mDragNode.Bounds.Left
@@ -206,7 +209,7 @@ Partial Public Class FormMarkupMain
             'WM_VSCROLL, SB_LINEDOWN
             SendMessage(TreeView1.Handle, &H115, 1, 1)
 
-        ElseIf p.Y < TreeView1.Top + 20 Then
+        ElseIf p.Y < 20 Then
             'WM_VSCROLL, SB_LINEUP
             SendMessage(TreeView1.Handle, &H115, 0, 1)
 
