@@ -31,7 +31,7 @@ Partial Public Class FormSetting
         ' Without stored type settings there is nothing to check, so the function stops before any
         ' usage test.
         If mSetting.ExistsOfPath(vBasePath) = False Then
-            Return False
+            Return ""
         End If
 
         With mSetting.ThreadOfPath(vBasePath)
