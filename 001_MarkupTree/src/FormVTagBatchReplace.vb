@@ -155,6 +155,13 @@ Public Class FormVTagBatchReplace
                     End If
                     i += 1
                 Next
+                '最後の開始タグに対応する終了タグがあるかのチェック
+                If i Mod 2 = 0 Then
+                    btnExec.Enabled = False
+                    mApp.Msg.MessageOut("仮想タグ「vcommon」が入れ子になっているか、タグの関係が正しくありません。" & Environment.NewLine _
+                            & "また、name属性を必ず記述してください。" & Environment.NewLine & "使用方法はヘルプの「仮想タグ一括置換処理」に記載されています。", "Err")
+                    Return False
+                End If
                 For Each lKey As String In .Key
                     '開始と終了タグはペアにして登録する
                     If lCount = 1 Then
