@@ -186,7 +186,7 @@ Module ModuleMain
 
         'UriからUriの相対パスの作成
         'RelativeパスをHTML文字化けを治すために戻す
-        Return System.Web.HttpUtility.UrlDecode(u1.MakeRelativeUri(u2).ToString())
+        Return Uri.UnescapeDataString(u1.MakeRelativeUri(u2).ToString())
 
     End Function
 
@@ -207,7 +207,7 @@ Module ModuleMain
 
         If Regex.Match(vBasePath, "^http").Success = True Then
             '                最後のファイル名の部分を取り除く
-            vRet = CommonLibClass.GetStringWithRegEx(vBasePath, "(.+\/).+?$", RegexOptions.None)
+            vRet = CommonLibClass.GetStringWithRegEx(vBasePath, "(.+\/)[^\/]*$", RegexOptions.None)
             vRet = vRet & vPath
             Return vRet
         End If
