@@ -98,7 +98,7 @@ Public Class LogClass
 		With My.Computer.FileSystem
 			' The log folder is created up front so the first write does not fail on a missing
 			' folder.
-			If .DirectoryExists(System.IO.Path.GetDirectoryName(vFileName)) = False Then
+			If System.IO.Path.GetDirectoryName(vFileName) <> "" AndAlso .DirectoryExists(System.IO.Path.GetDirectoryName(vFileName)) = False Then
 				.CreateDirectory(System.IO.Path.GetDirectoryName(vFileName))
 			End If
 		End With
@@ -188,7 +188,7 @@ Public Class LogClass
 
 		' The date part goes before the extension, e.g. app.log with Day becomes appyyyyMMdd.log;
 		' Today is read on each write, so a new file starts when the date changes.
-		Return System.IO.Path.GetDirectoryName(mFileName) & "\" & System.IO.Path.GetFileNameWithoutExtension(mFileName) & vFilePart & System.IO.Path.GetExtension(mFileName)
+		Return System.IO.Path.Combine(System.IO.Path.GetDirectoryName(mFileName), System.IO.Path.GetFileNameWithoutExtension(mFileName) & vFilePart & System.IO.Path.GetExtension(mFileName))
 	End Function
 
 End Class
