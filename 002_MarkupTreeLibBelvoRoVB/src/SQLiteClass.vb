@@ -93,12 +93,14 @@ Public Class SQLiteClass
 
     With vReader
 
-      '次のレコードを読み込む
-      While vReader.Read
-        RaiseEvent eRead(New MySQLiteDataReader(vReader))
-      End While
-
-      .Close()
+      Try
+        '次のレコードを読み込む
+        While vReader.Read
+          RaiseEvent eRead(New MySQLiteDataReader(vReader))
+        End While
+      Finally
+        .Close()
+      End Try
 
     End With
 
@@ -128,13 +130,15 @@ Public Class SQLiteClass
         rtn = True
       End If
     End While
+    reader.Close()
+    cmd.Dispose()
     reader = Nothing
 
     ExistsTable = rtn
   End Function
 
   ''' <summary>
-  ''' Returns the first column of the first row, read as Int16, or 0 when there are no rows; mSQL is
+  ''' Returns the first column of the first row, read as a 64-bit integer, or 0 when there are no rows; mSQL is
   ''' not updated.
   ''' </summary>
   Public Function GetRecordCount(ByVal vSql As String) As Integer
@@ -142,9 +146,13 @@ Public Class SQLiteClass
     Dim cmd As New SQLiteCommand(vSql, mConnect)
     Dim reader As SQLiteDataReader = cmd.ExecuteReader()
 
-    While reader.Read()
-      Return reader.GetInt16(0)
-    End While
+    Try
+      While reader.Read()
+        Return CInt(reader.GetInt64(0))
+      End While
+    Finally
+      reader.Close()
+    End Try
     reader = Nothing
 
     Return 0
