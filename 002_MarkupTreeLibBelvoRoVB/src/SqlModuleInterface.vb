@@ -35,7 +35,9 @@ Public Class SqlModuleSQLite
   Public Overrides Function EscapeNumeric(ByVal aValue As String) As String
     ' Non-numeric text becomes NULL instead of an error: "12.5" gives 12.5, "abc" gives null.
     If IsNumeric(aValue) = False Then Return "null"
-    Return aValue
+    Dim wDec As Decimal
+    If Decimal.TryParse(aValue, System.Globalization.NumberStyles.Any, Nothing, wDec) Then Return wDec.ToString(System.Globalization.CultureInfo.InvariantCulture)
+    Return CDbl(aValue).ToString("R", System.Globalization.CultureInfo.InvariantCulture)
   End Function
 
   Public Overrides Function EscapeString(ByVal aValue As String) As String
@@ -44,7 +46,7 @@ Public Class SqlModuleSQLite
   End Function
 
   Public Overrides Function EscapeLike(ByVal aValue As String, Optional ByVal aLikeFormat As String = "") As String
-    Dim rtn As String = aValue.Replace("'", "''").
+    Dim rtn As String = aValue.Replace("\", "\\").Replace("'", "''").
       Replace("%", "\%").Replace("_", "\_")
     ' The format is applied after escaping, so its own wildcards stay active: "%{0}%" with 50%
     ' gives '%50\%%' escape '\'.
@@ -56,7 +58,7 @@ Public Class SqlModuleSQLite
   Public Overrides Function EscapeDateTime(ByVal aValue As String) As String
     If aValue <> "" Then
       ' Slashes become hyphens: yyyy/mm/dd gives 'yyyy-mm-dd'.
-      Return "'" & Replace(aValue, "/", "-") & "'"
+      Return "'" & Replace(Replace(aValue, "'", "''"), "/", "-") & "'"
     Else
       ' Empty text, and Nothing in this comparison, becomes NULL.
       Return "null"
