@@ -251,6 +251,9 @@ Public Class StringTokenizerOfCssClass
     ''' while the flag was on.
     ''' </summary>
     Private Sub UnGetChar(ByVal vChar As Char)
+        If vChar = ControlChars.NullChar AndAlso Me.mPushBack.Count = 0 AndAlso Me.mIndex >= Me.mSt.Length Then
+            Return
+        End If
         Me.mPushBack.Push(vChar)
         If Me.mStringMemoryFlag Then
             Me.mStringMemory.Remove(Me.mStringMemory.Length - 1, 1)
@@ -520,7 +523,7 @@ Public Class StringTokenizerOfCssClass
         Dim buffer As System.Text.StringBuilder = New System.Text.StringBuilder
         Do While blnBreak = False And wChar <> ControlChars.NullChar
             strWork = Me.GetString(Me.mExclusionEndString)
-            If strWork = Me.mExclusionEndString Then
+            If strWork.Length = Len(Me.mExclusionEndString) Then
                 buffer.Append(strWork)
                 blnBreak = True
                 Me.mExclusion = False
