@@ -713,7 +713,7 @@ Public Class TreeAndPanelContorlClass
             .RemoveDataOfPath(wFromTreeKey)
             If vNodeLocation = eNodeLocation.Front Then
                 With vSetting
-                    If .ThreadOfPath(wToTreeKey).Exists(wThread.Name) = True Then
+                    If .ThreadOfPath(wToTreeKey).Parent.Exists(wThread.Name) = True Then
                         wToName = GetUniqueNameOfNo(vToTreeNode.Parent.Nodes, CommonLibClass.GetStringWithRegEx(wThread.Name, "(^[^0-9]+).*?", RegexOptions.None))
                     Else
                         wToName = wThread.Name
@@ -821,50 +821,53 @@ Public Class TreeAndPanelContorlClass
         mForm.Invoke(New SetFocusDelegate(AddressOf SetFocus)) '遅延呼び出し
     End Sub
     ''' <summary>
-    ''' The row is removed and reinserted one position higher. A row already at the top is left
-    ''' in place. Focus goes back to the list so the selection stays visible.
+    ''' Each selected row is removed and reinserted one position higher. Selected rows already at
+    ''' the top are left in place. Focus goes back to the list so the selection stays visible.
     ''' </summary>
     Public Sub ListViewItemUp(ByVal vListView As ListView)
         Dim wListViewItem As ListViewItem = Nothing
         Dim wNo As Integer
+        Dim wTop As Integer = 0
         With vListView
             For Each wListViewItemA As ListViewItem In .SelectedItems
 
                 With wListViewItemA
-                    If .Index > 0 Then
+                    If .Index > wTop Then
                         wListViewItem = wListViewItemA
                         wNo = .Index
                         .Remove()
+                        '選択された項目より上にあるリストを削除し、１つ上に新しいリストを追加する
+                        vListView.Items.Insert(wNo - 1, wListViewItem)
+                    Else
+                        wTop = .Index + 1
                     End If
                 End With
             Next wListViewItemA
-            '選択された項目より上にあるリストを削除し、１つ上に新しいリストを追加する
-            If wListViewItem IsNot Nothing Then
-                .Items.Insert(wNo - 1, wListViewItem)
-            End If
             .Focus()
         End With
     End Sub
     ''' <summary>
-    ''' The row is removed and reinserted one position lower. The bottom row is left in place.
+    ''' Each selected row is removed and reinserted one position lower. Selected rows already at
+    ''' the bottom are left in place.
     ''' </summary>
     Public Sub ListViewItemDown(ByVal vListView As ListView)
         Dim wListViewItem As ListViewItem = Nothing
         Dim wNo As Integer
+        Dim wBottom As Integer = vListView.Items.Count - 1
         With vListView
-            For Each wListViewItemA As ListViewItem In .SelectedItems
+            For Each wListViewItemA As ListViewItem In .SelectedItems.Cast(Of ListViewItem)().Reverse()
 
                 With wListViewItemA
-                    If .Index < vListView.Items.Count - 1 Then
+                    If .Index < wBottom Then
                         wListViewItem = wListViewItemA
                         wNo = .Index
                         .Remove()
+                        vListView.Items.Insert(wNo + 1, wListViewItem)
+                    Else
+                        wBottom = .Index - 1
                     End If
                 End With
             Next wListViewItemA
-            If wListViewItem IsNot Nothing Then
-                .Items.Insert(wNo + 1, wListViewItem)
-            End If
             .Focus()
         End With
     End Sub
