@@ -1144,14 +1144,17 @@ Public Class StringTokenizerOfHtmlClass
                     ' name and attributes come as tag tokens, and the closing "-->" is caught
                     ' by the "-" branch of GetToken. Example with the default marker:
                     ' "<!--#tagdiv id=1 -->" gives "<", "div", "id", "=", "1", ">".
-                    If GetString(mVirtualTagStr) = mVirtualTagStr Then
+                    Dim xMark As String = GetString(mVirtualTagStr)
+                    If xMark = mVirtualTagStr Then
                         vToken.Def = TokenDef.eVIRTUAL_TAG_ST
                         vToken.Str = "<"
                         ChageNewLine(vToken)
                         mOutOfTag = False
                         Return
                     End If
-                    ' Not a virtual tag: the white space after "<!--" stays in the comment.
+                    ' Not a virtual tag: the white space after "<!--", and the marker read in
+                    ' another case, stay in the comment.
+                    UnGetString(xMark)
                     UnGetString(xSpace)
                 End If
 
