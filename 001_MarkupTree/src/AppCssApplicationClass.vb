@@ -1013,12 +1013,13 @@ Public Class AppCssApplicationClass
                         ' The markers are matched literally through Regex.Escape. The start marker
                         ' is added only when the text does not already begin with it after
                         ' optional whitespace, and the end marker only when the text does not
-                        ' already end with it. Text "x" with markers S and E is written as S, x
-                        ' and E on separate lines.
+                        ' already end with it in any case, as the tokenizer ends the region on it
+                        ' in any case. Text "x" with markers S and E is written as S, x and E on
+                        ' separate lines.
                         If System.Text.RegularExpressions.Regex.Match(lExclusionString, "^\s*" & System.Text.RegularExpressions.Regex.Escape(.Thread("txtCssExclusionStartString").DataValue("Text"))).Success = False Then
                             lExclusionString = .Thread("txtCssExclusionStartString").DataValue("Text") & mCarriageRetrun & lExclusionString
                         End If
-                        If System.Text.RegularExpressions.Regex.Match(lExclusionString, System.Text.RegularExpressions.Regex.Escape(.Thread("txtCssExclusionEndString").DataValue("Text")) & "\s*$").Success = False Then
+                        If System.Text.RegularExpressions.Regex.Match(lExclusionString, System.Text.RegularExpressions.Regex.Escape(.Thread("txtCssExclusionEndString").DataValue("Text")) & "\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Success = False Then
                             lExclusionString = lExclusionString & mCarriageRetrun & .Thread("txtCssExclusionEndString").DataValue("Text")
                         End If
                     End With
