@@ -247,6 +247,11 @@ Public Class CssCommandTests
         ' Only .jpg, .gif and .png are taken.
         mForm.App.PropertyClass.DragDrop(Grid(), New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {Path.Combine(mFolder, "sheet.css")}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.Equal(2, Grid().Rows.Count - 1)
+        ' A "+" in the file name stays a "+".
+        Dim xPlus As String = Path.Combine(mFolder, "img", "a+b.png")
+        File.Copy(xImage, xPlus)
+        mForm.App.PropertyClass.DragDrop(Grid(), New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {xPlus}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal("color:red|background:url(img/bg.png) no-repeat|background:url(img/a+b.png) no-repeat", Rows())
         Assert.Empty(Messages)
     End Sub
 

@@ -186,6 +186,14 @@ Public Class CssDocumentTests
         Finally
             xForm.Close()
         End Try
+        ' The end marker ends the excluded text in any case: the rules after it are parsed.
+        xForm = OpenSheet("/*hack-start*/" & vbLf & "odd {{{" & vbLf & "/*HACK-END*/" & vbLf & "b { top:0; }" & vbLf)
+        Try
+            Dim xText As String = SaveText(xForm)
+            Assert.Contains("odd {{{" & vbLf & "/*HACK-END*/" & vbLf & "b{" & vbLf & "    top:0;" & vbLf & "}", xText)
+        Finally
+            xForm.Close()
+        End Try
     End Sub
 
 End Class

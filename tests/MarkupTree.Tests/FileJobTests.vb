@@ -325,6 +325,12 @@ Public Class FileJobTests
         ' Opening a file that is open in another window opens no new window.
         OpenByMenu(xForm, xPath)
         Assert.Equal("", xForm.App.OpenFilePath)
+        ' A window started while a dialog is up (a second start of the program) closes at once
+        ' and is not counted.
+        gDaialogFlag = True
+        Call New FormMarkupMain().Show()
+        Application.DoEvents()
+        gDaialogFlag = False
         Assert.Equal(2, gForms.Count)
         Assert.Empty(Messages)
     End Sub

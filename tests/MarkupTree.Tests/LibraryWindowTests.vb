@@ -34,6 +34,10 @@ Public Class LibraryWindowTests
             xLib.mnuFullTextSearch.PerformClick()
             xLib.txtSearch.Text = "class=""box"
             Assert.Equal({"i8fbox|div html"}, Listed(xLib))
+            ' A backslash in the search text is matched as itself.
+            Register(xLib, "i8fesc", "js", "alert(""a\nb"");")
+            xLib.txtSearch.Text = "a\nb"
+            Assert.Equal({"i8fesc|js"}, Listed(xLib))
             Assert.Equal(1, gSqlLib.GetRecordCount("select count(*) from Tag where TagName = 'ul'"))
         Finally
             CloseAll(xMain, xLib)

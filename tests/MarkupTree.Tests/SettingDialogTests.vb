@@ -189,18 +189,32 @@ Public Class SettingDialogTests
         Directory.CreateDirectory(xFolder)
         Dim xFile As String = Path.Combine(xFolder, "page.html")
         File.WriteAllText(xFile, "<html><body><div class=""a""><p>Hello <span>x</span></p></div></body></html>")
+        Dim xRows As String = Nothing
         Try
             InSettingDialog(xMain,
                 Sub(d)
                     SelectNode(d, "")
                     d.chkBackup.Checked = False
                     d.chkFirstSaveCheck.Checked = False
+                    d.chkHighLevelSetting.Checked = True
                     SelectNode(d, "マークアップ設定/タイプ別設定/標準/入出力設定")
                     d.rdoTagUpperCase.Checked = True
                     d.txtIndentLength.Text = "4"
                     d.tabWriteSetting.SelectedIndex = 2
                     d.txtNotBreakTag.Text = "span"
                     d.btnAddNotBreak.PerformClick()
+                    ' Rows selected together move up together; rows already at the top stay.
+                    d.tabWriteSetting.SelectedIndex = 3
+                    For Each xTarget As String In {"r1", "r2", "r3"}
+                        d.txtReadReplaceTarget.Text = xTarget
+                        d.btnReadReplaceAdd.PerformClick()
+                    Next
+                    d.livReadReplace.SelectedItems.Clear()
+                    d.livReadReplace.Items(1).Selected = True
+                    d.livReadReplace.Items(2).Selected = True
+                    d.btnReadReplaceUp.PerformClick()
+                    d.btnReadReplaceUp.PerformClick()
+                    xRows = String.Join("|", d.livReadReplace.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
                     d.btnOk.PerformClick()
                 End Sub)
             CallPrivate(xMain, "OpenFile", xFile)
@@ -209,6 +223,7 @@ Public Class SettingDialogTests
             Assert.Equal("<HTML>|    <BODY>|        <DIV CLASS=""a"">|            <P>|                Hello|                <SPAN>x</SPAN>|            </P>|        </DIV>|    </BODY>|</HTML>",
                          String.Join("|", File.ReadAllLines(xFile)))
             Assert.False(Directory.Exists(Path.Combine(xFolder, "backup_markuptree")))
+            Assert.Equal("r2|r3|r1", xRows)
         Finally
             xMain.Close()
             RestoreSettings(xBefore)

@@ -109,7 +109,7 @@ Public Class ToolDialogTests
     Public Sub BatchEditAppliesEachOperationToCheckedTagsOnly()
         Dim xForm As FormMarkupMain = Start()
         Try
-            Assert.True(xForm.LoadSource(WriteFile("b.html", "<div><p class=""a b"" id=""x"">t</p><p class=""a"">u</p><span class=""a"">v</span></div>")))
+            Assert.True(xForm.LoadSource(WriteFile("b.html", "<div><p class=""a b"" id=""x"">t</p><p class=""xb a"">u</p><span class=""a"">v</span></div>")))
             Dim xSteps As New List(Of String)
             WhenShown(Of FormAttributeEditor)(
                 Sub(f)
@@ -144,7 +144,7 @@ Public Class ToolDialogTests
             xForm.mnuAttributeEditor.PerformClick()
             Assert.Empty(Messages)
             Assert.Equal({
-                "<div><p class=""a"" id=""x""><p class=""a""><span class=""a"">",
+                "<div><p class=""a"" id=""x""><p class=""xb a""><span class=""a"">",
                 "<div><p class=""c d"" id=""x"" title=""t""><p class=""c d"" title=""t""><span class=""a"">",
                 "<div><h2 class=""c d"" title=""t""><h2 class=""c d"" title=""t""><span class=""a"">",
                 "<div><h2 class=""c d"" title=""t""><h2><span class=""a"">"}, xSteps.ToArray())
@@ -160,10 +160,16 @@ Public Class ToolDialogTests
         Dim xForm As FormMarkupMain = Start()
         Try
             xForm.ToolStripSourceType.Text = "CSS"
-            Assert.True(xForm.LoadSource(WriteFile("c.css", ".a { color: red; }" & vbLf & ".b { color: blue; }" & vbLf)))
+            Assert.True(xForm.LoadSource(WriteFile("c.css", ".a { color: red; border: 1px solid red; }" & vbLf & ".b { color: blue; }" & vbLf)))
             Dim xList As String() = Nothing
+            Dim xPartial As String = Nothing
             WhenShown(Of FormAttributeEditor)(
                 Sub(f)
+                    ' A partial delete takes the word out and keeps its neighbours apart.
+                    CheckOnly(f.lstIdent, 0)
+                    SetGrid(f.grdCssProperty, "border", "solid")
+                    f.mnuUpdateAttributePartialDelete.PerformClick()
+                    xPartial = Items(f.lstIdent)(0)
                     CheckOnly(f.lstIdent, 1)
                     f.txtSelector.Text = ".a"
                     f.mnuUpdateIdent.PerformClick()
@@ -171,6 +177,7 @@ Public Class ToolDialogTests
                     f.btnClose.PerformClick()
                 End Sub)
             xForm.mnuAttributeEditor.PerformClick()
+            Assert.Equal(".a{color:red; border:1px red;}", xPartial)
             Assert.Equal(2, xList.Length)
             Assert.StartsWith(".b", xList(1))
             Assert.Contains(Messages, Function(m) m.StartsWith("重複するセレクタがあったため"))
@@ -264,6 +271,15 @@ Public Class ToolDialogTests
             xForm.mnuVTagBatchReplace.PerformClick()
             Assert.Contains(Messages, Function(m) m.StartsWith("仮想タグ「vcommon」が入れ子になっているか"))
             Assert.Null(gFormVTagBatchReplace)
+
+            ' A start tag whose end tag the check does not take (the tree takes it in any case) is
+            ' refused too; a comment starting with the marker in another case keeps its text.
+            Discard(xForm)
+            xForm = StartAlone()
+            Assert.True(xForm.LoadSource(WriteFile("u.html", "<p>1</p><!--#tag vcommon name=""a"" --><i>x</i><!--#tag /VCOMMON --><!--#TAG b-->")))
+            Assert.Contains("<!--#TAG b-->", xForm.App.CopySource(xForm.App.TreeCtrl.GetNode("Top"), AppBaseApplicationClass.enumSaveFileCheckMode.None))
+            Assert.False(New FormVTagBatchReplace With {.App = xForm.App}.DispTag())
+            Assert.Contains(Messages, Function(m) m.StartsWith("仮想タグ「vcommon」が入れ子になっているか"))
         Finally
             Discard(xForm)
         End Try
@@ -296,6 +312,17 @@ Public Class ToolDialogTests
                 xSearch.DispWord(.Data, xBox)
             End With
             Assert.Equal({"lead"}, Items(xSearch.lstWords))
+
+            ' A style block's @import is read from the page's folder, beside the block's own classes.
+            Dim xStyled As String = WriteFile("s.html", "<html><head><style>@import ""more.css"";" & vbLf & ".inl { color: red; }</style></head><body><p class=""x"">t</p></body></html>")
+            File.WriteAllText(Path.Combine(Path.GetDirectoryName(xStyled), "more.css"), ".extra { color: red; }" & vbLf)
+            Assert.True(xForm.LoadSource(xStyled))
+            With xForm.App.CssClassList
+                .Clear()
+                .GetCssClassList(xForm.App.Setting, ".")
+                Assert.True(.Data.Exists("extra"))
+                Assert.True(.Data.Exists("inl"))
+            End With
             Assert.Empty(Messages)
         Finally
             xForm.Close()
@@ -451,12 +478,16 @@ Public Class ToolDialogTests
                     f.txtTargetLevel.Text = "2"
                     f.ToolStripButton2.PerformClick()
                     xList = xList.Concat(Items(f.lstIdent)).ToArray()
+                    ' A level given twice, or after a space, is taken once.
+                    f.txtTargetLevel.Text = "2,2, 3"
+                    f.ToolStripButton2.PerformClick()
+                    xList = xList.Concat(Items(f.lstIdent)).ToArray()
                     f.btnClose.PerformClick()
                 End Sub)
             xForm.mnuAttributeEditor.PerformClick()
             Assert.Empty(Messages)
             Assert.Equal({200, 100}, xWidths)
-            Assert.Equal({"<span>", "<div>"}, xList)
+            Assert.Equal({"<span>", "<div>", "<div>", "<p>", "<span>"}, xList)
         Finally
             xForm.Close()
         End Try
