@@ -220,15 +220,15 @@ Public Class AppMarkupMenuClass
         ' The feature flags are read once here, and every switch below uses these copies.
         ' DirectCast throws InvalidCastException unless mApp is an AppMarkupApplicationClass,
         ' which is the type the constructor stores.
-        Dim tmp6 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupScript")
-        Dim tmp7 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupStyle")
+        Dim vScriptEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupScript")
+        Dim vStyleEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupStyle")
 
-        Dim tmp1 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupAsp")
-        Dim tmp2 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupPhp")
-        Dim tmp3 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupExclamation")
-        Dim tmp4 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupQuestion")
-        Dim tmp5 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupConditionalSelction")
-        Dim tmp8 As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkVirtualTag")
+        Dim vAspEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupAsp")
+        Dim vPhpEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupPhp")
+        Dim vExclamationEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupExclamation")
+        Dim vQuestionEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupQuestion")
+        Dim vConditionalSectionEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkMarkupConditionalSelction")
+        Dim vVirtualTagEnabled As Boolean = DirectCast(mApp, AppMarkupApplicationClass).GetMarkupItemEnabled("chkVirtualTag")
 
         Dim mEnable As Boolean
         Dim mnuParent As System.Windows.Forms.ToolStripMenuItem
@@ -258,10 +258,10 @@ Public Class AppMarkupMenuClass
             Call MenuItemSwitch(.Items("InsertSeparator"), True)
 
             'script style
-            Call MenuItemSwitch(.Items("ScriptInsert"), tmp6)
+            Call MenuItemSwitch(.Items("ScriptInsert"), vScriptEnabled)
             ' The script and style items start from their feature flags here. The tag-name check
             ' further down narrows them to SCRIPT and STYLE tag nodes.
-            Call MenuItemSwitch(.Items("StyleInsert"), tmp7)
+            Call MenuItemSwitch(.Items("StyleInsert"), vStyleEnabled)
 
             'その他の挿入(&S)
             mnuParent = .Items("OtherInsert")
@@ -270,23 +270,23 @@ Public Class AppMarkupMenuClass
             ' Each "other insert" submenu is shown only when its markup feature is enabled. Its
             ' child items are switched separately below, based on the node, so the children's
             ' state is set even while the submenu is hidden.
-            Call MenuItemSwitch(mnuParent2, tmp1)
+            Call MenuItemSwitch(mnuParent2, vAspEnabled)
             'PHPの挿入(&P)
             mnuParent2 = mnuParent.DropDownItems("PHPInnerScript")
-            Call MenuItemSwitch(mnuParent2, tmp2)
+            Call MenuItemSwitch(mnuParent2, vPhpEnabled)
             '!宣言の挿入(&E)
             mnuParent2 = mnuParent.DropDownItems("Exclamation")
-            Call MenuItemSwitch(mnuParent2, tmp3)
+            Call MenuItemSwitch(mnuParent2, vExclamationEnabled)
             '?宣言の挿入(&Q)
             mnuParent2 = mnuParent.DropDownItems("Question")
-            Call MenuItemSwitch(mnuParent2, tmp4)
+            Call MenuItemSwitch(mnuParent2, vQuestionEnabled)
             '条件セクションの挿入(&C)
             mnuParent2 = mnuParent.DropDownItems("ConditionalSection")
-            Call MenuItemSwitch(mnuParent2, tmp5)
+            Call MenuItemSwitch(mnuParent2, vConditionalSectionEnabled)
 
             '仮想タグの挿入(&V)
             mnuParent2 = mnuParent.DropDownItems("VirtualTag")
-            Call MenuItemSwitch(mnuParent2, tmp8)
+            Call MenuItemSwitch(mnuParent2, vVirtualTagEnabled)
 
             '-----------------
             'ノードの有無あり
@@ -532,13 +532,13 @@ Public Class AppMarkupMenuClass
 
             'スクリプトタグの場合
             If vTreeNode.Tag = "TagType" AndAlso mTextType = "SCRIPT" Then
-                If tmp6 = True Then
+                If vScriptEnabled = True Then
                     'スクリプト以外は表示しない
                     Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("ScriptInsert"), True)
                 End If
                 Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("StyleInsert"), False)
             ElseIf vTreeNode.Tag = "TagType" AndAlso mTextType = "STYLE" Then
-                If tmp7 = True Then
+                If vStyleEnabled = True Then
                     'スタイルシートの場合
                     'スタイル以外は表示しない
                     Call MenuItemSwitch(MyClass.mContextMenuStrip.Items("StyleInsert"), True)
