@@ -17,11 +17,11 @@ Public Class AppCssNodeSelectClass
     Protected Overrides Function CheckConditionSub(ByVal vNodeData As DataClass, ByVal vConditionData As DataClass, ByVal vDirect As Boolean) As Boolean
         Dim vTempData As DataClass
         Dim vFind As Boolean
-        Dim vGALNERELText As String
+        Dim vTargetText As String
 
         vTempData = New DataClass
         vFind = False
-        vGALNERELText = ""
+        vTargetText = ""
 
         ' Kinds are tried in this order and only the first present one is used; a TopType node
         ' never matches and leaves the text empty.
@@ -47,42 +47,42 @@ Public Class AppCssNodeSelectClass
                             Next
                         End With
                     End If
-                    vGALNERELText = .Thread("txtSelector").DataValue("Text") & "{" & vTempData.GetAllDataValue(" ") & "}"
+                    vTargetText = .Thread("txtSelector").DataValue("Text") & "{" & vTempData.GetAllDataValue(" ") & "}"
                 End With
 
                 '検索対象がセレクタなら
                 If vConditionData.Thread("chkCssSelector").DataValue("Checked") = Boolean.TrueString Then
 
                     '一致した場合
-                    If SearchString(vGALNERELText, vConditionData) Then
+                    If SearchString(vTargetText, vConditionData) Then
                         vFind = True
                     End If
                 End If
             ElseIf .Exists("TopType") Then
             ElseIf .Exists("CommentType") Then
-                vGALNERELText = .Thread("CommentType").Thread("txtComment").DataValue("Text")
+                vTargetText = .Thread("CommentType").Thread("txtComment").DataValue("Text")
                 '検索対象がコメントなら
                 If vConditionData.Thread("chkCssComment").DataValue("Checked") = Boolean.TrueString Then
                     '一致した場合
-                    If SearchString(vGALNERELText, vConditionData) Then
+                    If SearchString(vTargetText, vConditionData) Then
                         vFind = True
                     End If
                 End If
             ElseIf .Exists("AtRuleType") Then
-                vGALNERELText = .Thread("AtRuleType").Thread("txtAtRule").DataValue("Text")
+                vTargetText = .Thread("AtRuleType").Thread("txtAtRule").DataValue("Text")
                 '検索対象がAtRuleなら
                 If vConditionData.Thread("chkCssAtRule").DataValue("Checked") = Boolean.TrueString Then
                     '一致した場合
-                    If SearchString(vGALNERELText, vConditionData) Then
+                    If SearchString(vTargetText, vConditionData) Then
                         vFind = True
                     End If
                 End If
             ElseIf .Exists("ExclusionType") Then
-                vGALNERELText = .Thread("ExclusionType").Thread("txtExclusion").DataValue("Text")
+                vTargetText = .Thread("ExclusionType").Thread("txtExclusion").DataValue("Text")
                 '検索対象が解釈除外文字列なら
                 If vConditionData.Thread("chkCssExclusion").DataValue("Checked") = Boolean.TrueString Then
                     '一致した場合
-                    If SearchString(vGALNERELText, vConditionData) Then
+                    If SearchString(vTargetText, vConditionData) Then
                         vFind = True
                     End If
                 End If
@@ -91,7 +91,7 @@ Public Class AppCssNodeSelectClass
 
         ' The built text is kept even when the kind is not searched or did not match.
         If vDirect Then
-            mTargetString = vGALNERELText
+            mTargetString = vTargetText
         End If
 
         Return vFind

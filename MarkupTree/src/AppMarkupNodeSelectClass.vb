@@ -10,8 +10,8 @@ Public Class AppMarkupNodeSelectClass
     ''' </summary>
     Protected Overrides Function CheckConditionSub(vNodeData As VB.DataClass, vConditionData As VB.DataClass, vDirect As Boolean) As Boolean
         Dim Data As New VB.DataClass
-        Dim mCheck As Boolean = False
-        Dim mTargetString As String = ""
+        Dim vFind As Boolean = False
+        Dim vTargetString As String = ""
 
         With vNodeData
             If (.Exists("TagType")) _
@@ -49,10 +49,10 @@ Public Class AppMarkupNodeSelectClass
                 End If
                 ' Tag text and attributes are joined with spaces, so tag div with id x and a bare
                 ' hidden gives <div id="x" hidden>.
-                mTargetString = "<" + Data.GetAllDataValue(" ") + ">"
+                vTargetString = "<" + Data.GetAllDataValue(" ") + ">"
                 With vConditionData.Thread("chkTag")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ' A top node has no text to build, so it never matches. Because the ElseIf chain stops
@@ -60,59 +60,59 @@ Public Class AppMarkupNodeSelectClass
             ' searched.
             ElseIf .Exists("TopType") Then
             ElseIf .Exists("CommentType") Then
-                mTargetString = .Thread("CommentType").Thread("txtComment").DataValue("Text")
+                vTargetString = .Thread("CommentType").Thread("txtComment").DataValue("Text")
                 With vConditionData.Thread("chkComment")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("InnerScriptType") Then
-                mTargetString = .Thread("InnerScriptType").Thread("txtInnerScript").DataValue("Text")
+                vTargetString = .Thread("InnerScriptType").Thread("txtInnerScript").DataValue("Text")
                 With vConditionData.Thread("chkInnerScript")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("TextType") Then
-                mTargetString = .Thread("TextType").Thread("txtText").DataValue("Text")
+                vTargetString = .Thread("TextType").Thread("txtText").DataValue("Text")
                 With vConditionData.Thread("chkText")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("ScriptType") Then
-                mTargetString = .Thread("ScriptType").Thread("txtScript").DataValue("Text")
+                vTargetString = .Thread("ScriptType").Thread("txtScript").DataValue("Text")
                 With vConditionData.Thread("chkScript")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("StyleType") Then
-                mTargetString = .Thread("StyleType").Thread("txtStyle").DataValue("Text")
+                vTargetString = .Thread("StyleType").Thread("txtStyle").DataValue("Text")
                 With vConditionData.Thread("chkStyle")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("ExclamationType") Then
-                mTargetString = .Thread("ExclamationType").Thread("txtExclamation").DataValue("Text")
+                vTargetString = .Thread("ExclamationType").Thread("txtExclamation").DataValue("Text")
                 With vConditionData.Thread("chkExclamation")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("QuestionType") Then
-                mTargetString = .Thread("QuestionType").Thread("txtQuestion").DataValue("Text")
+                vTargetString = .Thread("QuestionType").Thread("txtQuestion").DataValue("Text")
                 With vConditionData.Thread("chkQuestion")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             ElseIf .Exists("ConditionalSectionType") Then
-                mTargetString = .Thread("ConditionalSectionType").Thread("txtConditionalSection").DataValue("Text")
+                vTargetString = .Thread("ConditionalSectionType").Thread("txtConditionalSection").DataValue("Text")
                 With vConditionData.Thread("chkConditionalSection")
                     If .DataValue("Checked") = "True" Then
-                        mCheck = SearchString(mTargetString, vConditionData)
+                        vFind = SearchString(vTargetString, vConditionData)
                     End If
                 End With
             End If
@@ -121,10 +121,10 @@ Public Class AppMarkupNodeSelectClass
         ' The text is remembered whether or not it matched or was searched at all. A top node or
         ' an unknown kind leaves it as an empty string.
         If vDirect Then
-            Me.mTargetString = mTargetString
+            Me.mTargetString = vTargetString
         End If
 
-        Return mCheck
+        Return vFind
     End Function
 
 End Class
