@@ -470,28 +470,27 @@ Public Class FormSelect
         'DataClassオブジェクトに見やすい名前でアクセス
         With vData
 
-            Dim mDC As ListBoxItemClass
+            Dim vItem As ListBoxItemClass
 
             '条件に一致するか?
             If mcNodeSelect.CheckCondition(vData) Then
 
                 'チェックを変更する
-                mDC = New ListBoxItemClass
+                vItem = New ListBoxItemClass
                 ' TargetString is read right after CheckCondition returned true for this same
                 ' node.
-                mDC.Add(mApp.FilterNodeText(mcNodeSelect.TargetString), mTreeCtrl.GetNode(vData.GetPathOfKey("")))
+                vItem.Add(mApp.FilterNodeText(mcNodeSelect.TargetString), mTreeCtrl.GetNode(vData.GetPathOfKey("")))
 
                 'プレビュー一覧に追加
-                Me.lstIdent.Items.Add(mDC)
+                Me.lstIdent.Items.Add(vItem)
             End If
 
             'スレッド数分再帰
-            For Each e As String In .Key
+            For Each vKey As String In .Key
                 ' Only child entries of thread type are walked, and any key ending in "Type" is
                 ' skipped, so nodes under such keys are never tested or listed.
-                If .DataType(e) = DataClass.eDataType.Thread AndAlso Strings.Right(e, 4) <> "Type" Then
-                    Dim o As DataClass = .Thread(e)
-                    PreviewCheckAllTag(o)
+                If .DataType(vKey) = DataClass.eDataType.Thread AndAlso Strings.Right(vKey, 4) <> "Type" Then
+                    PreviewCheckAllTag(.Thread(vKey))
                 End If
             Next
 
@@ -523,12 +522,11 @@ Public Class FormSelect
             End If
 
             'スレッド数分再帰
-            For Each e As String In .Key
+            For Each vKey As String In .Key
                 ' This must use the same filter as the preview walk, or the preview list and the
                 ' nodes actually checked will differ.
-                If .DataType(e) = DataClass.eDataType.Thread AndAlso Strings.Right(e, 4) <> "Type" Then
-                    Dim o As DataClass = .Thread(e)
-                    CheckAllTag(o)
+                If .DataType(vKey) = DataClass.eDataType.Thread AndAlso Strings.Right(vKey, 4) <> "Type" Then
+                    CheckAllTag(.Thread(vKey))
                 End If
             Next
 
