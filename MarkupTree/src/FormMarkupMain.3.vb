@@ -287,11 +287,11 @@ Partial Public Class FormMarkupMain
             If e.Data.GetDataPresent(GetType(System.String)) Then
                 ' The drag image is hidden while the drop is processed and shown again afterwards.
                 MarkupTreeLib.BelvoRo.VB.ImageListClass.ImageList_DragShowNolock(False)
-                Dim v As String
+                Dim vDropText As String
                 Dim vTree As TreeView = CType(sender, TreeView)
                 Dim vTargetNode As TreeNode
 
-                v = e.Data.GetData(GetType(System.String))
+                vDropText = e.Data.GetData(GetType(System.String))
 
                 'ドロップした先にあるノードを取得する
                 vTargetNode = vTree.GetNodeAt(vTree.PointToClient(New Point(e.X, e.Y)))
@@ -317,21 +317,21 @@ Partial Public Class FormMarkupMain
                                 ' Otherwise the paste is only recorded in gDragAction,
                                 ' gDragTarget, gDragSourceString and gDropForm for later handling.
                                 If mDragNode Is Nothing Then
-                                    App.PasteSource(vTargetNode, v)
+                                    App.PasteSource(vTargetNode, vDropText)
                                 Else
                                     gDragAction = enumDragAction.ePaste
                                     gDragTarget = vTargetNode
-                                    gDragSourceString = v
+                                    gDragSourceString = vDropText
                                     gDropForm = Me
                                 End If
                             End If
                         Else
                             If mDragNode Is Nothing Then
-                                App.InsertSourcePaste(vTargetNode.Index, vTargetNode.Parent, v, "")
+                                App.InsertSourcePaste(vTargetNode.Index, vTargetNode.Parent, vDropText, "")
                             Else
                                 gDragAction = enumDragAction.eInsert
                                 gDragTarget = vTargetNode
-                                gDragSourceString = v
+                                gDragSourceString = vDropText
                                 gDropForm = Me
                             End If
                         End If
