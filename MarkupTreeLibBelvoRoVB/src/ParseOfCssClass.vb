@@ -385,9 +385,7 @@ Public Class ParseOfCssClass
                 Exit While
             End If
 
-            Dim vOne As String = _Property(vThread.Thread("Property").CreateThread(""))
-
-            ret += vOne
+            ret += _Property(vThread.Thread("Property").CreateThread(""))
         End While
 
         Return ret

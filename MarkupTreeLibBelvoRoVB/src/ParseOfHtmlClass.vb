@@ -203,11 +203,11 @@ Public Class ParseOfHtmlClass
                           Or Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE) _
                           Or Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH)
 
-                    Dim work3 As DataClass
+                    Dim wAttributeNames As DataClass
                     ' Names and values go to separate "AttributeName" and "AttributeValue"
                     ' threads and are paired only by order. Every recorded name therefore
                     ' needs exactly one value entry, empty when the attribute has none.
-                    work3 = work.CreateThread("AttributeName")
+                    wAttributeNames = work.CreateThread("AttributeName")
 
                     If Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
                         sAttributeName = mToken.Str
@@ -219,12 +219,12 @@ Public Class ParseOfHtmlClass
                             sRet &= mToken.Str
                             MoveNext()
                             If Match(StringTokenizerOfHtmlClass.TokenDef.eSTRING) Then
-                                work3.AddData(sAttributeName, "")
+                                wAttributeNames.AddData(sAttributeName, "")
                                 work.CreateThread("AttributeValue").AddData(mToken.Str, "")
                                 sRet &= mToken.Str
                                 MoveNext()
                             ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
-                                work3.AddData(sAttributeName, "")
+                                wAttributeNames.AddData(sAttributeName, "")
                                 work.CreateThread("AttributeValue").AddData(mToken.Str, "")
                                 sRet &= mToken.Str
                                 MoveNext()
@@ -232,20 +232,20 @@ Public Class ParseOfHtmlClass
                                 Throw New Exception(GetErrorString("属性の値が不正です。"))
                             End If
                         ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eIDENT) Then
-                            work3.AddData(sAttributeName, "")
+                            wAttributeNames.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                         ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSTRING) Then
-                            work3.AddData(sAttributeName, "")
+                            wAttributeNames.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                         ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
-                            work3.AddData(sAttributeName, "")
+                            wAttributeNames.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                             If mEmptyElementShashMode Then
                                 mEndTagFlag = True
                                 work.AddData("True", "Empty")
                             End If
                         ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eGT) Then
-                            work3.AddData(sAttributeName, "")
+                            wAttributeNames.AddData(sAttributeName, "")
                             work.CreateThread("AttributeValue").AddData("", "")
                             mTextArea = True
                             mCloseTag = True
@@ -263,7 +263,7 @@ Public Class ParseOfHtmlClass
                     ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSPACE) Then
                         MoveNext()
                     Else
-                        work3.AddData("", "")
+                        wAttributeNames.AddData("", "")
                         work.CreateThread("AttributeValue").AddData(mToken.Str, "")
                         sRet = AddString(sRet, mToken.Str)
                         MoveNext()
@@ -643,9 +643,7 @@ Public Class ParseOfHtmlClass
             sToken = mToken.Str
         End If
 
-        Dim sRet As String = "文法エラー:" & vMeassage & "対象:" & sToken & " 行:" & CStr(mToken.LineCount) & " 列:" & CStr(mToken.ColumnCount)
-
-        Return sRet
+        Return "文法エラー:" & vMeassage & "対象:" & sToken & " 行:" & CStr(mToken.LineCount) & " 列:" & CStr(mToken.ColumnCount)
 
     End Function
 End Class
@@ -713,10 +711,10 @@ Public Class SqlBlockClass
             ' vOperator are inserted as given.
             Select Case vType
                 Case SqlCreateClass.enumDataType.T_STRING
-                    Dim s As New Regex("like", RegexOptions.IgnoreCase)
+                    Dim vLikeRegex As New Regex("like", RegexOptions.IgnoreCase)
                     ' The pattern matches "like" anywhere in the operator, case-insensitively,
                     ' so "NOT LIKE" also goes through EscapeLike with vLikeFormat.
-                    If s.Match(vOperator).Success Then
+                    If vLikeRegex.Match(vOperator).Success Then
                         mData.AddData("(" & vItemName & " " & vOperator & " " & mRefSqlCreate.SqlModule.EscapeLike(vValue, vLikeFormat) & ")", "")
                     Else
                         mData.AddData("(" & vItemName & " " & vOperator & " " & mRefSqlCreate.SqlModule.EscapeString(vValue) & ")", "")
