@@ -401,7 +401,7 @@ Public MustInherit Class AppBasePropertyClass
         mGridProperty.Rows.Insert(xInt, 1)
         mGridProperty.Rows(xInt).Cells(0).Value = ""
         mGridProperty.Rows(xInt).Cells(1).Value = ""
-        mGridProperty.Rows(xInt).Cells(2).Value = CBool(False)
+        mGridProperty.Rows(xInt).Cells(2).Value = False
     End Sub
 
 #Region "IDisposable Support"

@@ -12,7 +12,7 @@ Public Class AppCssApplicationClass
         ' it.
         mDispTree = New AppCssDispTreeClass(mForm, Me, mTreeCtrl, mMsg, mSetting)
 
-        SetGridViewColumn(CType(mForm.grdCssProperty, DataGridView))
+        SetGridViewColumn(mForm.grdCssProperty)
 
         mFormIncrementalSearch = New FormIncrementalSearch
 
@@ -329,7 +329,7 @@ Public Class AppCssApplicationClass
             ' line, and the last loaded row is then taken for it.
             .grdCssProperty.Rows.Clear()
             .grdCssProperty.Columns.Clear()
-            SetGridViewColumn(CType(.grdCssProperty, DataGridView))
+            SetGridViewColumn(.grdCssProperty)
             .UpdateGrid = CanPaint
             .txtSelector.Text = ""
         End With
@@ -525,7 +525,7 @@ Public Class AppCssApplicationClass
             SaveFile(mSetting, 1, 1, enumSaveFileCheckMode.None)
             mFs.CloseWriterHandle()
             mOpenFilePath = vFilePath
-            CType(mForm, FormMarkupMain).Text = System.IO.Path.GetFileName(mOpenFilePath) & " - MarkupTree"
+            mForm.Text = System.IO.Path.GetFileName(mOpenFilePath) & " - MarkupTree"
             mForm.TreeView1.Nodes("Top").Text = System.IO.Path.GetFileName(mOpenFilePath)
             mForm.SaveAndShowNodeAndPanel(mForm.TreeView1.SelectedNode)
 

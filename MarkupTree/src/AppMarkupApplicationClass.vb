@@ -1948,13 +1948,13 @@ Public Class AppMarkupApplicationClass
     ''' IdentTextRemoveHandler.
     ''' </summary>
     Public Overrides Sub IdentTextAddHandler(vTextBox As TextBox)
-        AddHandler CType(vTextBox, TextBox).KeyUp, AddressOf txtTag_KeyUp
+        AddHandler vTextBox.KeyUp, AddressOf txtTag_KeyUp
         AddHandler vTextBox.PreviewKeyDown, AddressOf mIdentText_PreviewKeyDown
         AddHandler vTextBox.KeyPress, AddressOf mIdentText_KeyPress
 
     End Sub
     Public Overrides Sub IdentTextRemoveHandler(vTextBox As TextBox)
-        RemoveHandler CType(vTextBox, TextBox).KeyUp, AddressOf txtTag_KeyUp
+        RemoveHandler vTextBox.KeyUp, AddressOf txtTag_KeyUp
         RemoveHandler vTextBox.PreviewKeyDown, AddressOf mIdentText_PreviewKeyDown
         RemoveHandler vTextBox.KeyPress, AddressOf mIdentText_KeyPress
 

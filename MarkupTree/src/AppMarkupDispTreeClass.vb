@@ -92,7 +92,7 @@ Public Class AppMarkupDispTreeClass
                             'ファイルを開いた時の処理
                             'トップノード追加
                             xWkNode = mTreeCtrl.AddNode(vTreeNodes, "Top", Path.GetFileName(vFileName), "Top")
-                            CType(mForm, FormMarkupMain).Text = vFileName & " - MarkupTree"
+                            mForm.Text = vFileName & " - MarkupTree"
                             xWkNode.ForeColor = GetColorInSettingType("ツリーのトップノード")
 
                             If xHtmlTagNode Is Nothing Then
@@ -275,11 +275,11 @@ Public Class AppMarkupDispTreeClass
                                 ' text stays empty and the label keeps its previous value, which
                                 ' is what gets stored.
                                 If Regex.Match(vData.Thread(xBlockKey).DataValue("Tag"), "<\?(?:.|\n)*\?>").Success = True Then
-                                    CType(mForm, FormMarkupMain).lblInnerScript.Text = "PHP"
+                                    mForm.lblInnerScript.Text = "PHP"
                                     strInnerScript = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "<\?((?:.|\n)*)\?>", RegexOptions.None)
                                 ElseIf Regex.Match(vData.Thread(xBlockKey).DataValue("Tag"), "<%(?:.|\n)*%>").Success = True Then
-                                    CType(mForm, FormMarkupMain).lblInnerScript.Text = "ASP"
+                                    mForm.lblInnerScript.Text = "ASP"
                                     strInnerScript = CommonLibClass.GetStringWithRegEx(
                                             vData.Thread(xBlockKey).DataValue("Tag"), "<%((?:.|\n)*)%>", RegexOptions.None)
                                 End If
@@ -291,7 +291,7 @@ Public Class AppMarkupDispTreeClass
                                 xTagName = mSetting.CreateThreadOfPath(mTreeCtrl.GetFullPathOfKey(xWkNode), DataClass.eKeyType.Name).
                                         CreateThread("InnerScriptType").CreateThread("lblInnerScript")
                                 xTagName.AddData("TextBox", "Type")
-                                xTagName.AddData(CType(mForm, FormMarkupMain).lblInnerScript.Text, "Text")
+                                xTagName.AddData(mForm.lblInnerScript.Text, "Text")
                                 xWkNode.ForeColor = GetColorInSettingType("ツリーのASP,PHPノード")
                                 xWkNode = Nothing
                             End With
@@ -435,7 +435,7 @@ Public Class AppMarkupDispTreeClass
         Dim stlSetType As String
         Dim xName As DataClass
 
-        stlSetType = mApp.ExistsSettingType(CType(mForm, FormMarkupMain).ToolStripWriteSetting.Text)
+        stlSetType = mApp.ExistsSettingType(mForm.ToolStripWriteSetting.Text)
         '属性表示順位の設定
         mDispAttribute.Clear()
         If stlSetType.Length > 0 Then
@@ -480,7 +480,7 @@ Public Class AppMarkupDispTreeClass
 
     Private Function GetAttributeFromDataGrid() As String
         Dim xRet As DataClass = New DataClass
-        For Each row As DataGridViewRow In CType(mForm, FormMarkupMain).grdMarkupProperty.Rows
+        For Each row As DataGridViewRow In mForm.grdMarkupProperty.Rows
             ' Rows without an attribute name are skipped.
             If row.Cells(0).Value <> "" And row.Cells(0).Value IsNot Nothing Then
                 Dim EmptyElement As String
@@ -497,11 +497,11 @@ Public Class AppMarkupDispTreeClass
                     Value = row.Cells(1).Value
                 End If
                 If mDispAttribute.ContainsKey("*") = True Then
-                    GetAttributeSub(CType(mForm, FormMarkupMain).txtTag.Text.ToUpper(), mDispAttribute("*"), row.Cells(0).Value, Value,
+                    GetAttributeSub(mForm.txtTag.Text.ToUpper(), mDispAttribute("*"), row.Cells(0).Value, Value,
                             EmptyElement, xRet)
                 End If
                 If mDispAttribute.ContainsKey(CType(row.Cells(0).Value, String).ToUpper()) = True Then
-                    GetAttributeSub(CType(mForm, FormMarkupMain).txtTag.Text.ToUpper(), mDispAttribute(CType(row.Cells(0).Value, String).ToUpper()), row.Cells(0).Value,
+                    GetAttributeSub(mForm.txtTag.Text.ToUpper(), mDispAttribute(CType(row.Cells(0).Value, String).ToUpper()), row.Cells(0).Value,
                             Value, EmptyElement, xRet)
                 End If
             End If
@@ -534,7 +534,7 @@ Public Class AppMarkupDispTreeClass
         End If
         ' UpdateGrid stays True while the label is rebuilt and is reset in Finally even when the
         ' exception is rethrown.
-        CType(mForm, FormMarkupMain).UpdateGrid = True
+        mForm.UpdateGrid = True
         Try
             ' The trailing backslash is removed so the $-anchored patterns below see the node name
             ' last, e.g. "\Top\HtmlTag3\" becomes "\Top\HtmlTag3".
@@ -547,7 +547,7 @@ Public Class AppMarkupDispTreeClass
                                 Regex.Match(wkPanelFullPathKey, "VirtualTag\d*$").Success = True Then
                         Dim stlAttribute As DataClass = New DataClass
                         'grdMarkupPropertyの場合
-                        stlAttribute.AddData(CType(mForm, FormMarkupMain).txtTag.Text, "")
+                        stlAttribute.AddData(mForm.txtTag.Text, "")
                         stlAttribute.AddData(GetAttributeFromDataGrid(), "")
                         strTmp = mApp.FilterNodeText(stlAttribute.GetAllDataValue(" "))
                         '要素と仮想要素が重複して設定されない事が前提。
@@ -557,29 +557,29 @@ Public Class AppMarkupDispTreeClass
                             .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーの仮想要素ノード")
                         End If
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\Comment\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtComment.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtComment.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = Color.Green
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーのコメントノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\InnerScript\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtInnerScript.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtInnerScript.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーのASP,PHPノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\HtmlText\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtText.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtText.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーのテキストノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\Script\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtScript.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtScript.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーのスクリプトノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\Style\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtStyle.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtStyle.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーのスタイルノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\Exclamation\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtExclamation.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtExclamation.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーの!宣言ノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\Question\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtQuestion.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtQuestion.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーの?宣言ノード")
                     ElseIf Regex.Match(wkPanelFullPathKey, "\\ConditionalSection\d*$").Success = True Then
-                        strTmp = mApp.FilterNodeText(CType(mForm, FormMarkupMain).txtConditionalSection.Text)
+                        strTmp = mApp.FilterNodeText(mForm.txtConditionalSection.Text)
                         .GetNodeFromPath(wkPanelFullPathKey).ForeColor = GetColorInSettingType("ツリーの条件セクションノード")
                     End If
                     ' If no branch matched, strTmp is empty and the label is cleared.
@@ -592,7 +592,7 @@ Public Class AppMarkupDispTreeClass
         Catch ex As Exception
             Throw ex
         Finally
-            CType(mForm, FormMarkupMain).UpdateGrid = False
+            mForm.UpdateGrid = False
         End Try
     End Sub
 
@@ -601,8 +601,8 @@ Public Class AppMarkupDispTreeClass
         Try
             ' Redraw is held off for the whole recursive pass; Finally releases it even when Exit
             ' Sub is taken inside the Try.
-            CType(mForm, FormMarkupMain).TreeView1.BeginUpdate()
-            CType(mForm, FormMarkupMain).UpdateGrid = True
+            mForm.TreeView1.BeginUpdate()
+            mForm.UpdateGrid = True
             wkPanelFullPathKey = vPanelFullPathKey
             If Right(wkPanelFullPathKey, 1) <> "\" Then
                 wkPanelFullPathKey = wkPanelFullPathKey & "\"
@@ -617,8 +617,8 @@ Public Class AppMarkupDispTreeClass
         Catch ex As Exception
             Throw ex
         Finally
-            CType(mForm, FormMarkupMain).UpdateGrid = False
-            CType(mForm, FormMarkupMain).TreeView1.EndUpdate()
+            mForm.UpdateGrid = False
+            mForm.TreeView1.EndUpdate()
         End Try
     End Sub
 
@@ -697,7 +697,7 @@ Public Class AppMarkupDispTreeClass
         Dim xName As DataClass
         Dim xColor As String
 
-        stlSetType = mApp.ExistsSettingType(CType(mForm, FormMarkupMain).ToolStripWriteSetting.Text)
+        stlSetType = mApp.ExistsSettingType(mForm.ToolStripWriteSetting.Text)
         '表示色の設定
         GetColorInSettingType = New Color
         Try

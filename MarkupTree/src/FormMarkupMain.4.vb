@@ -170,7 +170,7 @@ Partial Public Class FormMarkupMain
                         ' mDragNode is set only by this form's ItemDrag, so Nothing means the drag
                         ' came from another window and no self-check applies. A node may not be
                         ' dropped on itself or on one of its own descendants.
-                        If (mDragNode Is Nothing) Or (CBool(mDragNode IsNot Nothing) AndAlso CBool(Not target Is mDragNode) AndAlso CBool(Not TreeAndPanelContorlClass.IsChildNode(mDragNode, target))) Then
+                        If (mDragNode Is Nothing) Or (mDragNode IsNot Nothing AndAlso Not target Is mDragNode AndAlso Not TreeAndPanelContorlClass.IsChildNode(mDragNode, target)) Then
                             If mDragShiftKey Then   '目的地が空の時ドロップ禁止
                                 If target.Name <> "Top" Then
                                     ' With Shift held, a target that isn't named "Top" is refused

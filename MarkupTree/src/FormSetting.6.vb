@@ -55,9 +55,9 @@ Partial Public Class FormSetting
             ' The message is built only when at least one usage was recorded. vAction appears
             ' twice, so the same verb fits both halves of the instruction.
             If mDataClass.Count > 0 Then
-                CheckUseSettingType = CStr(mDataClass.GetAllDataValue("と") _
+                CheckUseSettingType = mDataClass.GetAllDataValue("と") _
                                            & "に使用されています。" & Environment.NewLine _
-                                           & vAction & "してからタイプ別設定を" & vAction & "してください。")
+                                           & vAction & "してからタイプ別設定を" & vAction & "してください。"
             End If
         End With
     End Function
