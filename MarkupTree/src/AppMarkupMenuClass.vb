@@ -169,10 +169,7 @@ Public Class AppMarkupMenuClass
 
             '削除(&D)
             Call AddMenu(pClick, .Items, "Delete", "削除(&D)", "Delete", "Delete16", System.Windows.Forms.Keys.Delete)
-            ' Keys.RButton (2), MButton (4), Back (8) and Space (32) combine to 46, which is the
-            ' value of Keys.Delete. This shortcut is therefore Ctrl+Delete, and changing any one
-            ' of these flags changes the key itself, not just a modifier.
-            Call AddMenu(pClick, .Items, "DeleteOnlyChecked", "チェックされているノードだけ削除(&U)", "DeleteOnlyChecked", "", Windows.Forms.Keys.RButton Or Windows.Forms.Keys.MButton Or Windows.Forms.Keys.Back Or Windows.Forms.Keys.Space Or Windows.Forms.Keys.Control)
+            Call AddMenu(pClick, .Items, "DeleteOnlyChecked", "チェックされているノードだけ削除(&U)", "DeleteOnlyChecked", "", Windows.Forms.Keys.Delete Or Windows.Forms.Keys.Control)
 
             '-------------
             Call AddSeparator("")
@@ -198,9 +195,9 @@ Public Class AppMarkupMenuClass
 
             'マウス操作で入れ替えで対応
             '上へ(&Q)
-            Call AddMenu(pClick, .Items, "Up", "上へ(&Q)", "Up", "Up16", System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.RButton Or System.Windows.Forms.Keys.MButton Or System.Windows.Forms.Keys.Space)
+            Call AddMenu(pClick, .Items, "Up", "上へ(&Q)", "Up", "Up16", System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Up)
             '下へ(&R)
-            Call AddMenu(pClick, .Items, "Down", "下へ(&R)", "Down", "Down16", System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Back Or System.Windows.Forms.Keys.Space)
+            Call AddMenu(pClick, .Items, "Down", "下へ(&R)", "Down", "Down16", System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Down)
 
             '-------------
             Call AddSeparator("AttributeEditorSeparator")
