@@ -545,7 +545,6 @@ Public Class FormLibrary
     End Sub
 
     Private Sub LoadLibraryFormSetting()
-        Dim vDataLrd As New DataSaveLoadClass
 
         With mCtrl
             ' The same controls and list view option must be registered here as in

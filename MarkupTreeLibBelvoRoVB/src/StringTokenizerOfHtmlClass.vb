@@ -1959,8 +1959,7 @@ Public Class StringTokenizerOfHtmlClass
     ''' <remarks></remarks>
     Private Function isAlpha(ByRef vChar As Char) As Boolean
         Dim vRegex As New Regex("[A-Za-z]")
-        Dim vMatch As Match = vRegex.Match(vChar)
-        Return vMatch.Success
+        Return vRegex.Match(vChar).Success
     End Function
 
     ''' <summary>
@@ -1972,8 +1971,7 @@ Public Class StringTokenizerOfHtmlClass
     Private Function isAscii(ByRef vChar As Char) As Boolean
         ' Matches printable ASCII except space, "<", "=" and ">".
         Dim vRegex As New Regex("[!-;?-~]")
-        Dim vMatch As Match = vRegex.Match(vChar)
-        Return vMatch.Success
+        Return vRegex.Match(vChar).Success
     End Function
 
 
@@ -1986,15 +1984,13 @@ Public Class StringTokenizerOfHtmlClass
     Private Function isSign(ByRef vChar As Char) As Boolean
         ' ( ) + - * / and . are not counted as signs; all other ASCII punctuation is.
         Dim vRegex1 As New Regex("[()+\-*/.]")
-        Dim vMatch1 As Match = vRegex1.Match(vChar)
 
-        If vMatch1.Success Then
+        If vRegex1.Match(vChar).Success Then
             Return False
         End If
 
         Dim vRegex As New Regex("[!-/:-@\[-`{-~]")
-        Dim vMatch As Match = vRegex.Match(vChar)
-        Return vMatch.Success
+        Return vRegex.Match(vChar).Success
     End Function
 
     ''' <summary>
@@ -2015,8 +2011,7 @@ Public Class StringTokenizerOfHtmlClass
     ''' <remarks></remarks>
     Private Function isDigit(ByRef vChar As Char) As Boolean
         Dim vRegex As New Regex("[0-9]")
-        Dim vMatch As Match = vRegex.Match(vChar)
-        Return vMatch.Success
+        Return vRegex.Match(vChar).Success
     End Function
 
     ''' <summary>
