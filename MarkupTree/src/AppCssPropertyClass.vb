@@ -560,7 +560,7 @@ Public Class AppCssPropertyClass
     ''' <summary>セルのテキスト編集をする時、インクリメンタル式項目検索を行う</summary>
     Private Sub dataGridViewTextBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Try
-            Dim vUpDownShow As Boolean = True
+            Dim vFocusBack As Boolean = True
             ' While the IME is composing, the suggestion list is hidden instead of searched.
             If mApp.ImeInput Then
                 mApp.HideIncrementalSearchForm()
@@ -602,7 +602,7 @@ ElseIf e.KeyCode = Keys.ControlKey Then
                 Exit Sub
 
             ElseIf e.KeyCode = Keys.Up OrElse e.KeyCode = Keys.Down Then
-                vUpDownShow = False
+                vFocusBack = False
                 ' When the list is open, Up and Down move focus into it. Otherwise the list is
                 ' refreshed without being shown by those keys.
                 If mFormIncrementalSearch.Visible Then
@@ -630,7 +630,7 @@ ElseIf e.KeyCode = Keys.ControlKey Then
                         gAppLibrary.Search(vWordType.Thread("txtCssPropertyOfWord").DataValue("Text"), AddressOf SearchResultOfCssPropertyIncremental, True)
                         mFormIncrementalSearch.MultiWord = False
                         Me.FormIncrementalSearch.DispWord(mWordData, sender)
-                        ShowIncrementalSearch(sender, vUpDownShow)
+                        ShowIncrementalSearch(sender, vFocusBack)
                     End If
                 End If
                 vWordType = Nothing

@@ -1898,9 +1898,8 @@ Public Class AppMarkupApplicationClass
                 Exit Sub
             End If
 
-            Dim vCursorMustBeComeNear As Boolean = True
-            Dim vFlag As Boolean = mFormIncrementalSearch.CommonTextBoxKeyUp(e, vCursorMustBeComeNear)
-            If vFlag = False Then
+            Dim vFocusBack As Boolean = True
+            If mFormIncrementalSearch.CommonTextBoxKeyUp(e, vFocusBack) = False Then
                 Exit Sub
 
             End If
@@ -1918,7 +1917,7 @@ Public Class AppMarkupApplicationClass
                         gAppLibrary.FullTextSearch = False
                         gAppLibrary.Search(.Thread("txtTagOfWord").DataValue("Text"), AddressOf SearchResultOfTagIncremental, True, True)
                         Me.FormIncrementalSearch.DispWord(mWordData, sender)
-                        CType(PropertyClass, AppBasePropertyClass).ShowIncrementalSearch(sender, vCursorMustBeComeNear)
+                        CType(PropertyClass, AppBasePropertyClass).ShowIncrementalSearch(sender, vFocusBack)
 
 
                     Else

@@ -503,8 +503,8 @@ Public Class AppMarkupPropertyClass
 
       ' The value is reset on every key, so it never carries over between calls. It is False
       ' only for Up and Down.
-      Static sDown As Boolean
-      sDown = True
+      Static sFocusBack As Boolean
+      sFocusBack = True
 
       ' Suggestions stay hidden during IME composition.
       If mApp.ImeInput Then
@@ -520,7 +520,7 @@ Public Class AppMarkupPropertyClass
       ' Navigation, Shift, Ctrl+C, Ctrl+A and F2 leave the suggestion window as it is.
       If e.KeyCode = Keys.Left OrElse e.KeyCode = Keys.Right OrElse e.Shift OrElse (e.Control And e.KeyCode = Keys.C) OrElse (e.Control And e.KeyCode = Keys.A) OrElse e.KeyCode = Keys.ControlKey OrElse e.KeyCode = Keys.Home OrElse e.KeyCode = Keys.End OrElse e.KeyCode = Keys.F2 Then Exit Sub
       If e.KeyCode = Keys.Up OrElse e.KeyCode = Keys.Down Then
-        sDown = False
+        sFocusBack = False
         ' Up or Down moves focus into a visible suggestion list instead of refreshing it.
         If mFormIncrementalSearch.Visible Then
           mFormIncrementalSearch.Focus()
@@ -557,7 +557,7 @@ Public Class AppMarkupPropertyClass
 
               mFormIncrementalSearch.Location = mGridProperty.PointToScreen(New Point(2, vRect.Bottom))	'(2013/10/16T)依頼04-1  Dd 2017/08/06
 
-              ShowIncrementalSearch(sender, sDown)
+              ShowIncrementalSearch(sender, sFocusBack)
             End If
 
           ElseIf .CurrentCell.ColumnIndex = 1 Then
@@ -578,13 +578,13 @@ Public Class AppMarkupPropertyClass
               mApp.CssClassList.GetCssClassList(mApp.Setting, ".")
               mFormIncrementalSearch.MultiWord = True
               mFormIncrementalSearch.DispWord(mApp.CssClassList.Data, sender)
-              ShowIncrementalSearch(sender, sDown)
+              ShowIncrementalSearch(sender, sFocusBack)
             ElseIf vTagName.ToUpper = "ID" Then
               mApp.CssClassList.Clear()
               mApp.CssClassList.GetCssClassList(mApp.Setting, "#")
               mFormIncrementalSearch.MultiWord = True
               mFormIncrementalSearch.DispWord(mApp.CssClassList.Data, sender)
-              ShowIncrementalSearch(sender, sDown) '2013/11/19
+              ShowIncrementalSearch(sender, sFocusBack) '2013/11/19
 
             End If
           End If
