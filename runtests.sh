@@ -3,6 +3,9 @@
 # Windows Forms under Mono needs an X display: without one, a private Xvfb is started.
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# Mono's inotify file watcher now and then fails with "object_op" when the program switches a
+# watcher off and on again quickly; its managed (polling) watcher has no such race.
+export MONO_MANAGED_WATCHER=1
 if [ -z "${DISPLAY:-}" ]; then
     for n in $(seq 90 120); do [ -e /tmp/.X$n-lock ] || break; done
     Xvfb :$n -screen 0 1024x768x24 -nolisten tcp >/dev/null 2>&1 & XVFB=$!
