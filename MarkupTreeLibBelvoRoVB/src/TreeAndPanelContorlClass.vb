@@ -825,7 +825,6 @@ Public Class TreeAndPanelContorlClass
     ''' the top are left in place. Focus goes back to the list so the selection stays visible.
     ''' </summary>
     Public Sub ListViewItemUp(ByVal vListView As ListView)
-        Dim wListViewItem As ListViewItem = Nothing
         Dim wNo As Integer
         Dim wTop As Integer = 0
         With vListView
@@ -833,11 +832,10 @@ Public Class TreeAndPanelContorlClass
 
                 With wListViewItemA
                     If .Index > wTop Then
-                        wListViewItem = wListViewItemA
                         wNo = .Index
                         .Remove()
                         '選択された項目より上にあるリストを削除し、１つ上に新しいリストを追加する
-                        vListView.Items.Insert(wNo - 1, wListViewItem)
+                        vListView.Items.Insert(wNo - 1, wListViewItemA)
                     Else
                         wTop = .Index + 1
                     End If
@@ -851,7 +849,6 @@ Public Class TreeAndPanelContorlClass
     ''' the bottom are left in place.
     ''' </summary>
     Public Sub ListViewItemDown(ByVal vListView As ListView)
-        Dim wListViewItem As ListViewItem = Nothing
         Dim wNo As Integer
         Dim wBottom As Integer = vListView.Items.Count - 1
         With vListView
@@ -859,10 +856,9 @@ Public Class TreeAndPanelContorlClass
 
                 With wListViewItemA
                     If .Index < wBottom Then
-                        wListViewItem = wListViewItemA
                         wNo = .Index
                         .Remove()
-                        vListView.Items.Insert(wNo + 1, wListViewItem)
+                        vListView.Items.Insert(wNo + 1, wListViewItemA)
                     Else
                         wBottom = .Index - 1
                     End If
