@@ -1090,10 +1090,12 @@ Public Class FormLibrary
                 Exit Sub
             End If
 
-            ' No Where clause is set, so every Library row is deleted. This runs outside a
-            ' transaction.
+            ' No Where clause is set, so every Library row and every Tag row, whose words the
+            ' incremental search shows, is deleted. This runs outside a transaction.
             vSqlLibrary = New SqlCreateClass(New SqlModuleSQLite)
             vSqlLibrary.TableName = "Library"
+            gSqlLib.ExecuteNonQuery(vSqlLibrary.CreateDelete)
+            vSqlLibrary.TableName = "Tag"
             gSqlLib.ExecuteNonQuery(vSqlLibrary.CreateDelete)
 
             livResult.Items.Clear()

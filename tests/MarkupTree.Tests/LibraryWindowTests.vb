@@ -303,6 +303,7 @@ Public Class LibraryWindowTests
             Assert.Equal({"データの削除が完了しました。"}, Messages)
             Assert.Empty(Listed(xLib))
             Assert.Equal(0, gSqlLib.GetRecordCount("select count(*) from Library"))
+            Assert.Equal(0, gSqlLib.GetRecordCount("select count(*) from Tag"))
         Finally
             gSqlLib.Rollback()
             CloseAll(xMain, xLib)
