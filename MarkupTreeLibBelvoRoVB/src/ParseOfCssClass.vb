@@ -466,10 +466,11 @@ Public Class ParseOfCssClass
         While Not (Match(StringTokenizerOfCssClass.TokenDef.eBRACE_L) Or Match(StringTokenizerOfCssClass.TokenDef.eEOF))
 
             Try
-                ' A comma opens a new SList entry and clears the flag, so the next plain token
-                ' starts a new node.
+                ' A comma opens a new SList entry and clears the flag and the current node, so
+                ' the next token, plain or a sign, starts a new node.
                 If Match(StringTokenizerOfCssClass.TokenDef.eCOMMA) Then
                     SelectorOptionalListTread = vThread.Thread("SList").CreateThread("")
+                    SelectorTread = Nothing
                     flagHaveName = False
                 Else
                     If flagHaveName Then
