@@ -255,6 +255,7 @@ Public Class ParseOfHtmlClass
                             Throw New Exception(GetErrorString("属性の記述が不正です。"))
                         End If
                     ElseIf Match(StringTokenizerOfHtmlClass.TokenDef.eSLASH) Then
+                        sRet &= mToken.Str
                         MoveNext()
                         If mEmptyElementShashMode Then
                             mEndTagFlag = True
