@@ -851,14 +851,14 @@ Public Class StringTokenizerOfHtmlClass
 
         ElseIf mChar = vbCr Then
 
-            SetTokenOfCr(vToken)
             vToken.Str = vSt.ToString
+            SetTokenOfCr(vToken)
             Return vToken
 
         ElseIf mChar = vbLf Then
 
-            SetTokenOfLf(vToken)
             vToken.Str = vSt.ToString
+            SetTokenOfLf(vToken)
 
             Return vToken
 

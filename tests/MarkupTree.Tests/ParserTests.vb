@@ -31,7 +31,7 @@ Public Class ParserTests
             "<style type=""text/css"">body { color: red; }</style>" & vbCrLf &
             "<script>if (a < b) { alert(""</p>""); }</script></head>" & vbCrLf &
             "<body class=""main"" id=top><!-- a comment -->" & vbCrLf &
-            "<div id=""box""><p>Hello <b>world</b>!</p><br></div></body></html>")
+            "<div id=""box""><p>Hello <b>world</b>!</p><br/></div></body></html>")
         Assert.Equal("#Exclamation", xTop.Thread("1").DataValue("TagName"))
         Dim xHtml As DataClass = xTop.Thread("2")
         Assert.Equal("html", xHtml.DataValue("TagName"))
@@ -48,6 +48,13 @@ Public Class ParserTests
         Assert.Equal("p", xP.DataValue("TagName"))
         Assert.Equal("world", xP.Thread("+-").Thread("2").Thread("+-").Thread("1").DataValue("Tag"))
         Assert.Equal("</p>", xP.Thread("+-").Thread("4").DataValue("Tag"))
+        Assert.Equal("<br/>", xBody.Thread("+-").Thread("2").Thread("+-").Thread("2").DataValue("Tag"))
+        ' A line break inside a tag is a token of its own, with its text.
+        Dim xTokens As New StringTokenizerOfHtmlClass("<b" & vbLf & "id=x>")
+        For i As Integer = 1 To 3
+            xTokens.MoveNext()
+        Next
+        Assert.Equal(vbCrLf, xTokens.Current.Str)
     End Sub
 
     <Fact>
@@ -60,7 +67,7 @@ Public Class ParserTests
     Public Sub CssSheetParsesSelectorsCommentsAndAtRules()
         Dim xTokens As New StringTokenizerOfCssClass(
             "@import url(""base.css"");" & vbCrLf & "/* site */" & vbCrLf &
-            "a b, a c { color: red; margin: 0 auto; }" & vbCrLf &
+            "a b, a c, :focus { color: red; margin: 0 auto; }" & vbCrLf &
             "@media screen { a:hover { color: blue } }")
         xTokens.SkipComment = False
         Dim xParse As New ParseOfCssClass(xTokens, "/*ex*/", "/*/ex*/")
@@ -78,6 +85,7 @@ Public Class ParserTests
         With xNodes(2)
             Assert.Equal("b", .Thread("SList").Thread("1").Thread("2").DataValue("Selector"))
             Assert.Equal("c", .Thread("SList").Thread("2").Thread("2").DataValue("Selector"))
+            Assert.Equal(":focus", .Thread("SList").Thread("3").Thread("1").DataValue("Selector"))
             Assert.Equal("0 auto", .Thread("Property").ThreadOfNumber(2).DataValue("Value"))
         End With
         Assert.Equal("@media", xNodes(3).DataValue("Rule"))
