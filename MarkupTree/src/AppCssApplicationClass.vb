@@ -981,7 +981,7 @@ Public Class AppCssApplicationClass
                             ' The block is written when the grid list has any row, or when an
                             ' empty list is allowed because chkCssDontOutEmptyProperty is "False".
                             ' The setting is read only when lCount is 0.
-                            If lCount > 0 OrElse (GetWriteSetting().Exists("chkCssDontOutEmptyProperty") AndAlso GetWriteSetting().Thread("chkCssDontOutEmptyProperty").DataValue("Checked") = "False") Then
+                            If lCount > 0 OrElse (GetWriteSetting() IsNot Nothing AndAlso GetWriteSetting().Exists("chkCssDontOutEmptyProperty") AndAlso GetWriteSetting().Thread("chkCssDontOutEmptyProperty").DataValue("Checked") = "False") Then
                                 ' Braces use indent level minus 3 and declarations level minus 2.
                                 ' A selector saved at level 3 therefore has its selector and
                                 ' closing brace unindented and its declarations one indent unit

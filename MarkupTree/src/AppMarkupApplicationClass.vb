@@ -1315,7 +1315,10 @@ Public Class AppMarkupApplicationClass
         Dim vStartTag As String
         Dim vEndTagString As String
         Dim vEndTag As String
-        Dim vVirtualTag As String = GetWriteSetting().Thread("txtVirtualTag").DataValue("Text")
+        Dim vVirtualTag As String = ""
+        If GetWriteSetting() IsNot Nothing Then
+            vVirtualTag = GetWriteSetting().Thread("txtVirtualTag").DataValue("Text")
+        End If
         If vSaveString Then
             vSB = New StringBuilder
         End If

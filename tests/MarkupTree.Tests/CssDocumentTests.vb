@@ -183,6 +183,11 @@ Public Class CssDocumentTests
             End With
             Assert.DoesNotContain("a{", xText)
             Assert.Contains("a b,a c{", xText)
+            ' With no type-specific setting selected, as the settings dialog leaves the list once
+            ' the selected one is deleted, the sheet is still saved.
+            xForm.ToolStripWriteSetting.Items.Clear()
+            Assert.Contains("a b,a c{", SaveText(xForm))
+            Assert.Empty(Messages)
         Finally
             xForm.Close()
         End Try

@@ -324,6 +324,27 @@ Public Class SettingDialogTests
             Dim xOther As FormMarkupMain = StartMainWindow()
             Assert.Equal("タイプ別設定1", xOther.ToolStripWriteSetting.Text)
             xOther.Close()
+            ' A setting chosen only in a window is deleted; the window is left with none and still saves.
+            Dim xFile As String = Path.Combine(Path.GetTempPath(), "mt-" & Guid.NewGuid().ToString("N") & ".html")
+            File.WriteAllText(xFile, "<p>x</p>")
+            CallPrivate(xMain, "OpenFile", xFile)
+            InSettingDialog(xMain,
+                Sub(d)
+                    SelectNode(d, "")
+                    d.chkFirstSaveCheck.Checked = False
+                    SelectNode(d, "マークアップ設定/タイプ別設定")
+                    d.cboSettingTypeStartup.SelectedValue = "標準"
+                    d.btnOk.PerformClick()
+                End Sub)
+            xMain.ToolStripWriteSetting.Text = "タイプ別設定1"
+            InSettingDialog(xMain,
+                Sub(d)
+                    Assert.True(ClickContextMenu(d, SelectNode(d, "マークアップ設定/タイプ別設定").Nodes(1), "Delete"))
+                    d.btnOk.PerformClick()
+                End Sub)
+            Assert.Equal("", xMain.ToolStripWriteSetting.Text)
+            Messages.Clear()
+            Assert.True(xMain.App.Save(), String.Join("|", Messages))
         Finally
             xMain.Close()
             RestoreSettings(xBefore)
